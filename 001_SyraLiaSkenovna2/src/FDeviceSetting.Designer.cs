@@ -1,0 +1,5 @@
+namespace SyraLia.Skenovna2
+{
+    using System.Drawing.Printing;
+    using System.Resources;
+}

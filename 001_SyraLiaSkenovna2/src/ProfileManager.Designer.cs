@@ -1,0 +1,3 @@
+namespace SyraLia.Skenovna2
+{
+}

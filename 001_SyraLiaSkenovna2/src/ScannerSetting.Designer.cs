@@ -1,0 +1,4 @@
+namespace SyraLia.Skenovna2
+{
+    using System.Windows.Forms;
+}

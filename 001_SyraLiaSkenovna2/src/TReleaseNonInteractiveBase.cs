@@ -1,0 +1,13 @@
+using System.Windows.Forms;
+using Logging;
+
+namespace SyraLia.Skenovna2
+{
+    /// <summary>
+    /// Non-interactive release that adds nothing to the base class.
+    /// </summary>
+    public class TReleaseNonInteractiveBase : TReleaseBase, IReleaseNonInteractive
+    {
+        
+    }
+}
