@@ -1,4 +1,11 @@
 ''' <summary>
+''' Plugin that offers a user interface (modules) to the host.
+''' </summary>
+Public Interface IGUIPlugin
+    Inherits IPlugin
+End Interface
+
+''' <summary>
 ''' Source of named settings such as connector URLs.
 ''' </summary>
 Public Interface ISettingsReaderPlugin

@@ -1,6 +1,12 @@
 Imports System.Windows.Forms
 
 ''' <summary>
+''' Module of a plugin, created through ModuleInfo.Module.
+''' </summary>
+Public Interface IModule
+End Interface
+
+''' <summary>
 ''' Module shown as a UserControl. The module both creates and disposes it.
 ''' </summary>
 Public Interface IEmbedModule

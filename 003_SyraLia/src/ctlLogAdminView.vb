@@ -1,5 +1,5 @@
 Imports System.Windows.Forms
-Imports SupportPlugins
+Imports SyraLia.SupportPlugins
 
 Public Class ctlLogAdminView
 

@@ -8,7 +8,7 @@ Public Class ctlTextDate
 
     Private fDate As DateTime = New DateTime
     ''' <summary>
-    ''' A date whose formatted text contains either string counts as empty, so MyDate leaves the
+    ''' A date written d.M.yyyy as either string counts as empty, so MyDate leaves the
     ''' text box alone for default DateTime and 1 Jan 1900.
     ''' </summary>
     Private fNullValue() As String = New String() {"1.1.1900", "1.1.0001"}
@@ -99,9 +99,9 @@ Public Class ctlTextDate
             fDate = value
             Dim isNull As Boolean = False
             For i As Integer = 0 To fNullValue.Length - 1
-                Dim fDates() As String = value.GetDateTimeFormats
+                Dim fDates() As String = {value.ToString("d.M.yyyy", Globalization.CultureInfo.InvariantCulture)}
                 For j As Integer = 0 To fDates.Length - 1
-                    If fDates(j).Contains(fNullValue(i)) Then
+                    If fDates(j) = fNullValue(i) Then
                         isNull = True
                     End If
                 Next
@@ -155,10 +155,10 @@ Public Class ctlTextDate
                 Message = "Není povoleno zadat datum novější dnešního dne."
                 Return False
             End If
-            If Not EnableDownToday And fDate = todayDate Then
+            If Not fEnableToDay And fDate = todayDate Then
                 Message = "Není povoleno zadat dnešní datum."
-
-                End If
+                Return False
+            End If
             Return True
         Else
             Message = "Datum není zadán."
@@ -262,8 +262,9 @@ Public Class ctlTextDate
                 MsgBox("Není povoleno zadat datum novější dnešního dne.", MsgBoxStyle.Information + MsgBoxStyle.OkOnly, "Upozornění")
                 Return False
             End If
-            If Not EnableDownToday And fDate = todayDate Then
+            If Not fEnableToDay And fDate = todayDate Then
                 MsgBox("Není povoleno zadat dnešní datum.", MsgBoxStyle.Information + MsgBoxStyle.OkOnly, "Upozornění")
+                Return False
             End If
 
             Return True
