@@ -1,6 +1,14 @@
 Public Class frmConnectionStringBuilder
     Implements ISettingBuilder
 
+    Public Sub New()
+        MyBase.New()
+
+        'This call is required by the Windows Form Designer.
+        InitializeComponent()
+
+    End Sub
+
     ''' <summary>
     ''' Keys match case-insensitively, and .NET and ADO spellings map to one field, so either style
     ''' parses. Unknown pairs are kept verbatim in txtAddParam, joined by ";".
@@ -9,7 +17,7 @@ Public Class frmConnectionStringBuilder
         Dim ht As New Hashtable
         For Each strPart As String In value.Split(";"c)
             Dim parts() As String
-            parts = strPart.Split("="c)
+            parts = strPart.Split(New Char() {"="c}, 2)
             Select Case parts(0).ToLower
                 Case "data source", "server"
                     ht("Server") = parts(1)
@@ -23,6 +31,8 @@ Public Class frmConnectionStringBuilder
                     ' Only sspi, true or yes select NT login; any other value leaves password
                     ' login.
                     If parts(1).ToLower = "sspi" OrElse parts(1).ToLower = "true" OrElse parts(1).ToLower = "yes" Then ht("NT") = True
+                Case "driver"
+                    ' The ado style writes its driver itself.
                 Case Else
                     If txtAddParam.Text <> "" Then txtAddParam.Text &= ";"
                     txtAddParam.Text &= strPart
@@ -144,6 +154,7 @@ Public Class frmConnectionStringBuilder
                 Loop
             Finally
                 If Not rs Is Nothing Then rs.Close()
+                cn.Close()
             End Try
         Catch ex As Exception
         End Try
@@ -170,7 +181,7 @@ Public Class frmConnectionStringBuilder
             cn.Open()
             cn.Close()
         Catch ex As Exception
-            If MsgBox(String.Format("Chyba připojení k databázi. Přejete si pokračovat?" & vbCrLf & vbCrLf & "Detail chyby:" & vbCrLf & "{0}", ex.Message), MsgBoxStyle.YesNo Or MsgBoxStyle.Critical Or MsgBoxStyle.Question) = MsgBoxResult.Yes Then
+            If MsgBox(String.Format("Chyba připojení k databázi. Přejete si pokračovat?" & vbCrLf & vbCrLf & "Detail chyby:" & vbCrLf & "{0}", ex.Message), MsgBoxStyle.YesNo Or MsgBoxStyle.Question) = MsgBoxResult.Yes Then
                 Me.DialogResult = Windows.Forms.DialogResult.OK
             Else
                 Me.DialogResult = Windows.Forms.DialogResult.None

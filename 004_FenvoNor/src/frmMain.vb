@@ -62,7 +62,7 @@ Public Class frmMain
         For Each setting In KnownSettings.Keys
             boxSettingTest.Items.Add(setting)
         Next
-        boxSettingTest.SelectedIndex = 0
+        If boxSettingTest.Items.Count > 0 Then boxSettingTest.SelectedIndex = 0
     End Sub
 
     Private Sub frmMain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
@@ -234,8 +234,8 @@ Public Class frmMain
 
     End Sub
 
-    Private Sub tcMain_TabIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles tcMain.TabIndexChanged
-        If tcMain.TabPages(tcMain.TabIndex) Is tpInstance Then
+    Private Sub tcMain_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles tcMain.SelectedIndexChanged
+        If tcMain.SelectedTab Is tpInstance Then
             lstInstances_SelectedIndexChanged(Nothing, Nothing)
         End If
     End Sub
