@@ -191,13 +191,13 @@ namespace GaldeTor
             else if (wb.DocumentText.Contains("404.13"))
             {
                 MessageBox.Show("Překročena maximální délka požadavku, vyberte prosím méně souborů.");
-                Application.Exit();
+                ((Form)wb.Parent).DialogResult = DialogResult.Cancel;
             }
             else if (!wb.DocumentText.Contains("Čekejte prosím, probíhá zpracování zadaných údajů."))
             {
                 log(wb.DocumentText);
                 MessageBox.Show($"Nastala neočekávaná chyba. Zkuste opakovat požadavek, eventuelně zaslat log k analýze. \nTento se nachází na cestě\n{Path.Combine(Path.GetTempPath(), "GaldeTorLog.txt")}");
-                Application.Exit();
+                ((Form)wb.Parent).DialogResult = DialogResult.Cancel;
             }
         }
 
