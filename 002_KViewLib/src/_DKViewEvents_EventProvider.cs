@@ -1380,7 +1380,7 @@ namespace KViewLib {
             /// </summary>
             public void Dispose()
             {
-                Finalize();
+                Cleanup();
                 System.GC.SuppressFinalize(this);
             }
         }
