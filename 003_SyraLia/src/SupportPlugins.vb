@@ -63,7 +63,8 @@ Public Class SupportPlugins
     End Sub
 
     Public Sub Log(ByVal message As String, ByVal severity As LogSeverity)
-        ' LogPlugins must be set and hold no Nothing entries; this overload checks neither.
+        ' Does nothing while no log plugins are set.
+        If fLogPlugins Is Nothing Then Return
         For Each lp As ILogPlugin In fLogPlugins
             lp.Log(message, severity)
         Next

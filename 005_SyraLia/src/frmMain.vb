@@ -17,7 +17,7 @@ Public Class frmMain
 
             ' modul neni povolen
             If Not plugin.IsAllowed Then
-                SupportPlugins.Instance.Log(String.Format("Přeskočeno načítání pluginu {0}", DirectCast(plugin, IPlugin).GetPluginInfo.Key), Logging.LogSeverity.Low)
+                SupportPlugins.Instance.Log(String.Format("Přeskočeno načítání pluginu {0}", DirectCast(plugin, IPlugin).GetPluginInfo.Key), Logging.LogSeverity.Debug)
                 Continue For
             End If
 
@@ -103,7 +103,7 @@ Public Class frmMain
 
         ' pokud je neco spušteno, zeptat se, zda je mozno ukoncit
         If ActiveModuleInfo IsNot Nothing Then
-            If ActiveModuleInfo.Module IsNot Nothing Then
+            If TypeOf ActiveModuleInfo.Module Is IEmbedModule Then
                 If Me.pnlModule.Controls.Count > 0 Then
                     ' The embedded module may refuse to release its control; returning False
                     ' keeps the application open.

@@ -55,6 +55,57 @@ Public Class rfMain
         End If
     End Sub
 
+    ''' <summary>
+    ''' Shows the splash while the plug-ins load in two stages (AllowedPlugins read as frmMain_Load
+    ''' reads it), builds the plug-in items, and restores the window position and the ribbon state.
+    ''' A loading failure is logged and shown, and the window opens with what was built.
+    ''' </summary>
+    Private Sub rfMain_Load(ByVal sender As Object, ByVal e As System.EventArgs)
+        splash = New SplashScreen
+        splash.Show()
+        splash.Refresh()
+        AddHandler Utils.ModuleLoading, AddressOf SetStatus
+        Try
+            Utils.SetFormPosition(Me, My.Settings.FormPosition)
+            Me.Ribbon.Minimized = My.Settings.IsRibbonMinimized
+
+            Dim plugins_names() As String = Nothing
+            Dim sKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\FenvoNor\Athena\SyraLia")
+            If Not sKey Is Nothing Then
+                Dim plugins_list As String = sKey.GetValue("AllowedPlugins", "")
+                If plugins_list <> "" Then
+                    plugins_names = plugins_list.Split(","c)
+                End If
+            End If
+
+            plugins = New TPlugins
+            Utils.InitBootPlugins(plugins, plugins_names)
+            Utils.InitPlugins(plugins, plugins_names)
+            Utils.UpdatePlugins(plugins)
+
+            LoadPlugins()
+        Catch ex As Exception
+            SupportPlugins.Instance.LogError(ex, Me.Name)
+            MsgBox("Pluginy se nepodařilo načíst: " & ex.Message, MsgBoxStyle.Critical, "SyraLia")
+        Finally
+            RemoveHandler Utils.ModuleLoading, AddressOf SetStatus
+            splash.Close()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Runs after rfMain_Closing: unless the module cancelled, the window position and the ribbon
+    ''' state are saved.
+    ''' </summary>
+    Private Sub rfMain_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs)
+        If e.Cancel Then Return
+        My.Settings.FormPosition = Utils.GetFormPosition(Me)
+        My.Settings.IsRibbonMinimized = Me.Ribbon.Minimized
+        My.Settings.Save()
+        SupportPlugins.Instance.Log("Konec aplikace")
+        SupportPlugins.Instance.Log("=================================================")
+    End Sub
+
 #End Region
 
 #Region "Plugins"
@@ -385,8 +436,8 @@ Public Class rfMain
     Private Sub RaiseEditValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Dim bei As BarEditItem = DirectCast(sender, BarEditItem)
         Dim menuItem As AACMenuItemComboBox = DirectCast(bei.Tag, AACMenuItemComboBox)
-        ' The edit value is expected to be an AACComboItem.
-        menuItem.SetSelectedValueFormMenu(DirectCast(bei.EditValue, AACComboItem), e)
+        ' The edit value is an AACComboItem when picked from the list; typed text (RaiseTextChanged) selects nothing.
+        menuItem.SetSelectedValueFormMenu(TryCast(bei.EditValue, AACComboItem), e)
 
     End Sub
 

@@ -101,7 +101,7 @@ Public Class FrameworkControlsTests
         lst.Columns.Add(New ColumnHeader() With {.Tag = "Customer.Name"})
         Dim o As New Order() With {.Number = 7, .Customer = New Customer() With {.Name = "Novák" & vbLf & "Jan", .Created = New DateTime(2020, 1, 2)}}
         Dim item As New ListViewItem()
-        Utils.FillListItem(lst, item, o)
+        BaseUtils.Utils.FillListItem(lst, item, o)
         Assert.Same(o, item.Tag)
         Assert.Equal("7", item.Text)
         Assert.Equal("2020-01-02", item.SubItems(1).Text)
