@@ -188,11 +188,11 @@ namespace SyraLia.Skenovna2
                 }
 
                 MemoryStream MemStream = new MemoryStream();
-                // Only TIF goes through TiffDevice; every other file type renders as JPEG at
+                // Only TIFF goes through TiffDevice; every other file type renders as JPEG at
                 // quality 100.
                 switch ((CtlSkenovna2.FileType)Enum.Parse(typeof(CtlSkenovna2.FileType), Import.ImageFileType))
                 {
-                    case CtlSkenovna2.FileType.TIF:
+                    case CtlSkenovna2.FileType.TIFF:
                         {
                             TiffSettings TiffSettings = new TiffSettings();
                             switch ((CtlSkenovna2.Compresse)Enum.Parse(typeof(CtlSkenovna2.Compresse), Import.Compression))

@@ -1,7 +1,7 @@
 using System;
 using System.Drawing;
 using Bytescout.BarCodeReader;
-using Logging;
+using static SyraLia.Logging;
 using System.Xml.Serialization;
 
 namespace SyraLia.Skenovna2
@@ -33,7 +33,7 @@ namespace SyraLia.Skenovna2
       // ReadBarCode fails inside its own try and returns "".
       try
       {
-        Utils.LogWrite("Inicializace objektu BarcodeReader...", _cMyClass + "BarcodeReader", LogSeverity.Informative);
+        Utils.LogWrite("Inicializace objektu BarcodeReader...", _cMyClass + "BarcodeReader", LogSeverity.Info);
         CheckMask = "B([0-9]{9})";
 
         Separator = Separate;
@@ -125,8 +125,8 @@ namespace SyraLia.Skenovna2
             ", Hledat zrcadlově:" + Convert.ToString(Convert.ToBoolean(Convert.ToInt32(Separate.SearchMirroded))) +
             ", Hledat negativní:" + Convert.ToString(Convert.ToInt32(bcr.SearchNegative)),
             _cMyClass + "BarcodeReader",
-            LogSeverity.Informative);
-        Utils.LogWrite("Objekt BarCodReader byl úspěšně inicializován", _cMyClass + "BarcodeReader", LogSeverity.Informative);
+            LogSeverity.Info);
+        Utils.LogWrite("Objekt BarCodReader byl úspěšně inicializován", _cMyClass + "BarcodeReader", LogSeverity.Info);
       #endregion
       }
       catch (Exception Ex)
@@ -169,7 +169,7 @@ namespace SyraLia.Skenovna2
         FoundBarcode[] barcodes = bcr.ReadFrom(FileName);
         foreach (FoundBarcode barcode in barcodes)
         {
-          Utils.LogWrite(string.Format("Nalezen čárový kód: {0}", barcode.Value), _cMyClass + "ReadBarCode(BMP)", LogSeverity.Informative);
+          Utils.LogWrite(string.Format("Nalezen čárový kód: {0}", barcode.Value), _cMyClass + "ReadBarCode(BMP)", LogSeverity.Info);
           string result = Utils.ControlBarCode(barcode.Value);
           if (!result.Equals(""))
           {
@@ -192,7 +192,7 @@ namespace SyraLia.Skenovna2
     /// </summary>
     public string ReadBarCode(Bitmap BMP)
     {
-      Utils.LogWrite("Start",_cMyClass + "ReadBarCode(BMP)", LogSeverity.Informative);
+      Utils.LogWrite("Start",_cMyClass + "ReadBarCode(BMP)", LogSeverity.Info);
 
       Aspose.BarCode.BarCodeRecognition.BarCodeReader barcodeReader = new Aspose.BarCode.BarCodeRecognition.BarCodeReader(BMP, Aspose.BarCode.BarCodeRecognition.DecodeType.MostCommonTypes);
       while (barcodeReader.Read())
@@ -212,12 +212,12 @@ namespace SyraLia.Skenovna2
       //jinak je ok 
       try
       {
-        Utils.LogWrite("Before bcr.ReadFrom", _cMyClass + "ReadBarCode(BMP)", LogSeverity.Informative);
+        Utils.LogWrite("Before bcr.ReadFrom", _cMyClass + "ReadBarCode(BMP)", LogSeverity.Info);
         FoundBarcode[] barcodes = bcr.ReadFrom(BMP);
-        Utils.LogWrite(String.Format("Barcodes count: {0}", barcodes.Length), _cMyClass + "ReadBarCode(BMP)", LogSeverity.Informative);
+        Utils.LogWrite(String.Format("Barcodes count: {0}", barcodes.Length), _cMyClass + "ReadBarCode(BMP)", LogSeverity.Info);
         foreach (FoundBarcode barcode in barcodes)
         {
-          Utils.LogWrite(string.Format("Nalezen čárový kód: {0}", barcode.Value), _cMyClass + "ReadBarCode(BMP)", LogSeverity.Informative);
+          Utils.LogWrite(string.Format("Nalezen čárový kód: {0}", barcode.Value), _cMyClass + "ReadBarCode(BMP)", LogSeverity.Info);
           string result = Utils.ControlBarCode(barcode.Value);
           if (!result.Equals(""))
           {

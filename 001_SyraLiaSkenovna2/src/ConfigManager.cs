@@ -229,7 +229,7 @@ namespace SyraLia.Skenovna2
                                 if (!scan.GetType().Name.Equals("TScanImageControls"))
                                 {
                                     p.ScanerKey = scan.Key;
-                                    Utils.LogWrite("V profilu '" + p.Name + "' proběhlo přepínání skeneru z VRS na " + scan.Key, "ConfigManager.SwitchVRStoTWAIN", Logging.LogSeverity.Warn);
+                                    Utils.LogWrite("V profilu '" + p.Name + "' proběhlo přepínání skeneru z VRS na " + scan.Key, "ConfigManager.SwitchVRStoTWAIN", Logging.LogSeverity.Warning);
                                     break;
                                 }
                             }

@@ -4,7 +4,6 @@ using System.Windows.Forms;
 using System.Drawing;
 
 
-using SyraLia.Skenovna2.Attributes;
 using SyraLia.Skenovna2.Properties;
 using SyraLia.Skenovna2.SkenovnaCon;
 using SyraLia.Skenovna2;
@@ -14,7 +13,6 @@ using DevExpress.Utils;
 using DevExpress.XtraEditors;
 using Aspose.BarCode;
 
-using DMSystem;
 
 namespace SyraLia.Skenovna2
 {
@@ -32,7 +30,7 @@ namespace SyraLia.Skenovna2
         {
             try
             {
-                Utils.LogWrite("Zakládání hlavního menu (Ribbon)...", "CtlSkenovna2.CreateMenu", Logging.LogSeverity.debug);
+                Utils.LogWrite("Zakládání hlavního menu (Ribbon)...", "CtlSkenovna2.CreateMenu", Logging.LogSeverity.Debug);
                 AACMenuPage MenuPage = new AACMenuPage("Skenovna");
                 AACMenu.Instance.MenuPages.Add(MenuPage);
 
@@ -261,7 +259,7 @@ namespace SyraLia.Skenovna2
 
                 HelpGroup.MenuItems.AddRange(new AACMenuItem[] { ddb_Windows, btn_Help });
 
-                Utils.LogWrite("Hlavní menu úspěšně založeno!", "CtlSkenovna2.CreateMenu", Logging.LogSeverity.debug);
+                Utils.LogWrite("Hlavní menu úspěšně založeno!", "CtlSkenovna2.CreateMenu", Logging.LogSeverity.Debug);
             }
             catch (Exception ex)
             {
@@ -318,7 +316,7 @@ namespace SyraLia.Skenovna2
         {
             if (xmlConfig.Profiles.ActiveProfile != null && !xmlConfig.Profiles.ActiveProfile.Equals(profile))
             {
-                Utils.LogWrite("Je nastaven profil: " + profile.Name, "CtlSkenovna2.setActiveProfile", Logging.LogSeverity.debug);
+                Utils.LogWrite("Je nastaven profil: " + profile.Name, "CtlSkenovna2.setActiveProfile", Logging.LogSeverity.Debug);
 
                 xmlConfig.SetActiveProfile(profile);
                 xmlConfig.ReloadConfig();

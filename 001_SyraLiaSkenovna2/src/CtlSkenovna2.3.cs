@@ -74,7 +74,7 @@ namespace SyraLia.Skenovna2
                     // Position controls are shown only after login and when authentication is
                     // enabled. Otherwise they are still added, but hidden.
                     rblbl_Pozice.Visibility = (fIsLogIn && (xmlConfig.GetAdminSettings().Authentication == "1")) ?
-                        AACMenuItemVisibility.Visible : AACMenuItemVisibility.Hidden;
+                        AACMenuItemVisibility.Always : AACMenuItemVisibility.Never;
                     
                     AACStatusBar.Instance.StatusBarItems.Add(rblbl_Pozice);
 
@@ -83,14 +83,14 @@ namespace SyraLia.Skenovna2
                     cmb_Pozice.Sort = true;
                     cmb_Pozice.Width = 150;
                     cmb_Pozice.Visibility = (fIsLogIn && (xmlConfig.GetAdminSettings().Authentication == "1")) ?
-                        AACMenuItemVisibility.Visible : AACMenuItemVisibility.Hidden;
+                        AACMenuItemVisibility.Always : AACMenuItemVisibility.Never;
                     
                     AACStatusBar.Instance.StatusBarItems.Add(cmb_Pozice);
 
                     AACMenuItemLabel rblbl_22 = new AACMenuItemLabel("|");
                     rblbl_22.IsEnabled = false;
                     rblbl_22.Visibility = (fIsLogIn && (xmlConfig.GetAdminSettings().Authentication == "1")) ?
-                        AACMenuItemVisibility.Visible : AACMenuItemVisibility.Hidden;
+                        AACMenuItemVisibility.Always : AACMenuItemVisibility.Never;
 
                     AACStatusBar.Instance.StatusBarItems.Add(rblbl_22);
                 }
@@ -149,13 +149,13 @@ namespace SyraLia.Skenovna2
                     if ((lstPozice != null) && ((lstPozice.Count) > 0))
                     {
                         rblbl_Pozice.Visibility = (fIsLogIn && (xmlConfig.GetAdminSettings().Authentication == "1")) ?
-                        AACMenuItemVisibility.Visible : AACMenuItemVisibility.Hidden;
+                        AACMenuItemVisibility.Always : AACMenuItemVisibility.Never;
                         rblbl_Pozice.RaiseStateChanged();
 
                         cmb_Pozice.Items.Clear();
                         cmb_Pozice.Items = lstPozice;
                         cmb_Pozice.Visibility = (fIsLogIn && (xmlConfig.GetAdminSettings().Authentication == "1")) ?
-                        AACMenuItemVisibility.Visible : AACMenuItemVisibility.Hidden;
+                        AACMenuItemVisibility.Always : AACMenuItemVisibility.Never;
                         cmb_Pozice.RaiseStateChanged();
 
                         // Assumes this control's own items sit first in the status bar, added in
@@ -163,7 +163,7 @@ namespace SyraLia.Skenovna2
                         // label, position combo box, then the separator after the combo box at
                         // index 5. Adding or reordering items before it retargets this line.
                         AACStatusBar.Instance.StatusBarItems[5].Visibility = (fIsLogIn && (xmlConfig.GetAdminSettings().Authentication == "1")) ?
-                        AACMenuItemVisibility.Visible : AACMenuItemVisibility.Hidden;
+                        AACMenuItemVisibility.Always : AACMenuItemVisibility.Never;
                         AACStatusBar.Instance.StatusBarItems[5].RaiseStateChanged();
 
                         SelectRibbonComboItem(cmb_Pozice, adminsettings.UserPoziceID);
@@ -366,29 +366,29 @@ namespace SyraLia.Skenovna2
                     case "TScanImageControls":
                         // Ovládání skeneru přes ImageControls - Twain podpora
                         #region Set visible and enabled for scanning Control
-                        btn_Scan.Visibility = AACMenuItemVisibility.Visible; btn_Scan.RaiseStateChanged();
-                        btn_Import.Visibility = AACMenuItemVisibility.Hidden; btn_Import.RaiseStateChanged(); 
-                        btn_StopImport.Visibility = AACMenuItemVisibility.Hidden; btn_StopImport.RaiseStateChanged();
+                        btn_Scan.Visibility = AACMenuItemVisibility.Always; btn_Scan.RaiseStateChanged();
+                        btn_Import.Visibility = AACMenuItemVisibility.Never; btn_Import.RaiseStateChanged(); 
+                        btn_StopImport.Visibility = AACMenuItemVisibility.Never; btn_StopImport.RaiseStateChanged();
                         #endregion
                         break;
 
                     case "TScanImageWatchFolder":
                     case "TScanImageImport":
                         // Ovládání skeneru importem obrázků
-                        btn_Scan.Visibility = AACMenuItemVisibility.Hidden; btn_Scan.RaiseStateChanged();
+                        btn_Scan.Visibility = AACMenuItemVisibility.Never; btn_Scan.RaiseStateChanged();
                         #region Set visible and enabled for scanning Control from file
                         // Watch-folder and import sources show either Import or Stop depending on
                         // whether a watch is running.
                         if (IsWatching)
                         {
-                            btn_Import.Visibility = AACMenuItemVisibility.Hidden; btn_Import.RaiseStateChanged();
-                            btn_StopImport.Visibility = AACMenuItemVisibility.Visible; btn_StopImport.RaiseStateChanged();
+                            btn_Import.Visibility = AACMenuItemVisibility.Never; btn_Import.RaiseStateChanged();
+                            btn_StopImport.Visibility = AACMenuItemVisibility.Always; btn_StopImport.RaiseStateChanged();
                             StavApplikace = " Čekání na objevení obrazů...";
                         }
                         else
                         {
-                            btn_Import.Visibility = AACMenuItemVisibility.Visible; btn_Import.RaiseStateChanged();
-                            btn_StopImport.Visibility = AACMenuItemVisibility.Hidden; btn_StopImport.RaiseStateChanged();
+                            btn_Import.Visibility = AACMenuItemVisibility.Always; btn_Import.RaiseStateChanged();
+                            btn_StopImport.Visibility = AACMenuItemVisibility.Never; btn_StopImport.RaiseStateChanged();
                             StavApplikace = "Připraveno";
                         }
                         #endregion
@@ -397,9 +397,9 @@ namespace SyraLia.Skenovna2
                     case "TScanTwain":  
                         // Ovládání skeneru Twain podpora
                         #region Set visible and enabled for Twain Scanning Control
-                        btn_Scan.Visibility = AACMenuItemVisibility.Visible; btn_Scan.RaiseStateChanged();
-                        btn_Import.Visibility = AACMenuItemVisibility.Hidden; btn_Import.RaiseStateChanged();
-                        btn_StopImport.Visibility = AACMenuItemVisibility.Hidden; btn_StopImport.RaiseStateChanged();
+                        btn_Scan.Visibility = AACMenuItemVisibility.Always; btn_Scan.RaiseStateChanged();
+                        btn_Import.Visibility = AACMenuItemVisibility.Never; btn_Import.RaiseStateChanged();
+                        btn_StopImport.Visibility = AACMenuItemVisibility.Never; btn_StopImport.RaiseStateChanged();
                         #endregion
                         break;
 
@@ -411,11 +411,11 @@ namespace SyraLia.Skenovna2
                 // set to "1".
                 if ((release is TReleaseInteractiveApplicationSOAP) && (release.DocumentSaveWithReport == "1"))
                 {
-                    btn_SaveWithReport.Visibility = AACMenuItemVisibility.Visible; btn_SaveWithReport.RaiseStateChanged();
+                    btn_SaveWithReport.Visibility = AACMenuItemVisibility.Always; btn_SaveWithReport.RaiseStateChanged();
                 }
                 else
                 {
-                    btn_SaveWithReport.Visibility = AACMenuItemVisibility.Hidden; btn_SaveWithReport.RaiseStateChanged();
+                    btn_SaveWithReport.Visibility = AACMenuItemVisibility.Never; btn_SaveWithReport.RaiseStateChanged();
                 }
             }
             catch (Exception ex)

@@ -11,10 +11,8 @@ using Aspose.BarCode.BarCodeRecognition;
 
 using SyraLia.Skenovna2.SkenovnaCon;
 using SyraLia.Skenovna2.SOAP;
-using SyraLia.Client_Core.GUI;
 using DevExpress.XtraBars;
 using DevExpress.XtraBars.Ribbon;
-using SyraLia.Client_Core.Base;
 
 namespace SyraLia.Skenovna2
 {
@@ -63,7 +61,7 @@ namespace SyraLia.Skenovna2
                         }
                         else
                         {
-                            scan.StopScan();
+                            scanner.StopScan();
                         }
                         break;
                     case "TScanTwain":
@@ -219,7 +217,7 @@ namespace SyraLia.Skenovna2
             {
                 CtlSkenovna2.isScaning = true;
 
-                btn_Scan.Visibility = AACMenuItemVisibility.RibbonMenu;
+                btn_Scan.Visibility = AACMenuItemVisibility.Never;
                 btn_Scan.RaiseStateChanged();
 
                 btn_StopImport.Visibility = AACMenuItemVisibility.Always;
@@ -241,7 +239,7 @@ namespace SyraLia.Skenovna2
             btn_Scan.Visibility = AACMenuItemVisibility.Always;
             btn_Scan.RaiseStateChanged();
 
-            btn_StopImport.Visibility = AACMenuItemVisibility.RibbonMenu;
+            btn_StopImport.Visibility = AACMenuItemVisibility.Never;
             btn_StopImport.RaiseStateChanged();
         }
 

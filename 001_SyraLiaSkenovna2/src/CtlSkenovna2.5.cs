@@ -5,7 +5,6 @@ using System.Windows.Forms;
 using System.Drawing;
 using System.IO;
 using Bytescout.BarCodeReader;
-using SyraLiaBase;
 using HiComponents.IEvolution;
 using System.Reflection;
 using SyraLia.Skenovna2.SOAP;
@@ -56,9 +55,9 @@ namespace SyraLia.Skenovna2
                     return String.Empty;
 
                 release = xmlConfig.Releases.GetReleaseByKey(xmlConfig.Profiles.ActiveProfile.ReleaseKey);  //načtení a urční releasu, o kterou se jedná
-                // Only documents still in the Unsaved state are offered for conversion; any other
+                // Only documents not yet saved (state Corrected) are offered for conversion; any other
                 // status skips both the dialog and the deletion and returns an empty string.
-                if (Dokument.Status == TDocument.DocumentStatus.Unsaved)                //Ukládat se může pouze nově vytvořený dokument, kterému nebyl nastaven stav "Ulozit"
+                if (Dokument.Status == TDocument.DocumentStatus.Corrected)                //Ukládat se může pouze nově vytvořený dokument, kterému nebyl nastaven stav "Ulozit"
                 {
                     frmConvertToDigitalForm frm = new frmConvertToDigitalForm(xmlConfig, Dokument);           //Vytvoření formuláře - s frm se též předá config soubor....
                     // A non-empty Result right after construction means the form could not be set
@@ -66,9 +65,9 @@ namespace SyraLia.Skenovna2
                     if (!frm.Result.Equals(String.Empty))
                         throw new Exception(frm.Result);
 
-                    // The release setting SetPisemnostEC equal to "1" selects the Pisemnost
-                    // sending mode; any other value selects Doc.
-                    frm.SendConvertToDigitalFormMode((release.SetPisemnostEC == "1") ? SendToAthena.Pisemnost : SendToAthena.Doc);
+                    // The release setting SetPisemnostEC equal to "1" selects the EvCislo (evidence number)
+                    // sending mode; any other value selects BarCode.
+                    frm.SendConvertToDigitalFormMode((release.SetPisemnostEC == "1") ? SendToAthena.EvCislo : SendToAthena.BarCode);
 
                     if (frm.ShowDialog() == DialogResult.OK)
                     {
@@ -835,7 +834,7 @@ namespace SyraLia.Skenovna2
 
         /// <summary>
         /// Picks the icon from the document type, whether it is active and whether it is still
-        /// Unsaved. Types other than Document and Post keep their current icon.
+        /// saved (Corrected). Types other than Document and Attachment keep their current icon.
         /// </summary>
         private void SetTreeViewNodeIcon(ScanTreeNode TreeNoode, TDocument Document)
         {
@@ -843,7 +842,7 @@ namespace SyraLia.Skenovna2
             {
                 if (Document.IsActive)
                 {
-                    if (Document.Status == TDocument.DocumentStatus.Unsaved)
+                    if (Document.Status == TDocument.DocumentStatus.Corrected)
                     {
                         TreeNoode.ImageIndex = (int)ScanItemsImageIndex.iDocumentWorking;
                         TreeNoode.SelectedImageIndex = (int)ScanItemsImageIndex.iDocumentWorking;
@@ -856,7 +855,7 @@ namespace SyraLia.Skenovna2
                 }
                 else
                 {
-                    if (Document.Status == TDocument.DocumentStatus.Unsaved)
+                    if (Document.Status == TDocument.DocumentStatus.Corrected)
                     {
                         TreeNoode.ImageIndex = (int)ScanItemsImageIndex.iNoWorkingDocumentNotSave;
                         TreeNoode.SelectedImageIndex = (int)ScanItemsImageIndex.iNoWorkingDocumentNotSave;
@@ -868,11 +867,11 @@ namespace SyraLia.Skenovna2
                     }
                 }
             }
-            else if (Document.Type == TDocument.DocumentType.Post)
+            else if (Document.Type == TDocument.DocumentType.Attachment)
             {
                 if (Document.IsActive)
                 {
-                    if (Document.Status == TDocument.DocumentStatus.Unsaved)
+                    if (Document.Status == TDocument.DocumentStatus.Corrected)
                     {
                         TreeNoode.ImageIndex = (int)ScanItemsImageIndex.iPostCard;
                         TreeNoode.SelectedImageIndex = (int)ScanItemsImageIndex.iPostCard;
@@ -885,7 +884,7 @@ namespace SyraLia.Skenovna2
                 }
                 else
                 {
-                    if (Document.Status == TDocument.DocumentStatus.Unsaved)
+                    if (Document.Status == TDocument.DocumentStatus.Corrected)
                     {
                         TreeNoode.ImageIndex = (int)ScanItemsImageIndex.iPostCardNotWorking;
                         TreeNoode.SelectedImageIndex = (int)ScanItemsImageIndex.iPostCardNotWorking;

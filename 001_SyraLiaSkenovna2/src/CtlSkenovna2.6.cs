@@ -6,8 +6,6 @@ using HiComponents.IEvolution;
 using System.IO;
 using System.Xml.Serialization;
 
-using Profile;
-using SyraLia.Common;
 using Aspose.Pdf;
 
 using Bytescout.BarCodeReader;

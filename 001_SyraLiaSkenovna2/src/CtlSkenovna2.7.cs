@@ -1,4 +1,3 @@
-using SyraLia.Base;
 using System;
 using System.Collections.Generic;
 using System.Drawing;

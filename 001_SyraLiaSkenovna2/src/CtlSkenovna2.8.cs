@@ -3,13 +3,10 @@ using System.Collections.Generic;
 using System.Drawing;
 using System.Windows.Forms;
 using System.Xml.Serialization;
-using LanvevikFenvonor.Upload;
 using DevExpress.XtraEditors.Mask;
 using DevExpress.XtraBars.Docking;
 using DevExpress.Utils.Menu;
-using _BarcodeReader;
 using DevExpress.XtraEditors;
-using LanvevikFenvonor;
 using System.Linq.Expressions;
 
 

@@ -4,7 +4,7 @@ namespace SyraLia.Skenovna2 {
     using System.Drawing;
     using System.Windows.Forms;
     using HiComponents.IEvolution;
-    using Logging;
+    using static SyraLia.Logging;
     using System.IO;
     using System.Reflection;
     using DevExpress.XtraEditors;
@@ -278,7 +278,7 @@ namespace SyraLia.Skenovna2 {
             try {               
                 InitializeComponent();
 
-                Utils.LogWrite("========= Start aplikace SyraLia-Skenovna (version: " + System.Reflection.Assembly.GetExecutingAssembly().GetName().Version + ") =========",_cMyClass + "Load",LogSeverity.NonError);
+                Utils.LogWrite("========= Start aplikace SyraLia-Skenovna (version: " + System.Reflection.Assembly.GetExecutingAssembly().GetName().Version + ") =========",_cMyClass + "Load",LogSeverity.Info);
 
                 // The config file is prepared for upgrade before ConfigManager reads it.
                 XmlConfigFile.PrepareToUpgradeConfigFile();
@@ -404,7 +404,7 @@ namespace SyraLia.Skenovna2 {
                             // This first call is what checks the credentials. If it fails,
                             // fUserNameLogIn stays "Anonym" and the user counts as not logged in.
                             fAppInfo = fAthenaConnector.AppInfo(new SOAP.AppInfo_Input());
-                            Utils.LogWrite("Přihlášený uživatel: " + string.Format("{0} [{1}], Pozice: {2} [{3}]", fAppInfo.ID_User, fAppInfo.DisplayName_User, fAppInfo.ID_Pozice, fAppInfo.DisplayName_Pozice), _cMyClass + "Authentication", LogSeverity.NonError);
+                            Utils.LogWrite("Přihlášený uživatel: " + string.Format("{0} [{1}], Pozice: {2} [{3}]", fAppInfo.ID_User, fAppInfo.DisplayName_User, fAppInfo.ID_Pozice, fAppInfo.DisplayName_Pozice), _cMyClass + "Authentication", LogSeverity.Info);
                             // A Windows identity needs no stored name or password, so these are
                             // cleared.
                             fUserName = string.Empty;
@@ -439,7 +439,7 @@ namespace SyraLia.Skenovna2 {
                                 MessageBox.Show(Utils.ReturnErrorMessage(ex.Message, null), "Chyba přihlášení", MessageBoxButtons.OK, MessageBoxIcon.Error);
                             }
                         } else {
-                            Utils.LogWrite("Přihlášený uživatel: " + "Anonym", _cMyClass + "Authentication", LogSeverity.NonError);
+                            Utils.LogWrite("Přihlášený uživatel: " + "Anonym", _cMyClass + "Authentication", LogSeverity.Info);
                         }
                     }
                 }
@@ -490,7 +490,7 @@ namespace SyraLia.Skenovna2 {
                     ClearAll();
                     ieViewer1.Dispose();
                     frmComponents.ComponentsDispose();
-                    Utils.LogWrite("========= Konec aplikace Skenovna (version: " + System.Reflection.Assembly.GetExecutingAssembly().GetName().Version + ") =========", _cMyClass + "Close", LogSeverity.NonError);
+                    Utils.LogWrite("========= Konec aplikace Skenovna (version: " + System.Reflection.Assembly.GetExecutingAssembly().GetName().Version + ") =========", _cMyClass + "Close", LogSeverity.Info);
                     return true;
                 } else {
                     DialogResult result = MessageBox.Show("V aplikaci jsou neuložené soubory, které se po uzavření ztratí. Chcete uložit změny provedené v dokumentu?", "Informace", MessageBoxButtons.YesNoCancel, MessageBoxIcon.Question);

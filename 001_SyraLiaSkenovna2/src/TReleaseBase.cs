@@ -1,5 +1,5 @@
 using System.Windows.Forms;
-using Logging;
+using static SyraLia.Logging;
 
 namespace SyraLia.Skenovna2
 {

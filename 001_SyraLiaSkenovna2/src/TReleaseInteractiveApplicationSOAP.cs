@@ -1,4 +1,4 @@
-using Logging;
+using static SyraLia.Logging;
 using System;
 using System.IO;
 using System.Windows.Forms;
@@ -61,7 +61,7 @@ namespace SyraLia.Skenovna2
             try
             {
                 CtlSkenovna2.StavApplikace = "Inicializace napojení na aplikace...";
-                Utils.LogWrite("Odesílání dokumentu do aplikace pomoci SOAP...", "TReleaseInteractiveApplicationSOAP.Release", LogSeverity.eInfo);
+                Utils.LogWrite("Odesílání dokumentu do aplikace pomoci SOAP...", "TReleaseInteractiveApplicationSOAP.Release", LogSeverity.Info);
 
                 // The active profile's release is looked up again to read SetPisemnostEC.
                 IRelease OznaceneIRelease = xmlConfig.Releases.GetReleaseByKey(xmlConfig.Profiles.ActiveProfile.ReleaseKey);

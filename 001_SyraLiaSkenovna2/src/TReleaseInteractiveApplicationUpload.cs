@@ -1,4 +1,4 @@
-using Logging;
+using static SyraLia.Logging;
 using System;
 using System.IO;
 using System.Windows.Forms;
@@ -41,7 +41,7 @@ namespace SyraLia.Skenovna2
             try
             {
                 CtlSkenovna2.StavApplikace = "Odesílání do aplikace pomoci Upload...";
-                Utils.LogWrite("Odesílání do aplikace pomoci Upload...", "TReleaseInteractiveApplicationUpload.Release", LogSeverity.eInfo);
+                Utils.LogWrite("Odesílání do aplikace pomoci Upload...", "TReleaseInteractiveApplicationUpload.Release", LogSeverity.Info);
 
                 // A null value passes these checks; only an empty string is rejected.
                 if (releaseSetup.Rozcestnik == "")

@@ -1,6 +1,6 @@
 using System.Xml;
 using System.Windows.Forms;
-using Logging;
+using static SyraLia.Logging;
 
 namespace SyraLia.Skenovna2
 {

@@ -1,7 +1,7 @@
 using System;
 using System.Windows.Forms;
 using System.IO;
-using Logging;
+using static SyraLia.Logging;
 
 namespace SyraLia.Skenovna2
 {
@@ -46,7 +46,7 @@ namespace SyraLia.Skenovna2
             {
 
                 CtlSkenovna2.StavApplikace = "Ukládání na disk...";
-                Utils.LogWrite("Ukládání na disk...", "TReleaseInteractiveSaveToDisk.Release", LogSeverity.eInfo);
+                Utils.LogWrite("Ukládání na disk...", "TReleaseInteractiveSaveToDisk.Release", LogSeverity.Info);
                 SaveFileDialog saveFileDiaog = new SaveFileDialog();
 
                 // diky za kazdaho profilu zvlast a adresare pro natukani souboru pro kazdeho.
@@ -74,7 +74,7 @@ namespace SyraLia.Skenovna2
 
                     // Overwrites an existing target file.
                     File.Copy(Dokument.FileName, saveFileDiaog.FileName, true);
-                    Utils.LogWrite("Dokument [" + Dokument.FileName + "] úspěšně uložen na disk!", "TReleaseInteractiveSaveToDisk.Release", LogSeverity.eInfo);
+                    Utils.LogWrite("Dokument [" + Dokument.FileName + "] úspěšně uložen na disk!", "TReleaseInteractiveSaveToDisk.Release", LogSeverity.Info);
                 }
                 else
                 {

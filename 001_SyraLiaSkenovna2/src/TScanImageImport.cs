@@ -123,7 +123,7 @@ namespace SyraLia.Skenovna2
                     // time spent in the file dialog.
                     startTime = System.DateTime.Now;
 
-                    Utils.LogWrite("--> Start importu...", _cMyClass + "Scan", Logging.LogSeverity.Information);
+                    Utils.LogWrite("--> Start importu...", _cMyClass + "Scan", Logging.LogSeverity.Info);
 
                     String[] files = openFile.FileNames;
 
@@ -137,12 +137,12 @@ namespace SyraLia.Skenovna2
                     {
                         // Elapsed time is cast to Int32 milliseconds; e.g. 1.5 s is logged as
                         // "[1500 ms]".
-                        Utils.LogWrite(string.Format("--> Import úspěšně dokončen! Celkový čas: [{0} ms]", Convert.ToString(Convert.ToInt32(System.DateTime.Now.Subtract(startTime).TotalMilliseconds))), _cMyClass + "Scan", Logging.LogSeverity.Information);
+                        Utils.LogWrite(string.Format("--> Import úspěšně dokončen! Celkový čas: [{0} ms]", Convert.ToString(Convert.ToInt32(System.DateTime.Now.Subtract(startTime).TotalMilliseconds))), _cMyClass + "Scan", Logging.LogSeverity.Info);
                         return true;
                     }
                     else
                     {
-                        Utils.LogWrite(string.Format("--> Import stornovan! Celkový čas: [{0} ms]", Convert.ToString(Convert.ToInt32(System.DateTime.Now.Subtract(startTime).TotalMilliseconds))), _cMyClass + "Scan", Logging.LogSeverity.Information);
+                        Utils.LogWrite(string.Format("--> Import stornovan! Celkový čas: [{0} ms]", Convert.ToString(Convert.ToInt32(System.DateTime.Now.Subtract(startTime).TotalMilliseconds))), _cMyClass + "Scan", Logging.LogSeverity.Info);
                         return false;
                     }
                 }
@@ -150,7 +150,7 @@ namespace SyraLia.Skenovna2
                 {
                     // Here startTime is still the time Scan began, so the logged time includes the
                     // open dialog.
-                    Utils.LogWrite(string.Format("--> Import stornovan! Celkový čas: [{0} ms]", Convert.ToString(Convert.ToInt32(System.DateTime.Now.Subtract(startTime).TotalMilliseconds))), _cMyClass + "Scan", Logging.LogSeverity.Information);
+                    Utils.LogWrite(string.Format("--> Import stornovan! Celkový čas: [{0} ms]", Convert.ToString(Convert.ToInt32(System.DateTime.Now.Subtract(startTime).TotalMilliseconds))), _cMyClass + "Scan", Logging.LogSeverity.Info);
                     return false;
                 }
             }

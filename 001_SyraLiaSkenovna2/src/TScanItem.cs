@@ -5,7 +5,6 @@ using System.Windows.Forms;
 using System.Drawing;
 using System.Text.RegularExpressions;
 using SyraLia.Skenovna2.SOAP;
-using Datastore;
 
 namespace SyraLia.Skenovna2
 {
@@ -81,7 +80,7 @@ namespace SyraLia.Skenovna2
                base(name, ID)
         {
             dateCeated = System.DateTime.Now;
-            Utils.LogWrite("Založena nová dávka", _cMyClass + "TBatch", Logging.LogSeverity.Information);
+            Utils.LogWrite("Založena nová dávka", _cMyClass + "TBatch", Logging.LogSeverity.Info);
         }
 
         //Vlastnosti-------------------------------
@@ -159,7 +158,7 @@ namespace SyraLia.Skenovna2
                 if (doc == Document)
                 {
                     doc.IsActive = true;
-                    Utils.LogWrite(string.Format("Dokument '{0}' byl nastaven jako výchozí", Document.BarCode), "TBatch.SetActiveDocument", Logging.LogSeverity.Information);
+                    Utils.LogWrite(string.Format("Dokument '{0}' byl nastaven jako výchozí", Document.BarCode), "TBatch.SetActiveDocument", Logging.LogSeverity.Info);
                 }
                 else
                 {
@@ -261,7 +260,7 @@ namespace SyraLia.Skenovna2
             if (!di.Exists)
             {
                 di.Create();
-                Utils.LogWrite("Založena nová složka dokumentu: " + di.FullName, "TDokument.New", Logging.LogSeverity.Information);
+                Utils.LogWrite("Založena nová složka dokumentu: " + di.FullName, "TDokument.New", Logging.LogSeverity.Info);
             }
 
             //---------------------------------------------------
@@ -352,8 +351,8 @@ namespace SyraLia.Skenovna2
             }
             isActive = true;
             
-            Utils.LogWrite("Založena nová složka: " + Directory, _cMyClass, Logging.LogSeverity.Information);
-            Utils.LogWrite("Je nastavěn výchozí dokument: " + BarCode, "TDokument.TDocument", Logging.LogSeverity.Information);
+            Utils.LogWrite("Založena nová složka: " + Directory, _cMyClass, Logging.LogSeverity.Info);
+            Utils.LogWrite("Je nastavěn výchozí dokument: " + BarCode, "TDokument.TDocument", Logging.LogSeverity.Info);
         }
 
         //Vlastnosti-------------------------------

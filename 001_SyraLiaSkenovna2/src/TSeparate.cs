@@ -111,7 +111,7 @@ namespace SyraLia.Skenovna2
             }
             catch (Exception ex)
             {
-                Utils.LogWrite(ex.Message, "Scaning.TScanBase.pageDone", Logging.LogSeverity.Information);
+                Utils.LogWrite(ex.Message, "Scaning.TScanBase.pageDone", Logging.LogSeverity.Info);
             }
         }
 
@@ -154,7 +154,7 @@ namespace SyraLia.Skenovna2
         //Metody------------------------------------
         public override bool Separate(Bitmap BMP)
         {
-            Utils.LogWrite("Start", _cMyClass + "Separate(Bitmap)", Logging.LogSeverity.Information);
+            Utils.LogWrite("Start", _cMyClass + "Separate(Bitmap)", Logging.LogSeverity.Info);
 
             try
             {
@@ -165,7 +165,7 @@ namespace SyraLia.Skenovna2
                     BarCodeReader = new BarcodeReader(this);
                 }
 
-                Utils.LogWrite("Before ReadBarCode", _cMyClass + "Separate(Bitmap)", Logging.LogSeverity.Information);
+                Utils.LogWrite("Before ReadBarCode", _cMyClass + "Separate(Bitmap)", Logging.LogSeverity.Info);
 
                 // Only a non-empty result starts a new document; a null return also counts as a
                 // hit, because null differs from "".

@@ -4,7 +4,7 @@ using System.Windows.Forms;
 using System.Drawing;
 using System.Text;
 using Microsoft.Win32;
-using Logging;
+using static SyraLia.Logging;
 using System.Security.Cryptography;
 using System.Collections.Generic;
 using System.Threading;
@@ -162,7 +162,7 @@ namespace SyraLia.Skenovna2
 
         public static void LogWrite(string Message, string ProcName)
         {
-            LogWrite(Message, ProcName, LogSeverity.Information);
+            LogWrite(Message, ProcName, LogSeverity.Info);
         }
 
         public static void LogWrite(string Message, string ProcName, LogSeverity LogSeverity)

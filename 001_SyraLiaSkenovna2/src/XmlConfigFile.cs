@@ -38,7 +38,7 @@ namespace SyraLia.Skenovna2
         /// </summary>
         public static void PrepareToUpgradeConfigFile()
         {
-            Utils.LogWrite("Příprava k upgradu konfiguračního souboru...", _MyClass + "PrepareToUpgradeConfigFile", Logging.LogSeverity.High);
+            Utils.LogWrite("Příprava k upgradu konfiguračního souboru...", _MyClass + "PrepareToUpgradeConfigFile", Logging.LogSeverity.Info);
 
             try
             {
@@ -716,14 +716,14 @@ namespace SyraLia.Skenovna2
                 // a zaroven v config adresari neexistuje InstallSettings.ini, upgrade neni potreba
                 if (Utils.IsUserAdministrator() && verAttr != null && verAttr.Value.Equals(CONFIGVERSION) &&  !File.Exists(InstallSettings))
                 {
-                    Utils.LogWrite("Konfigurační soubor je aktuální", _MyClass + "UpgradeConfigFile", Logging.LogSeverity.High);
+                    Utils.LogWrite("Konfigurační soubor je aktuální", _MyClass + "UpgradeConfigFile", Logging.LogSeverity.Info);
                     // Returning here still runs the finally block, so an administrator's
                     // InstallSettings.ini would be deleted on this path as well. The condition
                     // above already requires that it does not exist, so nothing is lost.
                     return;
                 }
 
-                Utils.LogWrite("Upgrade konfiguračního souboru...", _MyClass + "UpgradeConfigFile", Logging.LogSeverity.High);
+                Utils.LogWrite("Upgrade konfiguračního souboru...", _MyClass + "UpgradeConfigFile", Logging.LogSeverity.Info);
 
                 // nova verze odpovida config se setupu se nemusí upgradovat
                 verAttr = xDoc.CreateAttribute("version");
@@ -1599,7 +1599,7 @@ namespace SyraLia.Skenovna2
                         xDoc.Save(xmlFilePath);
                     }
                 }
-                Utils.LogWrite("Upgrade konfiguračního souboru proběhl úspěšně...", _MyClass + "UpgradeConfigFile", Logging.LogSeverity.High);
+                Utils.LogWrite("Upgrade konfiguračního souboru proběhl úspěšně...", _MyClass + "UpgradeConfigFile", Logging.LogSeverity.Info);
             }
             catch (Exception msgEx)
             {

@@ -11,7 +11,7 @@ using Bytescout.BarCodeReader;
 
 using SyraLia.Skenovna2.SOAP;
 
-using Logging;
+using static SyraLia.Logging;
 
 
 namespace SyraLia.Skenovna2
@@ -200,7 +200,7 @@ namespace SyraLia.Skenovna2
 		{
 			try
 			{
-				TScan Scan = XmlConfig.Scaners.GetScanByKey(XmlConfig.Profiles.ActiveProfile.ScanerKey);
+				IScan Scan = XmlConfig.Scaners.GetScanByKey(XmlConfig.Profiles.ActiveProfile.ScanerKey);
 
 				ImageManager = new frmImageManager();
 				Application.DoEvents();

@@ -3,7 +3,6 @@ using System.ComponentModel;
 using System.Drawing;
 using System.Windows.Forms;
 
-using ObbeVel;
 using DevExpress.XtraEditors;
 using Bytescout.BarCodeReader;
 using Aspose.BarCode;
@@ -62,7 +61,7 @@ namespace SyraLia.Skenovna2
             }
             catch (System.Exception ex)
             {
-                ObbeVel.Utils.LogWrite(ex.Message, "frmRemoveBarCode.listSeznamDokumentu_SelectedValueChanged");
+                Utils.LogWrite(ex.Message, "frmRemoveBarCode.listSeznamDokumentu_SelectedValueChanged");
             }
 
         }
@@ -75,7 +74,7 @@ namespace SyraLia.Skenovna2
             }
             catch (System.Exception ex)
             {
-                ObbeVel.Utils.LogWrite(ex.Message, "frmRemoveBarCode.listSeznamDokumentu_SelectedValueChanged");
+                Utils.LogWrite(ex.Message, "frmRemoveBarCode.listSeznamDokumentu_SelectedValueChanged");
             }
 
         }

@@ -403,7 +403,7 @@ namespace SyraLia.Skenovna2
                         // with the same name share one temp file. Each one is deleted after its
                         // send and before the next is built.
                         Dokument.FileName = strCreatedFileName;
-                        if (ImageManager.CreatePDF(Dokument.Children, strCreatedFileName, Release.Compresse == true ? true : false))
+                        if (ImageManager.CreatePDF(Dokument.Children, strCreatedFileName, Release.Compresse))
                         {
                             Utils.LogWrite(string.Format("Dokument {0} byl úspěšně vygenerován", Path.GetFileName(Dokument.FileName)), _cMyClass + System.Reflection.MethodBase.GetCurrentMethod().Name, Logging.LogSeverity.Debug);
                             return true;
@@ -414,7 +414,7 @@ namespace SyraLia.Skenovna2
                         Utils.LogWrite(string.Format("Generování dokumentu {0}...", Path.GetFileName(Dokument.FileName)), _cMyClass + System.Reflection.MethodBase.GetCurrentMethod().Name, Logging.LogSeverity.Debug);
                         strCreatedFileName = Path.Combine(strTempFolder, Dokument.Name + ".tif");
                         Dokument.FileName = strCreatedFileName;
-                        if (ImageManager.CreateMultiTIFF(Dokument.Children, strCreatedFileName, Release.Compresse == true ? true : false))
+                        if (ImageManager.CreateMultiTIFF(Dokument.Children, strCreatedFileName, Release.Compresse))
                         {
                             Utils.LogWrite(string.Format("Dokument {0} byl úspěšně vygenerován", Path.GetFileName(Dokument.FileName)), _cMyClass + System.Reflection.MethodBase.GetCurrentMethod().Name, Logging.LogSeverity.Debug);
                             return true;

@@ -1,7 +1,7 @@
 using System;
 using System.Diagnostics;
 using System.Windows.Forms;
-using Logging;
+using static SyraLia.Logging;
 
 namespace SyraLia.Skenovna2.Settings
 {

@@ -1,5 +1,5 @@
 using System;
-using CtlSkenovna2;
+using static SyraLia.Skenovna2.CtlSkenovna2;
 
 using System.ComponentModel;
 using System.Drawing;
@@ -21,7 +21,7 @@ namespace SyraLia.Skenovna2.Settings
         /// <summary>Akce s tímto uživatelem</summary>
         private ProfileAkce Akce = ProfileAkce.Edit;
         /// <summary>Nastavení</summary>
-        private SyraLia.Skenovna2.Settings.ConfigManager Settings;
+        private ConfigManager Settings;
         /// <summary>Komunikace s aplikacemi</summary>
         private SyraLia.Skenovna2.SOAP.AthenaConnector SOAP;
 

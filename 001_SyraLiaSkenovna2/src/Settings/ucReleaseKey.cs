@@ -188,7 +188,7 @@ namespace SyraLia.Skenovna2.Settings
 
             //---vytvoří se seznam vsech Réleases, které jsou ve složce---------------
             ReleaseUtils tmp = new ReleaseUtils();
-            string[] classes = tmp.ReadReleases();
+            IList<string> classes = tmp.ReadReleases();
 
             //---projdu každý jednotlivý Release---------------------------------------
             foreach (string classesName in classes)

@@ -1127,7 +1127,7 @@ namespace SyraLia.Skenovna2.Settings
 			try
 			{
 				// Every profile that pointed at the removed key is repointed and saved one by one.
-				foreach (var profile in Settings.Profiles.Values)
+				foreach (ProfileConfig profile in Settings.Profiles.Values)
 				{
 					if (profile.ScanerKey == oldKey)
 					{

@@ -4,7 +4,7 @@ using System.ComponentModel;
 using System.Drawing;
 using System.Windows.Forms;
 
-using CtlSkenovna2;
+using static SyraLia.Skenovna2.CtlSkenovna2;
 
 namespace SyraLia.Skenovna2.Settings
 {

@@ -119,7 +119,7 @@ namespace SyraLia.Skenovna2.Settings
                 // ImportSetup is assigned first so those handlers can read the stored quality.
                 LoadCombo();
 
-                if ((Akce != CtlSkenovna2.ProfileAkce.Add))
+                if ((Akce != CtlSkenovna2.ProfileAkce.New))
                 {
                     if (Akce == CtlSkenovna2.ProfileAkce.Edit)
                     {
