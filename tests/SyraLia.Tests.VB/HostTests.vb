@@ -37,7 +37,7 @@ Public Class HostTests
         Dim boot As IPlugin() = loader.ScanPlugins({"PluginTest"}, Sources, "")
         Assert.Equal({GetType(LogPlugin), GetType(SettingsReaderPlugin), GetType(BootPluginLoaderPlugin)}, boot.Select(Function(p) p.GetType))
 
-        Assert.IsType(Of TestPlugin)(loader.ScanPlugins(Nothing, Sources, "SyraLia").Single)
+        Assert.Equal({"PluginTest", "Skenovna2"}, loader.ScanPlugins(Nothing, Sources, "SyraLia").Select(Function(p) p.GetPluginInfo.Key))
         Assert.Single(loader.ScanPlugins({"Jiny", "PluginTest"}, Sources, "SyraLia"))
         Assert.Empty(loader.ScanPlugins({"Jiny"}, Sources, "SyraLia"))
     End Sub
