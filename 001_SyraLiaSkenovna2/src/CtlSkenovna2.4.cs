@@ -603,11 +603,9 @@ namespace SyraLia.Skenovna2
             try
             {
                 #region Pokud byla odchyceno přístup redirectem, je třeba se co nejdříve přihlasit
-                // With a Themis connector, the upload goes to Document(), not to the Dokument
-                // parameter.
                 if (fThemisConnector != null)
                 {
-                    this.saveToUrl(Document());
+                    this.saveToUrl(Dokument);
                     isReturned = string.Empty;
                     return isReturned;
                 }
@@ -796,7 +794,8 @@ namespace SyraLia.Skenovna2
         /// <summary>
         /// Creates the shared Themis connector from the release's Rozcestnik URL, using the Windows
         /// credentials and a fresh cookie container, then reads the app info. The cast requires
-        /// release.Setup to be a TReleaseInteractiveAthenaReleaseSetup; errors are only logged.
+        /// release.Setup to be a TReleaseInteractiveAthenaReleaseSetup; an error is logged and leaves
+        /// no connector.
         /// </summary>
         private void themisUpload()
         {
@@ -811,6 +810,7 @@ namespace SyraLia.Skenovna2
             }
             catch (Exception ex)
             {
+                CtlSkenovna2.themisConnector = null;
                 Utils.LogWrite(ex.Message, "CtlSkenovna2.themisUpload");                
             }
         }

@@ -116,9 +116,9 @@ namespace SyraLia.Skenovna2
 
                             listOfZpusob.Add(zpusobSkenovani);
 
-                            // The default entry preselects the mode. If several are flagged, the
-                            // last one wins.
-                            if (zpusobSkenovani.JeVychozi)
+                            // The first entry is selected until the default one comes. If several
+                            // are flagged, the last one wins.
+                            if (zpusobSkenovani.JeVychozi || comboBox.SelectedIndex < 0)
                                 comboBox.SelectedIndex = comboBox.Items.Count - 1;
                         }
 
