@@ -664,6 +664,7 @@ namespace SyraLia.Skenovna2
                                 throw new Exception(frmSendBarcode.Result);
                             }
                         }
+                        else return frmSendBarcode.Result;
                     }
                     else //Export do adresare
                     {
@@ -918,7 +919,7 @@ namespace SyraLia.Skenovna2
 
                     #region Pokud byla odchyceno přístup redirectem, je třeba se co nejdříve přihlasit
                     PrihlaseniUzivateleNaPozice();
-                    if (CtlSkenovna2.fThemisConnector != null)
+                    if (CtlSkenovna2.fThemisConnector == null)
                     {
                         if (release.GetType() == typeof(TReleaseInteractiveApplicationSOAP))
                         {
@@ -950,7 +951,7 @@ namespace SyraLia.Skenovna2
                                         if (frmConfirm.ShowDialog() == DialogResult.OK && frmConfirm.checkedIgnore == true)
                                         {
                                             release.ShowSentToAthena = "0";
-                                            xmlConfig.AddReleaseToConfig(release);
+                                            xmlConfig.EditReleaseInConfig(release);
                                         }
                                     }
                                 }

@@ -20,8 +20,9 @@ namespace SyraLia.Skenovna2
         /// <summary>
         /// Sends one document for conversion to electronic form and, if the release says so,
         /// deletes its local scan afterwards. Returns null when already busy or on any exception, a
-        /// refusal message for an anonymous user on the interactive SOAP release, and an empty
-        /// string otherwise, including for a document with no pages.
+        /// refusal message for an anonymous user on the interactive SOAP release, the dialog's
+        /// Result when it was not confirmed, and an empty string otherwise, including for a
+        /// document with no pages.
         /// </summary>
         private string SaveDocumentWithReport(TDocument Dokument)
         {
@@ -74,9 +75,10 @@ namespace SyraLia.Skenovna2
                         if (!frm.Result.Equals(String.Empty))
                             throw new Exception(frm.Result);
                     }
+                    else return frm.Result;
 
-                    // Local deletion runs whenever the release has DeleteAfterSave set to "1",
-                    // including when the dialog was cancelled rather than confirmed with OK.
+                    // Local deletion runs when the release has DeleteAfterSave set to "1" and the
+                    // dialog confirmed the conversion with OK.
                     if (release.DeleteAfterSave == "1")
                     {
                         Utils.LogWrite("Automatické smazání skenu po uložení...", "CtlSkenovna2.SaveDocumentWithReport", Logging.LogSeverity.Info);

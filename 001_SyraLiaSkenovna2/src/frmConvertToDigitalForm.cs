@@ -163,6 +163,8 @@ namespace SyraLia.Skenovna2
 					}
 				}
 				
+				// The image manager is a Form, so it is made here on the UI thread; the worker only uses it.
+				ImageManager = new frmImageManager();
 				Thread bgTask = new Thread(GenerateDocument);
 				bgTask.Name = "GenerateDocument";
 				bgTask.Start();
@@ -170,6 +172,7 @@ namespace SyraLia.Skenovna2
 			catch (Exception ex)
 			{
 				Utils.LogWrite(ex.Message, _cMyClass + "frmSendToAthena_Load");
+				IsDocGenerationDone = true;
 			}
 		}
 
@@ -201,10 +204,6 @@ namespace SyraLia.Skenovna2
 			try
 			{
 				IScan Scan = XmlConfig.Scaners.GetScanByKey(XmlConfig.Profiles.ActiveProfile.ScanerKey);
-
-				ImageManager = new frmImageManager();
-				Application.DoEvents();
-				Thread.Sleep(100);
 
 				// Only the first word of DocumentType is matched, case-sensitively. "PDF A4"
 				// selects PDF, while "pdf" falls to the default branch.
@@ -365,8 +364,8 @@ namespace SyraLia.Skenovna2
 			{
 				Utils.EndWork();
 
-				if (File.Exists(fDokument.Directory))
-					File.Delete(fDokument.Directory);
+				if (File.Exists(fDokument.FileName))
+					File.Delete(fDokument.FileName);
 			}
 		}
 
@@ -413,6 +412,14 @@ namespace SyraLia.Skenovna2
 					this.Text = string.Format("Generování {0}...", Utils.Lokalizace("Dokument_2pad").ToLower());
 					Application.DoEvents();
 					Thread.Sleep(1000);
+				}
+
+				// A retry after a failed send: that send deleted the file, so it is built again.
+				if (IsDocGenerated && !File.Exists(fDokument.FileName))
+				{
+					IsDocGenerated = false;
+					ImageManager = new frmImageManager();
+					GenerateDocument();
 				}
 
 				if (!IsDocGenerated)
