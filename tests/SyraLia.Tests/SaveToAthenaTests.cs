@@ -27,7 +27,9 @@ namespace SyraLia.Tests
         readonly string images = Path.Combine(Path.GetTempPath(), "Skenovna2", "Images");
         readonly string data = Path.Combine(Path.GetTempPath(), "SaveToAthenaTests-" + Guid.NewGuid().ToString("N"));
         readonly string configFile, configBackup;
-        readonly Process server;
+        readonly string stub;
+        readonly int port;
+        Process server;
         readonly List<string> messages = new List<string>();
         Dictionary<string, Action<Form>> answers;
 
@@ -35,16 +37,13 @@ namespace SyraLia.Tests
         {
             string root = binDir;
             while (!Directory.Exists(Path.Combine(root, "stubs", "AthenaServer"))) root = Path.GetDirectoryName(root);
-            string stub = Path.Combine(root, "stubs", "AthenaServer");
+            stub = Path.Combine(root, "stubs", "AthenaServer");
             Directory.CreateDirectory(data);
             File.Copy(Path.Combine(stub, "sample-athena", "athena.xml"), Path.Combine(data, "athena.xml"));
             TcpListener free = new TcpListener(IPAddress.Loopback, 0);
             free.Start();
-            int port = ((IPEndPoint)free.LocalEndpoint).Port;
+            port = ((IPEndPoint)free.LocalEndpoint).Port;
             free.Stop();
-            server = Process.Start(new ProcessStartInfo("mono", string.Format("\"{0}\" athena {1} \"{2}\"", Path.Combine(stub, "bin", "Debug", "AthenaServer.exe"), port, data))
-                                   { UseShellExecute = false, RedirectStandardOutput = true });
-            for (int i = 0; i < 100 && !Listening(port); i++) System.Threading.Thread.Sleep(100);
 
             // The config copy in the output folder: sign-in on (remembered user), the server's port, a SOAP release.
             configFile = Path.Combine(binDir, "config.xml");
@@ -76,8 +75,11 @@ namespace SyraLia.Tests
             Aspose.LicenseStandIn.Accept = false;
             File.Copy(configBackup, configFile, true);
             File.Delete(configBackup);
-            server.Kill();
-            server.WaitForExit();
+            if (server != null)
+            {
+                server.Kill();
+                server.WaitForExit();
+            }
             Directory.Delete(data, true);
         }
 
@@ -127,13 +129,17 @@ namespace SyraLia.Tests
         }
 
         /// <summary>
-        /// Runs the module as the host does (create, then the action, then close) while a timer on this thread
+        /// Starts the server's stand-in on the data copy, then runs the module as the host does (create, then the action, then close) while a timer on this thread
         /// answers the modal dialogs: sign-in and the recovery question always, the others from answers (by form
         /// type name, or by message text for message boxes; an unknown one gets OK). After 90 s every dialog is
         /// cancelled and the test fails.
         /// </summary>
         void Drive(Action<CtlSkenovna2> action)
         {
+            server = Process.Start(new ProcessStartInfo("mono", string.Format("\"{0}\" athena {1} \"{2}\"", Path.Combine(stub, "bin", "Debug", "AthenaServer.exe"), port, data))
+                                   { UseShellExecute = false, RedirectStandardOutput = true });
+            server.BeginOutputReadLine();
+            for (int i = 0; i < 100 && !Listening(port); i++) System.Threading.Thread.Sleep(100);
             Stopwatch clock = Stopwatch.StartNew();
             HashSet<Form> seen = new HashSet<Form>();
             bool timedOut = false;
@@ -243,6 +249,65 @@ namespace SyraLia.Tests
             Assert.Equal(new[] { "Jiny:Pečeť", "Razitko:" }, attachment.Elements("OchrannyPrvek").Select(p => p.Attribute("Typ").Value + ":" + p.Attribute("Popis").Value).OrderBy(p => p));
             Assert.Contains("Dokument_New_PisemnostSkenovana_BarCode", stored.Select(d => (string)d.Attribute("Operace")));
             // "Don't show again" is kept in the release, without a second node for it.
+            XmlNodeList releases = Config().SelectNodes("configdata/releases/release[@key='Athena']");
+            Assert.Equal("0", releases.Cast<XmlNode>().Single().SelectSingleNode("showSentToAthena").InnerText);
+        }
+
+        [Fact]
+        public void F4RefusesAFileOverTheServersSizeLimitAndKeepsTheScansWhenCancelled()
+        {
+            XDocument athena = XDocument.Load(Path.Combine(data, "athena.xml"));
+            athena.Root.Element("Nastaveni").SetAttributeValue("ULO_MaxVelikostSouboru", "1000");
+            athena.Save(Path.Combine(data, "athena.xml"));
+            Scans("B_000000001");
+            bool kept = false;
+            answers = new Dictionary<string, Action<Form>> { { "frmSendToAthena", f => { f.AcceptButton.PerformClick(); f.CancelButton.PerformClick(); } } };
+            Drive(ctl => { Press("Uložit"); kept = File.Exists(Path.Combine(images, "B_000000001", "001.png")); });
+
+            Assert.Empty(Stored());
+            Assert.Contains(messages, m => m.Contains("Překročení maximální velikosti"));
+            Assert.True(kept);   // DeleteAfterSave only after a save
+        }
+
+        [Fact]
+        public void F5ConvertsOneDocumentWithAReportAndItLandsAsAConversion()
+        {
+            Scans("B_000000001");
+            answers = new Dictionary<string, Action<Form>> { { "frmConvertToDigitalForm", f => Find<Button>(f, "btn_OK").PerformClick() } };
+            Drive(ctl => Press("Uložit s protokolem"));
+
+            XElement stored = Stored().Single();
+            Assert.Equal("Dokument_New_PrevodDoElektronickeFormy_Pisemnost_BarCode", (string)stored.Attribute("Operace"));
+            Assert.Equal("B_000000001.pdf", (string)stored.Attribute("DisplayName"));
+            Assert.Contains(messages, m => m.Contains("převeden z analogové do elektronické formy"));
+            Assert.Empty(Directory.GetFiles(Path.Combine(Path.GetTempPath(), "Skenovna2"), "*.pdf"));   // the temp file is gone
+        }
+
+        [Fact]
+        public void F5CancelledKeepsTheScans()
+        {
+            Scans("B_000000001");
+            bool kept = false;
+            answers = new Dictionary<string, Action<Form>> { { "frmConvertToDigitalForm", f => f.CancelButton.PerformClick() } };
+            Drive(ctl => { Press("Uložit s protokolem"); kept = File.Exists(Path.Combine(images, "B_000000001", "001.png")); });
+
+            Assert.Empty(Stored());
+            Assert.True(kept);
+        }
+
+        [Fact]
+        public void F5ConvertsABatchOfTwoAndKeepsTheConfirmationChoiceInTheRelease()
+        {
+            Scans("B_000000001", "B_000000010");
+            answers = new Dictionary<string, Action<Form>>
+            {
+                { "frmSendToAthenaBatch", f => Find<Button>(f, "btn_OK").PerformClick() },
+                { "frmConfirmSentToAthena", f => { Find<CheckBox>(f, "chkOption").Checked = true; Find<Button>(f, "btnOK").PerformClick(); } },
+            };
+            Drive(ctl => Press("Uložit s protokolem"));
+
+            Assert.Equal(new[] { "Dokument_New_PrevodDoElektronickeFormy_Pisemnost_BarCode", "Dokument_New_PrevodDoElektronickeFormy_Priloha_BarCode" },
+                         Stored().Select(d => (string)d.Attribute("Operace")).OrderBy(o => o));
             XmlNodeList releases = Config().SelectNodes("configdata/releases/release[@key='Athena']");
             Assert.Equal("0", releases.Cast<XmlNode>().Single().SelectSingleNode("showSentToAthena").InnerText);
         }
