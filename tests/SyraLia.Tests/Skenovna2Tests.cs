@@ -14,6 +14,7 @@ namespace SyraLia.Tests
     /// The scanning module (001) as the host joins it: PluginSources.xml → loader → IModulesPlugin →
     /// ModuleInfo.Module → IEmbedModule.CreateUserControl → CtlSkenovna2.
     /// </summary>
+    [Collection("CtlSkenovna2")]
     public class Skenovna2Tests : IDisposable
     {
         /// <summary>Log target of the test, in place of the host's log plug-in.</summary>
