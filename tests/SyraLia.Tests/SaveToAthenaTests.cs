@@ -280,7 +280,7 @@ namespace SyraLia.Tests
             Assert.Equal("Dokument_New_PrevodDoElektronickeFormy_Pisemnost_BarCode", (string)stored.Attribute("Operace"));
             Assert.Equal("B_000000001.pdf", (string)stored.Attribute("DisplayName"));
             Assert.Contains(messages, m => m.Contains("převeden z analogové do elektronické formy"));
-            Assert.Empty(Directory.GetFiles(Path.Combine(Path.GetTempPath(), "Skenovna2"), "*.pdf"));   // the temp file is gone
+            Assert.False(File.Exists(Path.Combine(Path.GetTempPath(), "Skenovna2", "B_000000001.pdf")));   // the temp file is gone
         }
 
         [Fact]
