@@ -129,12 +129,12 @@ namespace SyraLia.Tests
         }
 
         /// <summary>
-        /// Starts the server's stand-in on the data copy, then runs the module as the host does (create, then the action, then close) while a timer on this thread
-        /// answers the modal dialogs: sign-in and the recovery question always, the others from answers (by form
-        /// type name, or by message text for message boxes; an unknown one gets OK). After 90 s every dialog is
-        /// cancelled and the test fails.
+        /// Starts the server's stand-in on the data copy, then runs the module as the host does (create, the action,
+        /// close without saving) while a timer on this thread answers the modal dialogs: sign-in and the recovery
+        /// question always, the others from answers (by form type name, or by message text for message boxes; an
+        /// unknown message box gets OK). After 90 s every dialog is cancelled and the test fails.
         /// </summary>
-        void Drive(Action<CtlSkenovna2> action)
+        void Drive(Action action)
         {
             server = Process.Start(new ProcessStartInfo("mono", string.Format("\"{0}\" athena {1} \"{2}\"", Path.Combine(stub, "bin", "Debug", "AthenaServer.exe"), port, data))
                                    { UseShellExecute = false, RedirectStandardOutput = true });
@@ -173,16 +173,16 @@ namespace SyraLia.Tests
                 }
             };
             timer.Start();
+            answers["neuložené soubory"] = f => f.DialogResult = DialogResult.No;
+            IEmbedModule module = new SkenovaniModule();
+            UserControl ctl = module.CreateUserControl("skin");
             try
             {
-                IEmbedModule module = new SkenovaniModule();
-                CtlSkenovna2 ctl = (CtlSkenovna2)module.CreateUserControl("skin");
-                action(ctl);
-                answers["neuložené soubory"] = f => f.DialogResult = DialogResult.No;
-                module.DisposeUserControl(ctl);
+                action();
             }
             finally
             {
+                module.DisposeUserControl(ctl);
                 timer.Dispose();
             }
             Assert.False(timedOut, "a dialog was left open: " + string.Join(" | ", messages));
@@ -208,7 +208,7 @@ namespace SyraLia.Tests
         {
             Scans("B_000000001");
             answers = new Dictionary<string, Action<Form>> { { "frmSendToAthena", f => { Find<TextBox>(f, "txt_Obsah").Text = "Smlouva"; f.AcceptButton.PerformClick(); } } };
-            Drive(ctl => Press("Uložit"));
+            Drive(() => Press("Uložit"));
 
             XElement stored = Stored().Single();
             Assert.Equal("Dokument_New_PisemnostSkenovana_BarCode", (string)stored.Attribute("Operace"));
@@ -240,7 +240,7 @@ namespace SyraLia.Tests
                     } },
                 { "frmConfirmSentToAthena", f => { Find<CheckBox>(f, "chkOption").Checked = true; Find<Button>(f, "btnOK").PerformClick(); } },
             };
-            Drive(ctl => Press("Uložit"));
+            Drive(() => Press("Uložit"));
 
             List<XElement> stored = Stored();
             Assert.Equal(new[] { "B_000000001.pdf", "B_000000010.pdf" }, stored.Select(d => (string)d.Attribute("DisplayName")).OrderBy(n => n));
@@ -262,7 +262,7 @@ namespace SyraLia.Tests
             Scans("B_000000001");
             bool kept = false;
             answers = new Dictionary<string, Action<Form>> { { "frmSendToAthena", f => { f.AcceptButton.PerformClick(); f.CancelButton.PerformClick(); } } };
-            Drive(ctl => { Press("Uložit"); kept = File.Exists(Path.Combine(images, "B_000000001", "001.png")); });
+            Drive(() => { Press("Uložit"); kept = File.Exists(Path.Combine(images, "B_000000001", "001.png")); });
 
             Assert.Empty(Stored());
             Assert.Contains(messages, m => m.Contains("Překročení maximální velikosti"));
@@ -274,7 +274,7 @@ namespace SyraLia.Tests
         {
             Scans("B_000000001");
             answers = new Dictionary<string, Action<Form>> { { "frmConvertToDigitalForm", f => Find<Button>(f, "btn_OK").PerformClick() } };
-            Drive(ctl => Press("Uložit s protokolem"));
+            Drive(() => Press("Uložit s protokolem"));
 
             XElement stored = Stored().Single();
             Assert.Equal("Dokument_New_PrevodDoElektronickeFormy_Pisemnost_BarCode", (string)stored.Attribute("Operace"));
@@ -289,7 +289,7 @@ namespace SyraLia.Tests
             Scans("B_000000001");
             bool kept = false;
             answers = new Dictionary<string, Action<Form>> { { "frmConvertToDigitalForm", f => f.CancelButton.PerformClick() } };
-            Drive(ctl => { Press("Uložit s protokolem"); kept = File.Exists(Path.Combine(images, "B_000000001", "001.png")); });
+            Drive(() => { Press("Uložit s protokolem"); kept = File.Exists(Path.Combine(images, "B_000000001", "001.png")); });
 
             Assert.Empty(Stored());
             Assert.True(kept);
@@ -304,12 +304,23 @@ namespace SyraLia.Tests
                 { "frmSendToAthenaBatch", f => Find<Button>(f, "btn_OK").PerformClick() },
                 { "frmConfirmSentToAthena", f => { Find<CheckBox>(f, "chkOption").Checked = true; Find<Button>(f, "btnOK").PerformClick(); } },
             };
-            Drive(ctl => Press("Uložit s protokolem"));
+            Drive(() => Press("Uložit s protokolem"));
 
             Assert.Equal(new[] { "Dokument_New_PrevodDoElektronickeFormy_Pisemnost_BarCode", "Dokument_New_PrevodDoElektronickeFormy_Priloha_BarCode" },
                          Stored().Select(d => (string)d.Attribute("Operace")).OrderBy(o => o));
             XmlNodeList releases = Config().SelectNodes("configdata/releases/release[@key='Athena']");
             Assert.Equal("0", releases.Cast<XmlNode>().Single().SelectSingleNode("showSentToAthena").InnerText);
+        }
+
+        [Fact]
+        public void F5RetryAfterARefusalBuildsTheFileAgain()
+        {
+            Scans("B_000000004");   // the server lets only another position add to it
+            answers = new Dictionary<string, Action<Form>> { { "frmConvertToDigitalForm", f => { Find<Button>(f, "btn_OK").PerformClick(); Find<Button>(f, "btn_OK").PerformClick(); f.CancelButton.PerformClick(); } } };
+            Drive(() => Press("Uložit s protokolem"));
+
+            Assert.Equal(2, messages.Count(m => m.StartsWith("Nemáte právo přidat")));
+            Assert.Empty(Stored());
         }
     }
 }
