@@ -293,7 +293,7 @@ namespace SyraLia.Skenovna2
                 // Both references are cleared on every switch, so a non-Themis profile does not
                 // keep the Themis connector from the previous profile.
                 fThemisConnector = null;
-                fAppInfo = null;
+                fThemisAppInfo = null;
                 // The cast of release.Setup is reached only when release is a
                 // TReleaseInteractiveApplicationUpload, because && short-circuits.
                 if (release.GetType() == typeof(TReleaseInteractiveApplicationUpload) && ((TReleaseInteractiveAthenaReleaseSetup)(release.Setup)).Aplikace.Equals("Themis"))
@@ -346,7 +346,7 @@ namespace SyraLia.Skenovna2
             buttonSelectChange_Click(this, new EventArgs());
 
             fThemisConnector = null;
-            fAppInfo = null;
+            fThemisAppInfo = null;
             if (release.GetType() == typeof(TReleaseInteractiveApplicationUpload) && ((TReleaseInteractiveAthenaReleaseSetup)(release.Setup)).Aplikace.Equals("Themis"))
             {
                 themisUpload();

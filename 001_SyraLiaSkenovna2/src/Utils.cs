@@ -350,16 +350,25 @@ namespace SyraLia.Skenovna2
                         strReturnValue = String.Format("Nemáte právo přidat přílohu k {0}",
                                                         Utils.Lokalizace("Pisemnost_2pad").ToLower());
                     }
-                    if (strTempChar2.Contains("Odkaz na objekt není nastaven na instanci objektu"))
+                    if (strTempChar2.Contains("Odkaz na objekt není nastaven na instanci objektu") ||
+                        strTempChar2.Contains("Object reference not set to an instance of an object"))
                     {
                         return ErrorMessage;
                     }
                     if (strTempChar2.Contains("Klient zjistil pole Content-type") ||
                         strTempChar2.Contains("Požadavek se nezdařil se stavem HTTP 404") ||
                         strTempChar2.Contains("Vzdálený název nelze rozpoznat") ||
-                        strTempChar2.Contains("Neplatný identifikátor URI"))
+                        strTempChar2.Contains("Neplatný identifikátor URI") ||
+                        strTempChar2.Contains("Client found response content type") ||
+                        strTempChar2.Contains("The request failed with HTTP status") ||
+                        strTempChar2.Contains("NameResolutionFailure") ||
+                        strTempChar2.Contains("Invalid URI"))
                     {
                         strReturnValue = string.Format("Špatná cesta SOAP rozhraní! Prosím, kontaktujte administrátora!");
+                    }
+                    if (strTempChar2.Contains("ConnectFailure"))
+                    {
+                        strReturnValue = "Ke vzdálenému serveru se nelze připojit.";
                     }
                     if (strTempChar2.Contains("Požadavek se nezdařil se stavem HTTP 401: Unauthorized"))
                     {

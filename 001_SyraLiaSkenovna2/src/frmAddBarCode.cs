@@ -50,14 +50,14 @@ namespace SyraLia.Skenovna2
                 }
                 else
                 {
+                    string _sBarCode = Utils.ControlBarCode(tbBarCode.Text);
                     // existuje is only ever set to true, is never reset, and does not stop the
                     // code from being accepted. The caller has to read it.
                     foreach (TDocument title in fBatch.Children)
-                        if (title.Name == tbBarCode.Text)
+                        if (title.Name == _sBarCode)
                             existuje = true;
                     // An empty result from ControlBarCode means a bad format. Otherwise that
                     // result, not the typed text, is returned in BarCode.
-                    string _sBarCode = Utils.ControlBarCode(tbBarCode.Text);
                     if (_sBarCode != string.Empty)
                     {
                         BarCode = _sBarCode;
