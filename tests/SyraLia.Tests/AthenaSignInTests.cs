@@ -90,6 +90,8 @@ namespace SyraLia.Tests
         readonly string binDir = Path.GetDirectoryName(typeof(global::Skenovna2).Assembly.Location);
         readonly string data = Path.Combine(Path.GetTempPath(), "athena-i5-" + Guid.NewGuid().ToString("N"));
         readonly string configText;
+        /// <summary>Document folders a test makes in the module's temp folder, removed at the end.</summary>
+        readonly List<string> documents = new List<string>();
         readonly int port;
         Process server;
         CtlSkenovna2 ctl;
@@ -125,6 +127,7 @@ namespace SyraLia.Tests
             if (ctl != null) ctl.Dispose();
             if (server != null) { server.Kill(); server.WaitForExit(); }
             File.WriteAllText(Path.Combine(binDir, "config.xml"), configText);
+            foreach (string folder in documents.Where(Directory.Exists)) Directory.Delete(folder, true);
             Directory.Delete(data, true);
         }
 
@@ -214,7 +217,7 @@ namespace SyraLia.Tests
             Assert.Equal("Jan Novák", UserButton);
             Assert.Equal(new[] { "Podatelna", "Spisovna" }, Positions.Items.Select(i => i.DisplayName));
 
-            // a profile switch (here to the same profile, as every save does) keeps the user's sign-in
+            // a profile switch (here to the same profile) keeps the user's sign-in, so a new position is still signed in
             AACMenuItemDropDownButton profiles = AACMenu.Instance.MenuPages.SelectMany(p => p.MenuPageGroups).SelectMany(g => g.MenuItems)
                 .OfType<AACMenuItemDropDownButton>().Single(d => d.DisplayName == "Profily");
             profiles.ChangeSelectedItemFromMenu(profiles.Items[0], EventArgs.Empty);
@@ -234,6 +237,7 @@ namespace SyraLia.Tests
                 .OfType<AACMenuItemButton>().First(b => b.DisplayName.StartsWith("Nový"));
 
             Dialogs dialogs;
+            documents.Add(Path.Combine(Path.GetTempPath(), "Skenovna2", "Images", "B_000000010"));
             using (dialogs = new Dialogs(BarCode("B_000000099"), Ok, BarCode("B_000000010")))
                 newDocument.RaiseMenuItemClick(null, EventArgs.Empty);
 
@@ -243,7 +247,6 @@ namespace SyraLia.Tests
             Assert.Equal(TDocument.DocumentType.Attachment, doc.Type);
             // the localised word from the server ("Pisemnost_2pad" = "Zásilky")
             Assert.StartsWith("Příloha zásilky", doc.ToolTip);
-            Directory.Delete(doc.Directory, true);
         }
 
         [Fact]
@@ -257,11 +260,11 @@ namespace SyraLia.Tests
             Start(SignIn("novak", "heslo"));
 
             List<string> found = new List<string>();
+            documents.Add(Path.Combine(Path.GetTempPath(), "Skenovna2", "Images", "B_000000077"));
             CtlSkenovna2.Separator.OnDocumentAdd += d => found.Add(d.BarCode);
             Assert.True(CtlSkenovna2.Separator.Separate(new[] { "B_12345", "X_000000001", "B_0000000012", "B_000000077" }));
 
             Assert.Equal(new[] { "B_000000077" }, found);
-            Directory.Delete(Path.Combine(Path.GetTempPath(), "Skenovna2", "Images", "B_000000077"), true);
         }
     }
 }
