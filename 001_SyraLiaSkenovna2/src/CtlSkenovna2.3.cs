@@ -432,6 +432,7 @@ namespace SyraLia.Skenovna2
             try
             {
                 folders = Directory.GetDirectories(strTempImageFolder);
+                Array.Sort(folders, StringComparer.Ordinal);
                 // Any subfolder of the temp folder counts as an unsaved document. Answering No
                 // deletes them all through ClearAll.
                 if (folders.Length != 0)
@@ -456,6 +457,7 @@ namespace SyraLia.Skenovna2
                         SetDocumentProperties(doc);   // naplní properties dokumentu
 
                         ImageFiles = Directory.GetFiles(doc.Directory);
+                        Array.Sort(ImageFiles, StringComparer.Ordinal);
                         foreach (String page in ImageFiles)
                         {
                             // Page numbers are 1-based in file enumeration order.
@@ -700,7 +702,7 @@ namespace SyraLia.Skenovna2
             {
                 if (lsvThumbs.SelectedItems.Count > 0)
                 {
-                    TDocument document = Document();
+                    TDocument document = CurrentDocument;
                     document.Status = TDocument.DocumentStatus.Corrected;
 
                     // Iterates over a copy of the selection, because items are removed from
@@ -875,7 +877,7 @@ namespace SyraLia.Skenovna2
             {
                 if ((Batch != null) && (Batch.Children.Count > 0))
                 {
-                    foreach (TDocument d in Batch.Children)
+                    foreach (TDocument d in Batch.Children.ToArray())
                     {
                         // Only unsaved documents with pages prompt. Cancel aborts the whole clear,
                         // and No marks the document saved so it is discarded.

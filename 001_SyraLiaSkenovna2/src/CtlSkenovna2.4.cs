@@ -563,7 +563,7 @@ namespace SyraLia.Skenovna2
                     // Null from SaveDocument means an exception, or that another save was running.
                     // The texts below are the failure messages that stop the loop; any other
                     // result goes on to the next document.
-                    foreach (TDocument Dokument in Batch.Children)
+                    foreach (TDocument Dokument in Batch.Children.ToArray())
                     {                    
                         string isReturned = SaveDocument(Dokument);
                         if (isReturned == null) return;
@@ -713,9 +713,9 @@ namespace SyraLia.Skenovna2
                         ImageManager = null;
                     }
 
-                    // Deletion after saving removes the page files, the document folder, the tree
-                    // node and the batch entry, then chooses a new active document.
-                    if (release.DeleteAfterSave == "1")
+                    // Deletion after a successful save removes the page files, the document folder,
+                    // the tree node and the batch entry, then chooses a new active document.
+                    if (release.DeleteAfterSave == "1" && Dokument.Status == TDocument.DocumentStatus.Saved)
                     {
                         Utils.LogWrite("Automatické smazání skenu po uložení...", "CtlSkenovna2.SaveDocument", Logging.LogSeverity.Info);
                         ClearThumbnails();
@@ -846,7 +846,7 @@ namespace SyraLia.Skenovna2
 
                     //Automaticke smazani skenu z disku a aplikace po vyexportovani do adresare
                     
-                    if (release.DeleteAfterSave == "1")
+                    if (release.DeleteAfterSave == "1" && dokument.Status == TDocument.DocumentStatus.Saved)
                     {
                         Utils.LogWrite("Automatické smazání skenu po uložení...", "CtlSkenovna2.SaveToUrl", Logging.LogSeverity.Info);
                         ClearThumbnails();
@@ -966,7 +966,7 @@ namespace SyraLia.Skenovna2
                     #region Režim odesílání do aplikace "jednotlivý"
                     // As in the plain save, null and the listed failure texts stop the loop; any
                     // other result goes on to the next document.
-                    foreach (TDocument dokument in Batch.Children)
+                    foreach (TDocument dokument in Batch.Children.ToArray())
                     {
                         string isReturned = SaveDocumentWithReport(dokument);
                         if (isReturned == null) return;

@@ -75,9 +75,9 @@ namespace SyraLia.Skenovna2
                             throw new Exception(frm.Result);
                     }
 
-                    // Local deletion runs whenever the release has DeleteAfterSave set to "1",
-                    // including when the dialog was cancelled rather than confirmed with OK.
-                    if (release.DeleteAfterSave == "1")
+                    // Local deletion runs when the release has DeleteAfterSave set to "1" and the
+                    // document was saved.
+                    if (release.DeleteAfterSave == "1" && Dokument.Status == TDocument.DocumentStatus.Saved)
                     {
                         Utils.LogWrite("Automatické smazání skenu po uložení...", "CtlSkenovna2.SaveDocumentWithReport", Logging.LogSeverity.Info);
 
@@ -1061,8 +1061,8 @@ namespace SyraLia.Skenovna2
                         TDocument dok = (TDocument)tvScanItem.ScanItem;
                         SetTreeViewNodeIcon(tvScanItem, dok);
 
-                        // Expanding a document other than the current one loads its thumbnails but
-                        // does not make it the current document.
+                        // Expanding a document other than the current one loads its thumbnails and
+                        // makes it the current document.
                         if (CurrentDocument != dok)
                         {
                             LoadImageToThumbnailList(dok);

@@ -537,7 +537,7 @@ namespace SyraLia.Skenovna2
 						{
 							e.Effect = DragDropEffects.None;
 						}
-						if (dropNode.Tag.ToString().ToLower().Contains("document"))
+						if (((ScanTreeNode)dropNode).ScanItem is TDocument)
 						{
 							e.Effect = DragDropEffects.Move;
 						}
@@ -788,16 +788,18 @@ namespace SyraLia.Skenovna2
             try
             {
                 string[] fileNames = Directory.GetFiles(Document.Directory);
+                Array.Sort(fileNames, StringComparer.Ordinal);
                 for (int i = 0; i < Document.Children.Count; i++)
                 {
                     int index = i + 1;
                     TPage page = (TPage)Document.Children[i];
-                    string newFileName = checkForExistingFile(Document.Directory, page.FileExt, string.Format("{0:000}", index));
+                    string newFileName = Path.Combine(Document.Directory, string.Format("{0:000}{1}", index, page.FileExt));
 
                     // Page data and the thumbnail key are updated even when the rename still fails
                     // after the retries.
                     if (fileNames[i] != newFileName)
                     {
+                        newFileName = checkForExistingFile(Document.Directory, page.FileExt, string.Format("{0:000}", index));
                         for (int c = 0; !RenameFile(fileNames[i], newFileName) && c < 3; c++)
                         {
                             WaitForFile(fileNames[i]);

@@ -613,6 +613,7 @@ namespace SyraLia.Skenovna2
                 // the image list, and an item's Name is its file name, which delete uses to find
                 // it.
                 lsvThumbs.Items.Clear();
+                CurrentDocument = document;
                 this.lsvThumbs.LargeImageList = document.Thumbnails;
                 this.lsvThumbs.SmallImageList = document.Thumbnails;
 

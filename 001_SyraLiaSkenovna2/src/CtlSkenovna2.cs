@@ -499,7 +499,7 @@ namespace SyraLia.Skenovna2 {
                             // The release is read again from the active profile, so every document
                             // is saved with the current release settings.
                             release = xmlConfig.Releases.GetReleaseByKey(xmlConfig.Profiles.ActiveProfile.ReleaseKey);
-                            foreach (TDocument doc in Batch.Children) {
+                            foreach (TDocument doc in Batch.Children.ToArray()) {
                                 SaveDocument(doc);
                             }
                             ClearAll();

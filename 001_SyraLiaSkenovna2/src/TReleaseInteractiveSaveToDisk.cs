@@ -51,8 +51,7 @@ namespace SyraLia.Skenovna2
 
                 // diky za kazdaho profilu zvlast a adresare pro natukani souboru pro kazdeho.
                 String tempDir = xmlConfig.Profiles.ActiveProfile.TempDir;
-                // With ||, this condition is always true, so a null tempDir is also assigned.
-                if (tempDir != null || tempDir != "")
+                if (tempDir != null && tempDir != "")
                 {
                     saveFileDiaog.InitialDirectory = tempDir;
                 }
@@ -74,6 +73,7 @@ namespace SyraLia.Skenovna2
 
                     // Overwrites an existing target file.
                     File.Copy(Dokument.FileName, saveFileDiaog.FileName, true);
+                    Dokument.Status = TDocument.DocumentStatus.Saved;
                     Utils.LogWrite("Dokument [" + Dokument.FileName + "] úspěšně uložen na disk!", "TReleaseInteractiveSaveToDisk.Release", LogSeverity.Info);
                 }
                 else

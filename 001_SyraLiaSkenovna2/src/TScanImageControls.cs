@@ -322,7 +322,7 @@ namespace SyraLia.Skenovna2
                     if (IsBarCodeCap)
                     {
                         Utils.LogWrite("IsBarCodeCap", _cMyClass + "axKScan_PageDone", Logging.LogSeverity.Info);
-                        base.pageDone(AxKScanFileName);
+                        base.pageDone(axKScan.PEFileName);
                     }
                     else
                     {
