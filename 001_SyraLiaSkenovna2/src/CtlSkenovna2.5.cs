@@ -78,8 +78,8 @@ namespace SyraLia.Skenovna2
                     else return frm.Result;
 
                     // Local deletion runs when the release has DeleteAfterSave set to "1" and the
-                    // dialog confirmed the conversion with OK.
-                    if (release.DeleteAfterSave == "1")
+                    // document was saved.
+                    if (release.DeleteAfterSave == "1" && Dokument.Status == TDocument.DocumentStatus.Saved)
                     {
                         Utils.LogWrite("Automatické smazání skenu po uložení...", "CtlSkenovna2.SaveDocumentWithReport", Logging.LogSeverity.Info);
 
@@ -1063,8 +1063,8 @@ namespace SyraLia.Skenovna2
                         TDocument dok = (TDocument)tvScanItem.ScanItem;
                         SetTreeViewNodeIcon(tvScanItem, dok);
 
-                        // Expanding a document other than the current one loads its thumbnails but
-                        // does not make it the current document.
+                        // Expanding a document other than the current one loads its thumbnails and
+                        // makes it the current document.
                         if (CurrentDocument != dok)
                         {
                             LoadImageToThumbnailList(dok);
