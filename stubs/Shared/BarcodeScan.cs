@@ -41,6 +41,8 @@ namespace StandIn.Barcodes
             var hints = new Dictionary<DecodeHintType, object>
             {
                 { DecodeHintType.POSSIBLE_FORMATS, formats.ToList() },
+                // Code 39 codes such as B_000000001 carry '_' in full-ASCII form (%O).
+                { DecodeHintType.USE_CODE_39_EXTENDED_MODE, true },
             };
             if (tryHarder) hints[DecodeHintType.TRY_HARDER] = true;
 
