@@ -253,6 +253,8 @@ namespace SyraLia.Skenovna2
 				xNewprofile.SetAttribute("name",profile.Name);
 				xNewprofile.SetAttribute("key",profile.Key);
 				xNewprofile.SetAttribute("isActive","true");
+				foreach (XmlElement xOther in xProfiles.SelectNodes(PROFILENODE))
+					xOther.SetAttribute("isActive","false");
 
 				xProfiles.AppendChild(xNewprofile);
 				xNewprofile.AppendChild(CreateSingleElement(PROFILETEMPDIRNODE,profile.TempDir));
@@ -1144,6 +1146,8 @@ namespace SyraLia.Skenovna2
 			settings.HotKeyInButtonName = node.SelectSingleNode(SETTINGSHOTKEYINBUTTONNAMENODE).InnerText;
 			settings.HotKeyInButtonTitle = node.SelectSingleNode(SETTINGSHOTKEYINBUTTONTITLENODE).InnerText;
 			settings.Buttons = ReadButtonList(node);
+			settings.Thumbnails = node.SelectSingleNode("thumbnails")?.InnerText ?? "1";
+			settings.DocumentTree = node.SelectSingleNode("documentTree")?.InnerText ?? "1";
 
 			return settings;
 		}
@@ -1196,6 +1200,8 @@ namespace SyraLia.Skenovna2
 		public void EditAdminSettingsInConfig(IAdminSettings Settings)
 		{
 			XmlElement xSettings = (XmlElement)xDoc.SelectSingleNode(String.Format("{0}/{1}",ROOTNODE,SETTINGSNODE));
+			foreach (string name in new string[] { "thumbnails", "documentTree" })
+				if (xSettings.SelectSingleNode(name) == null) xSettings.AppendChild(xDoc.CreateElement(name));
 			for(int i = 0; i < xSettings.ChildNodes.Count; i++)
 			{
 				switch(xSettings.ChildNodes[i].Name)
@@ -1229,6 +1235,12 @@ namespace SyraLia.Skenovna2
 						break;
 					case SETTINGSHOTKEYINBUTTONTITLENODE:
 						xSettings.ReplaceChild(CreateSingleElement(xSettings.ChildNodes[i].Name,Settings.HotKeyInButtonTitle),xSettings.ChildNodes[i]);
+						break;
+					case "thumbnails":
+						xSettings.ReplaceChild(CreateSingleElement(xSettings.ChildNodes[i].Name,Settings.Thumbnails),xSettings.ChildNodes[i]);
+						break;
+					case "documentTree":
+						xSettings.ReplaceChild(CreateSingleElement(xSettings.ChildNodes[i].Name,Settings.DocumentTree),xSettings.ChildNodes[i]);
 						break;
 					case SETTINGSBUTTONSNODE:
 						foreach(KeyValuePair<string,TButtonSettings> kvp in Settings.Buttons)

@@ -83,7 +83,7 @@ namespace SyraLia.Skenovna2
 
         public static LogSeverity GetLogSeverity()
         {
-            string SeverityNovy = Convert.ToString(Registry.LocalMachine.OpenSubKey(SetupRegKey).GetValue("LogSeverity"));
+            string SeverityNovy = Convert.ToString(Registry.LocalMachine.OpenSubKey(SetupRegKey)?.GetValue("LogSeverity"));
             foreach (LogSeverity valueX in Enum.GetValues(typeof(LogSeverity)))
             {
                 if (valueX.ToString().Equals(SeverityNovy))

@@ -103,7 +103,7 @@ namespace SyraLia.Skenovna2
                 {
                     foreach (string line in File.ReadAllLines(InstallSettings))
                     {
-                        string[] keyValue = line.Split('=');
+                        string[] keyValue = line.Split(new char[] { '=' }, 2);
                         // Lines without '=' (blank lines, section headers) are skipped. A key
                         // repeated with any casing makes SortedList.Add throw, which aborts the
                         // whole load into the catch below.
@@ -284,11 +284,14 @@ namespace SyraLia.Skenovna2
                     Setting.iUserRememberValue = !stgNode.SelectSingleNode(Setting.iUserRemember).InnerText.Equals("") ? stgNode.SelectSingleNode(Setting.iUserRemember).InnerText :
                         (initValues.ContainsKey("userremember") ? initValues["userremember"] : "0");
                 }
-                // The default hot-key list is built only when the file has no node of that name.
-                // It has no clear or scan buttons, unlike the in-code defaults.
+                // The hot-key list holds the file's buttons; the default list is built only when
+                // the file has no node of that name. It has no clear or scan buttons, unlike the
+                // in-code defaults.
+                Setting.iScanHotKeyListValue = new List<upSetting.ScanHotKey>();
+                foreach (XmlElement btn in stgNode.SelectNodes(Setting.iScanHotKeyList + "/button"))
+                    Setting.iScanHotKeyListValue.Add(new upSetting.ScanHotKey(btn.GetAttribute("name"), btn.GetAttribute("displayname"), btn.GetAttribute("title"), btn.GetAttribute("hotkey")));
                 if (stgNode.SelectSingleNode(Setting.iScanHotKeyList) == null)
                 {
-                    Setting.iScanHotKeyListValue = new List<upSetting.ScanHotKey>();
                     // přidat defaultní sadu kláves
                     Setting.iScanHotKeyListValue.Add(new upSetting.ScanHotKey("btnNewDocument", "Nový", "Nový dokument", "Ctrl+N"));
                     Setting.iScanHotKeyListValue.Add(new upSetting.ScanHotKey("btnImport", "Importovat", "Import obrazů", "F3"));
@@ -343,9 +346,9 @@ namespace SyraLia.Skenovna2
                 {
                     foreach (string line in File.ReadAllLines(InstallSettings))
                     {
-                        string[] keyValue = line.Split('=');
-                        // The same parsing rules apply here: lowercased keys, only the first two
-                        // parts of the split, and a repeated key aborting the build.
+                        string[] keyValue = line.Split(new char[] { '=' }, 2);
+                        // The same parsing rules apply here: lowercased keys, the value is all after
+                        // the first '=', and a repeated key aborting the build.
                         if (keyValue.Length > 1) initValues.Add(keyValue[0].ToLower(), keyValue[1]);
                     }
                 }
@@ -1568,6 +1571,10 @@ namespace SyraLia.Skenovna2
                         soapNode.AppendChild(xDoc.CreateTextNode(stg.iSoapUrlValue));
                         stgNode.AppendChild(soapNode);
 
+                        XmlNode maskNode = xDoc.CreateElement(stg.iBarCodeMask);
+                        maskNode.AppendChild(xDoc.CreateTextNode(stg.iBarCodeMaskValue));
+                        stgNode.AppendChild(maskNode);
+
                         XmlNode authNTNode = xDoc.CreateElement(stg.iAuthenticationNT);
                         authNTNode.AppendChild(xDoc.CreateTextNode(stg.iAuthenticationNTValue));
                         stgNode.AppendChild(authNTNode);
@@ -1595,6 +1602,18 @@ namespace SyraLia.Skenovna2
                         XmlNode hkTitleKeyworkNode = xDoc.CreateElement(stg.iHotKeyInButtonTitle);
                         hkTitleKeyworkNode.AppendChild(xDoc.CreateTextNode(stg.iHotKeyInButtonTitleValue));
                         stgNode.AppendChild(hkTitleKeyworkNode);
+
+                        XmlNode buttonsNode = xDoc.CreateElement("buttons");
+                        stgNode.AppendChild(buttonsNode);
+                        foreach (upSetting.ScanHotKey hotkey in stg.iScanHotKeyListValue)
+                        {
+                            XmlElement buttonNode = xDoc.CreateElement("button");
+                            buttonNode.SetAttribute("name", hotkey.name);
+                            buttonNode.SetAttribute("displayname", hotkey.displayname);
+                            buttonNode.SetAttribute("title", hotkey.title);
+                            buttonNode.SetAttribute("hotkey", hotkey.hotkey);
+                            buttonsNode.AppendChild(buttonNode);
+                        }
 
                         xDoc.Save(xmlFilePath);
                     }

@@ -608,7 +608,7 @@ namespace SyraLia.Skenovna2
             break;
           case "tabhotkeyspage":
             TabPage tpHotkeysSetting = this.TabPageHotKeysSetting();
-            ucImage.Dock = DockStyle.Fill;
+            ucHotKeys.Dock = DockStyle.Fill;
             tpHotkeysSetting.Controls.Add(this.ucHotKeys);
             break;
         }
@@ -847,8 +847,11 @@ namespace SyraLia.Skenovna2
           Release.LastRelease.DocumentSaveWithReport = Convert.ToString(Convert.ToInt32(chb_SaveDocumentWithReport.Checked));
           Release.LastRelease.SetDokumentOriginal = Convert.ToString(Convert.ToInt32(chb_PuvodOriginal.Checked));
         }
-        // Set for every release type, not only SOAP.
-        Release.LastRelease.ShowSentToAthena = Administration.sentToAthenaValue;
+        // Set for every release type, not only SOAP, on the active profile's output the
+        // administration page loaded it from.
+        IRelease shownRelease = Settings.Releases.GetReleaseByKey(Settings.Profiles.ActiveProfile.ReleaseKey);
+        shownRelease.ShowSentToAthena = Administration.sentToAthenaValue;
+        Settings.EditReleaseInConfig(shownRelease);
         Settings.EditReleaseInConfig(Release.LastRelease);
 
         Settings.EditSeparateInConfig(Separator.Separator);

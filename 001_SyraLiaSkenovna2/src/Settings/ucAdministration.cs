@@ -64,8 +64,8 @@ namespace SyraLia.Skenovna2.Settings
                 uc_LogAdmin.LogSeveritySelect = Utils.GetLogSeverity();
                 uc_LogAdmin.PouzitLogovani = Utils.GetPouzivatLogovani();
                 uc_LogAdmin.PouzitLogovaniSoapu = Utils.GetPouzivatLogovaniSoap();
-                uc_LogAdmin.PocetLogSouboru = Utils.GetPocetLogSouboru();
-                uc_LogAdmin.MaxVelikostSouboruLogu = Utils.GetLogMaximalSize();
+                uc_LogAdmin.PocetLogSouboru = Math.Max(1, Utils.GetPocetLogSouboru());
+                uc_LogAdmin.MaxVelikostSouboruLogu = Math.Max(1, Utils.GetLogMaximalSize());
                 uc_LogAdmin.AdresarCelaCesta = Utils.GetLogDirectory();
                 uc_LogAdmin.JmenoSouboru = Utils.GetLogFileName();
                 LogDirectory = Utils.GetLogDirectory();
@@ -78,6 +78,7 @@ namespace SyraLia.Skenovna2.Settings
                 }
                 //Zobrazovat dialogy o odeslání do aplikace
                 this.chb_ShowSentToAthena.Checked = Convert.ToBoolean(Convert.ToInt32(release.ShowSentToAthena));
+                sentToAthenaValue = release.ShowSentToAthena;
 
                 if (string.IsNullOrEmpty(AdminSettings.Authentication))
                 {
@@ -170,8 +171,7 @@ namespace SyraLia.Skenovna2.Settings
         }
 
         /// <summary>
-        /// Stays null until the checkbox actually changes. Setting it to false in InitControl
-        /// raises no event, because it starts unchecked.
+        /// InitControl sets the loaded value; this keeps it in step with the checkbox.
         /// </summary>
         private void chb_ShowSentToAthena_CheckedChanged(object sender, EventArgs e)
         {

@@ -154,7 +154,7 @@ namespace SyraLia.Skenovna2.Settings
                     {
                         // Enum.Parse throws on a name that is not a PaperSize member. The outer
                         // catch then ends initialisation.
-                        if (cmb_PaperSize.Items.Contains(Enum.Parse(typeof(frmComponents.PaperSize), ImageSetup.PaperSize)))
+                        if (((List<DictionaryComboItem>)cmb_PaperSize.DataSource).Exists(i => i.Value.Equals(Enum.Parse(typeof(frmComponents.PaperSize), ImageSetup.PaperSize))))
                             cmb_PaperSize.SelectedValue = (frmComponents.PaperSize)Enum.Parse(typeof(frmComponents.PaperSize), ImageSetup.PaperSize);
                         else
                             cmb_PaperSize.SelectedIndex = 0;

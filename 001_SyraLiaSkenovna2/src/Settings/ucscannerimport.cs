@@ -123,6 +123,8 @@ namespace SyraLia.Skenovna2.Settings
                 {
                     if (Akce == CtlSkenovna2.ProfileAkce.Edit)
                     {
+                        // The stored values stand until a control changes them.
+                        Import = ImportSetup.Import; ImportQuality = ImportSetup.ImportQuality; ImportWatchFolder = ImportSetup.ImportWatchFolder; ImportDeleteFile = ImportSetup.ImportDeleteFile;
                         //cboImportTyp
                         if (((ImportSetup.Import == null) || (ImportSetup.Import.Trim().Equals(""))) && (this.cmbImportType.Items.Count > 0))
                         {
