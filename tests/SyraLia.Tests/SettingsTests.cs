@@ -240,6 +240,7 @@ namespace SyraLia.Tests
             }, box => { answered = box.Text; return DialogResult.No; });
 
             Assert.Equal("Informace", answered);
+            Assert.Equal("1", Text("configdata/settings/thumbnails"));
             Assert.Equal("C_######", Text("configdata/settings/barcodemask"));
             Assert.Equal("1", Text("configdata/settings/hotKeyInButtonName"));
             Assert.Equal("0", Text("//release[@key='ToDisk']/showSentToAthena"));
