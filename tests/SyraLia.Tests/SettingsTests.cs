@@ -104,6 +104,7 @@ namespace SyraLia.Tests
         {
             int next = 0;
             List<Form> seen = new List<Form>();
+            Dictionary<Form, DialogResult> answers = new Dictionary<Form, DialogResult>();
             List<Exception> errors = new List<Exception>();
             Stopwatch clock = Stopwatch.StartNew();
             Timer timer = new Timer { Interval = 200 };
@@ -116,12 +117,14 @@ namespace SyraLia.Tests
                     foreach (Form f in Application.OpenForms.Cast<Form>().Where(f => f.Modal).ToList()) f.DialogResult = DialogResult.Cancel;
                     return;
                 }
+                // An answer given while the box is still being shown can be reset by it: given again until it closes.
+                foreach (KeyValuePair<Form, DialogResult> given in answers.Where(a => a.Key.Visible).ToList()) given.Key.DialogResult = given.Value;
                 if (top == null || seen.Contains(top) || next >= steps.Length) return;
                 seen.Add(top);
                 try
                 {
                     DialogResult? answer = steps[next++](top);
-                    if (answer.HasValue) top.DialogResult = answer.Value;
+                    if (answer.HasValue) top.DialogResult = answers[top] = answer.Value;
                 }
                 catch (Exception ex) { errors.Add(ex); top.DialogResult = DialogResult.Cancel; }
             };
