@@ -119,8 +119,10 @@ namespace SyraLia.Tests
                 }
                 // An answer given while the box is still being shown can be reset by it: given again until it closes.
                 foreach (KeyValuePair<Form, DialogResult> given in answers.Where(a => a.Key.Visible).ToList()) given.Key.DialogResult = given.Value;
-                if (top == null || seen.Contains(top) || next >= steps.Length) return;
+                if (top == null || seen.Contains(top)) return;
                 seen.Add(top);
+                // Mono may raise FormClosing twice, so the last question can come again: same answer.
+                if (next >= steps.Length) { if (answers.Count > 0) top.DialogResult = answers[top] = answers.Last().Value; return; }
                 try
                 {
                     DialogResult? answer = steps[next++](top);
