@@ -128,13 +128,14 @@ Namespace Global.SyraLiaBootPluginLoader
         End Function
 
         Private Sub Write(ByVal Message As String, ByVal Level As LogSeverity, ByRef FileName As String, ByRef Directory As String)
-            If Not IsLogged(Level) Then Return
+            ' The folder is handed back even when nothing is written: callers list it for old files.
             If String.IsNullOrEmpty(Directory) Then
                 Directory = LogRoot
             ElseIf Not Path.IsPathRooted(Directory) Then
                 Directory = Path.Combine(LogRoot, Directory)
             End If
             IO.Directory.CreateDirectory(Directory)
+            If Not IsLogged(Level) Then Return
 
             Dim maxSize As Long = CLng(Val(ReadValue("LogMaximalSize"))) * 1024
             Dim full As String = If(String.IsNullOrEmpty(FileName), "", Path.Combine(Directory, Path.GetFileName(FileName)))

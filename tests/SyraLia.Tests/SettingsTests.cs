@@ -44,6 +44,7 @@ namespace SyraLia.Tests
         public void Dispose()
         {
             if (ctl != null) ctl.Close();
+            SupportPlugins.Instance.LogPlugins = null;
             Aspose.LicenseStandIn.Accept = false;
             File.WriteAllBytes(configPath, oldConfig);
             using (RegistryKey key = Registry.LocalMachine.CreateSubKey(LogKey))
@@ -63,6 +64,8 @@ namespace SyraLia.Tests
         void Open()
         {
             Aspose.LicenseStandIn.Accept = true;
+            // The host's own log plug-in, as its boot stage sets it.
+            SupportPlugins.Instance.LogPlugins = new ILogPlugin[] { new SyraLiaBootPluginLoader.LogPlugin() };
             ctl = new CtlSkenovna2();
         }
 
