@@ -107,7 +107,7 @@ Public Class HostTests
             key.SetValue("LogMaximalSize", "1") : key.SetValue("PocetLogSouboru", "2")
             Dim log As New LogPlugin, file As String = ""
             log.Log("ladění", LogSeverity.Debug, file, dir)
-            Assert.False(Directory.Exists(dir))
+            Assert.Empty(Directory.GetFiles(dir))
 
             ' Each entry fills the 1 kB limit, so each starts a new file; two files are kept.
             For i As Integer = 1 To 3
