@@ -98,10 +98,7 @@ namespace SyraLia.Tests
 
         public AthenaSignInTests()
         {
-            TcpListener probe = new TcpListener(IPAddress.Loopback, 0);
-            probe.Start();
-            port = ((IPEndPoint)probe.LocalEndpoint).Port;
-            probe.Stop();
+            port = StandInServers.FreePort();
             Directory.CreateDirectory(data);
             File.Copy(Path.Combine(binDir, "sample-athena", "athena.xml"), Path.Combine(data, "athena.xml"));
 
@@ -142,14 +139,7 @@ namespace SyraLia.Tests
 
         void StartServer()
         {
-            server = Process.Start(new ProcessStartInfo("mono", string.Format("\"{0}\" athena {1} \"{2}\"", Path.Combine(binDir, "AthenaServer.exe"), port, data))
-                { UseShellExecute = false, RedirectStandardOutput = true });
-            server.BeginOutputReadLine();
-            for (int i = 0; ; i++)
-            {
-                try { new TcpClient("127.0.0.1", port).Close(); break; }
-                catch (SocketException) when (i < 100) { Thread.Sleep(100); }
-            }
+            server = StandInServers.Start("AthenaServer.exe", "athena", port, data);
         }
 
         /// <summary>Loads the module as the host does, answering its dialogs.</summary>

@@ -40,10 +40,7 @@ namespace SyraLia.Tests
             stub = Path.Combine(root, "stubs", "AthenaServer");
             Directory.CreateDirectory(data);
             File.Copy(Path.Combine(stub, "sample-athena", "athena.xml"), Path.Combine(data, "athena.xml"));
-            TcpListener free = new TcpListener(IPAddress.Loopback, 0);
-            free.Start();
-            port = ((IPEndPoint)free.LocalEndpoint).Port;
-            free.Stop();
+            port = StandInServers.FreePort();
 
             // The config copy in the output folder: sign-in on (remembered user), the server's port, a SOAP release.
             configFile = Path.Combine(binDir, "config.xml");
@@ -81,12 +78,6 @@ namespace SyraLia.Tests
                 server.WaitForExit();
             }
             Directory.Delete(data, true);
-        }
-
-        static bool Listening(int port)
-        {
-            try { using (new TcpClient("127.0.0.1", port)) return true; }
-            catch (SocketException) { return false; }
         }
 
         static void Set(XmlDocument config, string path, string value)
@@ -136,10 +127,7 @@ namespace SyraLia.Tests
         /// </summary>
         void Drive(Action action)
         {
-            server = Process.Start(new ProcessStartInfo("mono", string.Format("\"{0}\" athena {1} \"{2}\"", Path.Combine(stub, "bin", "Debug", "AthenaServer.exe"), port, data))
-                                   { UseShellExecute = false, RedirectStandardOutput = true });
-            server.BeginOutputReadLine();
-            for (int i = 0; i < 100 && !Listening(port); i++) System.Threading.Thread.Sleep(100);
+            server = StandInServers.Start("AthenaServer.exe", "athena", port, data);
             Stopwatch clock = Stopwatch.StartNew();
             HashSet<Form> seen = new HashSet<Form>();
             bool timedOut = false;

@@ -168,11 +168,8 @@ namespace SyraLia.Tests
             xml.Load(Path.Combine(sample, "sample-athena", "athena.xml"));
             if (edit != null) edit(xml);
             xml.Save(Path.Combine(data, "athena.xml"));
-            TcpListener probe = new TcpListener(IPAddress.Loopback, 0);
-            probe.Start();
-            int port = ((IPEndPoint)probe.LocalEndpoint).Port;
-            probe.Stop();
-            athena = Process.Start(new ProcessStartInfo("mono", string.Format("\"{0}\" athena {1} \"{2}\"", Path.Combine(sample, "bin", "Debug", "AthenaServer.exe"), port, data)) { UseShellExecute = false });
+            int port = StandInServers.FreePort();
+            athena = StandInServers.Start("AthenaServer.exe", "athena", port, data);
             var connector = new SyraLia.Skenovna2.SOAP.AthenaConnector { Url = "http://127.0.0.1:" + port + "/AthenaConnector" };
             connector.SimpleSoapHeaderValue = new SyraLia.Skenovna2.SOAP.SimpleSoapHeader { UserName = "novak", Password = "heslo" };
             for (int i = 0; ; i++)

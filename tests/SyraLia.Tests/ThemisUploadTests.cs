@@ -52,18 +52,8 @@ namespace SyraLia.Tests
         /// <summary>Starts a stand-in (exe beside the tests) with "args PORT DATADIR"; returns its URL.</summary>
         string StartServer(string exe, string args, string dataDir)
         {
-            TcpListener probe = new TcpListener(IPAddress.Loopback, 0);
-            probe.Start();
-            int port = ((IPEndPoint)probe.LocalEndpoint).Port;
-            probe.Stop();
-            server = Process.Start(new ProcessStartInfo("mono", string.Format("\"{0}\" {1} {2} \"{3}\"", Path.Combine(binDir, exe), args, port, dataDir))
-                { UseShellExecute = false, RedirectStandardOutput = true });
-            server.BeginOutputReadLine();
-            for (int i = 0; ; i++)
-            {
-                try { new TcpClient("127.0.0.1", port).Close(); break; }
-                catch (SocketException) when (i < 100) { Thread.Sleep(100); }
-            }
+            int port = StandInServers.FreePort();
+            server = StandInServers.Start(exe, args, port, dataDir);
             return "http://127.0.0.1:" + port + "/";
         }
 
