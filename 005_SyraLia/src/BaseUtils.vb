@@ -261,6 +261,23 @@ Public Class Utils
     End Sub
 
     ''' <summary>
+    ''' HKLM Software\FenvoNor\Athena\SyraLia, value AllowedPlugins.
+    ''' </summary>
+    Public Shared Function ReadAllowedPlugins() As String()
+        Dim plugins_names() As String = Nothing
+        ' A missing key or an empty AllowedPlugins value leaves plugins_names as Nothing.
+        ' Names are split on commas only, with no trimming.
+        Dim sKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\FenvoNor\Athena\SyraLia")
+        If Not sKey Is Nothing Then
+            Dim plugins_list As String = sKey.GetValue("AllowedPlugins", "")
+            If plugins_list <> "" Then
+                plugins_names = plugins_list.Split(","c)
+            End If
+        End If
+        Return plugins_names
+    End Function
+
+    ''' <summary>
     ''' Order matters. Log plugins come first so that the following Log calls and any failure of
     ''' the single-instance checks are recorded.
     ''' </summary>

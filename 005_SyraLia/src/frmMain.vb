@@ -69,16 +69,7 @@ Public Class frmMain
         Try
             Me.Text = "SyraLia " & Application.ProductVersion
 
-            Dim plugins_names() As String = Nothing
-            ' A missing key or an empty AllowedPlugins value leaves plugins_names as Nothing.
-            ' Names are split on commas only, with no trimming.
-            Dim sKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\FenvoNor\Athena\SyraLia")
-            If Not sKey Is Nothing Then
-                Dim plugins_list As String = sKey.GetValue("AllowedPlugins", "")
-                If plugins_list <> "" Then
-                    plugins_names = plugins_list.Split(","c)
-                End If
-            End If
+            Dim plugins_names() As String = Utils.ReadAllowedPlugins()
 
 
             'Load plugins for load modules

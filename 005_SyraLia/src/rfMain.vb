@@ -69,14 +69,7 @@ Public Class rfMain
             Utils.SetFormPosition(Me, My.Settings.FormPosition)
             Me.Ribbon.Minimized = My.Settings.IsRibbonMinimized
 
-            Dim plugins_names() As String = Nothing
-            Dim sKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\FenvoNor\Athena\SyraLia")
-            If Not sKey Is Nothing Then
-                Dim plugins_list As String = sKey.GetValue("AllowedPlugins", "")
-                If plugins_list <> "" Then
-                    plugins_names = plugins_list.Split(","c)
-                End If
-            End If
+            Dim plugins_names() As String = Utils.ReadAllowedPlugins()
 
             plugins = New TPlugins
             Utils.InitBootPlugins(plugins, plugins_names)
