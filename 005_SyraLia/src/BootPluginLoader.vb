@@ -1,7 +1,6 @@
 Imports System.IO
 Imports System.Reflection
 Imports System.Xml
-Imports Microsoft.Win32
 
 Namespace Global.SyraLiaBootPluginLoader
 
@@ -106,14 +105,9 @@ Namespace Global.SyraLiaBootPluginLoader
             Write(Message, Level, FileName, Directory)
         End Sub
 
+        ''' <summary>A value of SetupRegKey, read through the settings store (instance SyraLia, group Skenovna).</summary>
         Private Shared Function ReadValue(ByVal name As String) As String
-            Dim key As RegistryKey = Registry.LocalMachine.OpenSubKey(SetupRegKey)
-            If key Is Nothing Then Return ""
-            Try
-                Return Convert.ToString(key.GetValue(name, ""))
-            Finally
-                key.Close()
-            End Try
+            Return If(New Global.FenvoNor.AthenaSettings().ReadSetting("SyraLia", "Skenovna\" & name, False), "")
         End Function
 
         ''' <summary>Whether an entry of this severity is written under the current settings.</summary>
@@ -121,8 +115,9 @@ Namespace Global.SyraLiaBootPluginLoader
             If Not String.Equals(ReadValue("PouzivatLogovani"), "True", StringComparison.OrdinalIgnoreCase) Then Return False
             If Level = LogSeverity.SOAP Then Return String.Equals(ReadValue("PouzivatLogovaniSoap"), "True", StringComparison.OrdinalIgnoreCase)
             Dim lowest As LogSeverity = LogSeverity.Warning
+            Dim stored As String = ReadValue("LogSeverity")
             For Each sev As LogSeverity In [Enum].GetValues(GetType(LogSeverity))
-                If sev.ToString = ReadValue("LogSeverity") Then lowest = sev
+                If sev.ToString = stored Then lowest = sev
             Next
             Return Level >= lowest
         End Function
