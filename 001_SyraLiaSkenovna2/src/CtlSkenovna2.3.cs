@@ -800,8 +800,7 @@ namespace SyraLia.Skenovna2
                     }
                 }
 
-                GC.Collect();
-                GC.WaitForPendingFinalizers();
+                Collect();
                 // SuppressFinalize applies to this control instance and is called on each
                 // ClearAll.
                 GC.SuppressFinalize(this);

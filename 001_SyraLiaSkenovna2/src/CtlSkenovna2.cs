@@ -480,8 +480,8 @@ namespace SyraLia.Skenovna2 {
         }
 
         /// <summary>
-        /// Returns true when the host may close, and false only when the user picks Cancel. An
-        /// exception is logged and still returns true.
+        /// Returns true when the host may close, and false when the user picks Cancel or when Yes
+        /// leaves a document unsaved. An exception is logged and still returns true.
         /// </summary>
         public bool Close() {
             try {
@@ -502,6 +502,10 @@ namespace SyraLia.Skenovna2 {
                             foreach (TDocument doc in Batch.Children.ToArray()) {
                                 SaveDocument(doc);
                             }
+                            // A save that was cancelled or failed keeps the window open with the
+                            // documents, as Cancel does.
+                            if (Batch != null && !Batch.IsAllSaved())
+                                return false;
                             ClearAll();
                             ieViewer1.Dispose();
                             frmComponents.ComponentsDispose();

@@ -202,17 +202,18 @@ namespace SyraLia.Skenovna2
         cmbRelease.SelectedValue = Release.LastRelease;
 
         // The four output options exist only for the SOAP release type and are stored as "0"/"1"
-        // strings; other release types hide and clear them.
+        // strings (empty, counted as unchecked, for an output made by Nový); other release types
+        // hide and clear them.
         if (cmbRelease.SelectedValue is TReleaseInteractiveApplicationSOAP)
         {
           this.chb_SetBatchSave.Visible = true;
-          chb_SetBatchSave.Checked = Convert.ToBoolean(Convert.ToInt32(((IRelease)cmbRelease.SelectedValue).SetBatchSave));
+          chb_SetBatchSave.Checked = !((IRelease)cmbRelease.SelectedValue).SetBatchSave.Equals("") ? Convert.ToBoolean(Convert.ToInt32(((IRelease)cmbRelease.SelectedValue).SetBatchSave)) : false;
           this.chb_SetPisemnostEC.Visible = true;
-          chb_SetPisemnostEC.Checked = Convert.ToBoolean(Convert.ToInt32(((IRelease)cmbRelease.SelectedValue).SetPisemnostEC));
+          chb_SetPisemnostEC.Checked = !((IRelease)cmbRelease.SelectedValue).SetPisemnostEC.Equals("") ? Convert.ToBoolean(Convert.ToInt32(((IRelease)cmbRelease.SelectedValue).SetPisemnostEC)) : false;
           this.chb_SaveDocumentWithReport.Visible = true;
-          chb_SaveDocumentWithReport.Checked = Convert.ToBoolean(Convert.ToInt32(((IRelease)cmbRelease.SelectedValue).DocumentSaveWithReport));
+          chb_SaveDocumentWithReport.Checked = !((IRelease)cmbRelease.SelectedValue).DocumentSaveWithReport.Equals("") ? Convert.ToBoolean(Convert.ToInt32(((IRelease)cmbRelease.SelectedValue).DocumentSaveWithReport)) : false;
           this.chb_PuvodOriginal.Visible = true;
-          chb_PuvodOriginal.Checked = Convert.ToBoolean(Convert.ToInt32(((IRelease)cmbRelease.SelectedValue).SetDokumentOriginal));
+          chb_PuvodOriginal.Checked = !((IRelease)cmbRelease.SelectedValue).SetDokumentOriginal.Equals("") ? Convert.ToBoolean(Convert.ToInt32(((IRelease)cmbRelease.SelectedValue).SetDokumentOriginal)) : false;
         }
         else
         {
@@ -364,7 +365,6 @@ namespace SyraLia.Skenovna2
       if (((ComboBox)sender).Focused)
       {
         this.Release.cmbRelease_SelectedIndexChanged((IRelease) this.cmbRelease.SelectedValue);
-        this.chb_SetPisemnostEC.Checked = Convert.ToBoolean(Convert.ToInt32(((IRelease) this.cmbRelease.SelectedValue).SetPisemnostEC));
         if (cmbRelease.SelectedValue is TReleaseInteractiveApplicationSOAP)
         {
           this.chb_SetBatchSave.Visible = true;
@@ -446,9 +446,11 @@ namespace SyraLia.Skenovna2
           this.HideTabPage(this.TabPageHotKeysSetting());
           this.SetActiveUserControl(null);
 
+          object shortCut = cmbProfileShortCut.SelectedValue;
           this.InitCombos();
           // The combos were just rebound, so the selection is restored by looking up each current
-          // key in Settings.
+          // key in Settings; the shortcut by the value it had.
+          cmbProfileShortCut.SelectedValue = shortCut;
           cmbScanner.SelectedValue = this.Settings.Scaners.GetScanByKey(this.Scanner.Scanner.Key);
           cmbSeparator.SelectedValue = this.Settings.Separates.GetSeparateByKey(this.Separator.Separator.Key);
           cmbRelease.SelectedValue = this.Settings.Releases.GetReleaseByKey(this.Release.LastRelease.Key);

@@ -274,6 +274,22 @@ namespace SyraLia.Tests
         }
 
         [Fact]
+        public void YesOnTheClosePromptWithACancelledSaveKeepsTheWindowOpenWithTheDocuments()
+        {
+            StartAthena();
+            Start();
+            Run("buttonScan_Click", ChooseFiles(Image("a.jpg", 300, 100), Image("b.jpg", 100, 100)));
+            answers.Enqueue(d => Click(d, "Yes"));
+            answers.Enqueue(d => Click(d, "Cancel"));
+
+            Assert.False(ctl.Close());
+
+            Assert.Empty(answers);
+            Assert.All(Documents.Single().Children.Cast<TPage>(), p => Assert.True(File.Exists(p.FilePath)));
+            Assert.Equal(2, Documents.Single().Children.Count);
+        }
+
+        [Fact]
         public void RecoveryRebuildsTheTreeFromTheTempFolderWithPagesInOrder()
         {
             string name = "B_9" + DateTime.Now.ToString("HHmmssfff").Substring(0, 8);

@@ -227,6 +227,31 @@ namespace SyraLia.Tests
         }
 
         [Fact]
+        public void ANewOutputChosenOnTheProfilePageIsSavedAndTheShortcutSurvivesThePageSwitch()
+        {
+            Open();
+            Drive(() => Click(ctl, "buttonEditProfile_Click"), frm =>
+            {
+                Page(frm, "rb4_Release");
+                object release = Get(frm, "Release");
+                ((ComboBox)Get(release, "cmbReleaseClass")).SelectedValue = "TReleaseInteractiveApplicationUpload";
+                Click(release, "btnNew_Click");
+                ((Control)Get(release, "txtReleaseName")).Text = "Nahrání";
+                ((Control)Get(release, "txtReleaseKey")).Text = "Upload";
+                Click(release, "btnOK_Click");
+                Page(frm, "rb1_Profile");
+                ComboBox output = (ComboBox)Get(frm, "cmbRelease");
+                output.Focus();
+                output.SelectedIndex = output.FindStringExact("Interaktivně na disk");
+                output.SelectedIndex = output.FindStringExact("Nahrání");
+                OkLater(frm);
+                return null;
+            });
+            Assert.Equal("Upload", Text("//profile[@key='Import']/releaseKey"));
+            Assert.Equal("F11", Text("//profile[@key='Import']/shortKey"));
+        }
+
+        [Fact]
         public void AdministrationAndHotKeyPagesStoreTheirValuesAndLogSettingsLandWhereUtilsAndTheLogPluginReadThem()
         {
             Open();
