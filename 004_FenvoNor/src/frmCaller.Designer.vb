@@ -74,7 +74,6 @@ Partial Class frmCaller
         '
         'btnOK
         '
-        Me.btnOK.DialogResult = System.Windows.Forms.DialogResult.OK
         Me.btnOK.Location = New System.Drawing.Point(120, 88)
         Me.btnOK.Name = "btnOK"
         Me.btnOK.TabIndex = 5

@@ -37,9 +37,12 @@ Public Class frmCaller
     End Sub
 
     Private Sub btnOK_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnOK.Click
-        ' A caller needs a name and an instance; otherwise the dialog stays open.
+        ' A caller needs a name and an instance; otherwise the dialog stays open. btnOK carries no
+        ' DialogResult: Mono closes a modal form as soon as it is set, before this check.
         If txtCaller.Text = "" OrElse txtInstance.Text = "" Then
             Me.DialogResult = DialogResult.None
+        Else
+            Me.DialogResult = DialogResult.OK
         End If
     End Sub
 End Class

@@ -142,7 +142,6 @@ Partial Class frmConnectionStringBuilder
         '
         'btnOK
         '
-        Me.btnOK.DialogResult = System.Windows.Forms.DialogResult.OK
         Me.btnOK.Location = New System.Drawing.Point(128, 280)
         Me.btnOK.Name = "btnOK"
         Me.btnOK.TabIndex = 8

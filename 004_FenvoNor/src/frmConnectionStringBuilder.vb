@@ -170,8 +170,8 @@ Public Class frmConnectionStringBuilder
     End Sub
 
     ''' <summary>
-    ''' btnOK carries DialogResult OK, so the dialog closes on success; on failure, answering No
-    ''' sets None to keep it open.
+    ''' OK closes the dialog on success; on failure, answering No sets None to keep it open. btnOK
+    ''' carries no DialogResult: Mono closes a modal form as soon as it is set, before this check.
     ''' </summary>
     Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
         Try
@@ -180,6 +180,7 @@ Public Class frmConnectionStringBuilder
             cn = New System.Data.SqlClient.SqlConnection(BuildConnectionString(".net", chkVerifyMasterOnly.Checked))
             cn.Open()
             cn.Close()
+            Me.DialogResult = Windows.Forms.DialogResult.OK
         Catch ex As Exception
             If MsgBox(String.Format("Chyba připojení k databázi. Přejete si pokračovat?" & vbCrLf & vbCrLf & "Detail chyby:" & vbCrLf & "{0}", ex.Message), MsgBoxStyle.YesNo Or MsgBoxStyle.Question) = MsgBoxResult.Yes Then
                 Me.DialogResult = Windows.Forms.DialogResult.OK

@@ -56,7 +56,6 @@ Partial Class frmSelectInstanceFromList
         '
         'btnOK
         '
-        Me.btnOK.DialogResult = System.Windows.Forms.DialogResult.OK
         Me.btnOK.Location = New System.Drawing.Point(80, 216)
         Me.btnOK.Name = "btnOK"
         Me.btnOK.TabIndex = 2

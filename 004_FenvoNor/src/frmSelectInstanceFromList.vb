@@ -37,8 +37,8 @@ Public Class frmSelectInstanceFromList
             Me.DialogResult = Windows.Forms.DialogResult.OK
             Me.Close()
         Else
-            ' btnOK carries DialogResult OK, which would close the dialog with nothing selected;
-            ' None keeps it open.
+            ' None keeps the dialog open. btnOK carries no DialogResult: Mono closes a modal form as
+            ' soon as it is set, before this check.
             Me.DialogResult = DialogResult.None
         End If
     End Sub

@@ -38,6 +38,26 @@ Public Class AthenaSettingsTests
     End Sub
 
     <Fact>
+    Public Sub CallerWithoutNameKeepsTheDialogOpenAndStoresNothing()
+        Dim s As New AthenaSettings()
+        Dim before() As String = s.ListCallers()
+        Dim f As New frmCaller()
+        Dim stillOpen As Boolean = False
+        AddHandler f.Shown, Sub()
+                                f.txtInstance.Text = "inst"
+                                f.btnOK.PerformClick()
+                                ' this runs only while the dialog's loop goes on
+                                f.BeginInvoke(New MethodInvoker(Sub()
+                                                                    stillOpen = f.Visible AndAlso f.txtInstance.Text = "inst"
+                                                                    f.btnCancel.PerformClick()
+                                                                End Sub))
+                            End Sub
+        Assert.False(f.Execute(s, New String() {}))
+        Assert.True(stillOpen)
+        Assert.Equal(before, s.ListCallers())
+    End Sub
+
+    <Fact>
     Public Sub EncryptedSettingIsStoredUnreadableAndDependentIsRebuilt()
         Dim s As New AthenaSettings()
         Dim inst As String = "testinst" & Guid.NewGuid().ToString("N")
