@@ -171,12 +171,21 @@ namespace DevExpress.XtraBars
             SyncView(v);
         }
 
+        /// <summary>Shows or hides a view. Mono lays the strip out again only for an item it has placed before,
+        /// so an item made available again is laid out through its owner.</summary>
+        protected void SyncAvailable(ToolStripItem v)
+        {
+            if (v.Available == IsShown) return;
+            v.Available = IsShown;
+            if (v.Owner != null) v.Owner.PerformLayout();
+        }
+
         protected virtual void SyncView(ToolStripItem v)
         {
             bool inMenu = v.Owner is ToolStripDropDown || v is ToolStripMenuItem;
             v.Text = caption;
             v.Enabled = enabled;
-            v.Available = IsShown;
+            SyncAvailable(v);
             v.ToolTipText = superTip != null ? superTip.ToText() : null;
             v.Alignment = alignment == BarItemLinkAlignment.Right ? ToolStripItemAlignment.Right : ToolStripItemAlignment.Left;
             if (!inMenu && largeGlyph != null)
@@ -354,7 +363,7 @@ namespace DevExpress.XtraBars
             try
             {
                 cb.Enabled = Enabled && !(edit != null && edit.ReadOnly);
-                cb.Available = IsShown;
+                SyncAvailable(cb);
                 cb.ToolTipText = SuperTip != null ? SuperTip.ToText() : null;
                 cb.Alignment = Alignment == BarItemLinkAlignment.Right ? ToolStripItemAlignment.Right : ToolStripItemAlignment.Left;
                 cb.AutoSize = false;

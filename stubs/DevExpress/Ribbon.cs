@@ -266,6 +266,8 @@ namespace DevExpress.XtraBars.Ribbon
             view.Controls.Add(strip);
             view.Controls.Add(caption);
             itemLinks.Changed += (s, e) => Rebuild();
+            // Items shown, hidden or changed later lay the strip out again: the group keeps as wide as its items.
+            strip.Layout += (s, e) => Resize();
             view.Tag = this;
         }
 
