@@ -120,7 +120,8 @@ namespace DevExpress.XtraBars.Ribbon
             }
         }
 
-        /// <summary>Folded ribbon: only the page tabs show.</summary>
+        /// <summary>Folded ribbon: only the page tabs show. The tabs keep their height, cut off below the tab
+        /// row: Mono leaves a page it once sized to nothing unmapped when it is folded before the form shows.</summary>
         public bool Minimized
         {
             get { return minimized; }
@@ -129,6 +130,7 @@ namespace DevExpress.XtraBars.Ribbon
                 if (minimized == value) return;
                 if (value) expandedHeight = Height;
                 minimized = value;
+                tabs.Dock = value ? DockStyle.Top : DockStyle.Fill;
                 Height = value ? TabRowHeight() : expandedHeight;
             }
         }
