@@ -379,12 +379,14 @@ namespace DevExpress.XtraBars
                     if (combo.Sorted) items = items.OrderBy(o => Convert.ToString(o), StringComparer.CurrentCulture).ToArray();
                     cb.Items.AddRange(items);
                 }
-                // The value is shown by its text: an equal item, else an item with the same text, else the text.
+                // The value is shown by its text: an equal item, else an item with the same text, else the text
+                // (a DropDownList shows only its items, so there the value is listed after them).
                 int idx = -1;
                 if (editValue != null)
                 {
                     idx = cb.Items.IndexOf(editValue);
                     if (idx < 0) for (int i = 0; i < cb.Items.Count; i++) if (Convert.ToString(cb.Items[i]) == Convert.ToString(editValue)) { idx = i; break; }
+                    if (idx < 0 && cb.DropDownStyle == ComboBoxStyle.DropDownList) idx = cb.Items.Add(editValue);
                 }
                 cb.SelectedIndex = idx;
                 if (idx < 0 && cb.DropDownStyle == ComboBoxStyle.DropDown) cb.Text = Convert.ToString(editValue);
