@@ -456,12 +456,21 @@ namespace DevExpress.XtraBars
     {
         private readonly BarItemLinkCollection itemLinks = new BarItemLinkCollection();
         private readonly LinksInfo linksPersistInfo;
-        public PopupMenu() { linksPersistInfo = new LinksInfo(itemLinks); }
+        private DevExpress.XtraBars.Ribbon.RibbonControl ribbon;
+        public PopupMenu() { linksPersistInfo = new LinksInfo(itemLinks); itemLinks.Changed += (s, e) => RegisterItems(); }
         public PopupMenu(IContainer container) : this() { if (container != null) container.Add(this); }
         public BarItemLinkCollection ItemLinks { get { return itemLinks; } }
         public LinksInfo LinksPersistInfo { get { return linksPersistInfo; } }
-        public DevExpress.XtraBars.Ribbon.RibbonControl Ribbon { get; set; }
         public string Name { get; set; }
+
+        /// <summary>The ribbon the menu's items belong to: items linked in the menu are registered in its Items
+        /// (so their shortcuts work in the ribbon's form).</summary>
+        public DevExpress.XtraBars.Ribbon.RibbonControl Ribbon { get { return ribbon; } set { ribbon = value; RegisterItems(); } }
+
+        private void RegisterItems()
+        {
+            if (ribbon != null) foreach (var l in itemLinks) if (l.Item != null) ribbon.Items.Add(l.Item);
+        }
 
         /// <summary>A menu whose items are rebuilt from the links each time it opens.</summary>
         public ToolStripDropDown CreateDropDown()
