@@ -171,12 +171,21 @@ namespace DevExpress.XtraBars
             SyncView(v);
         }
 
+        /// <summary>Shows or hides a view. Mono lays the strip out again only for an item it has placed before,
+        /// so an item made available again is laid out through its owner.</summary>
+        protected void SyncAvailable(ToolStripItem v)
+        {
+            if (v.Available == IsShown) return;
+            v.Available = IsShown;
+            if (v.Owner != null) v.Owner.PerformLayout();
+        }
+
         protected virtual void SyncView(ToolStripItem v)
         {
             bool inMenu = v.Owner is ToolStripDropDown || v is ToolStripMenuItem;
             v.Text = caption;
             v.Enabled = enabled;
-            v.Available = IsShown;
+            SyncAvailable(v);
             v.ToolTipText = superTip != null ? superTip.ToText() : null;
             v.Alignment = alignment == BarItemLinkAlignment.Right ? ToolStripItemAlignment.Right : ToolStripItemAlignment.Left;
             if (!inMenu && largeGlyph != null)
@@ -354,7 +363,7 @@ namespace DevExpress.XtraBars
             try
             {
                 cb.Enabled = Enabled && !(edit != null && edit.ReadOnly);
-                cb.Available = IsShown;
+                SyncAvailable(cb);
                 cb.ToolTipText = SuperTip != null ? SuperTip.ToText() : null;
                 cb.Alignment = Alignment == BarItemLinkAlignment.Right ? ToolStripItemAlignment.Right : ToolStripItemAlignment.Left;
                 cb.AutoSize = false;
@@ -370,12 +379,14 @@ namespace DevExpress.XtraBars
                     if (combo.Sorted) items = items.OrderBy(o => Convert.ToString(o), StringComparer.CurrentCulture).ToArray();
                     cb.Items.AddRange(items);
                 }
-                // The value is shown by its text: an equal item, else an item with the same text, else the text.
+                // The value is shown by its text: an equal item, else an item with the same text, else the text
+                // (a DropDownList shows only its items, so there the value is listed after them).
                 int idx = -1;
                 if (editValue != null)
                 {
                     idx = cb.Items.IndexOf(editValue);
                     if (idx < 0) for (int i = 0; i < cb.Items.Count; i++) if (Convert.ToString(cb.Items[i]) == Convert.ToString(editValue)) { idx = i; break; }
+                    if (idx < 0 && cb.DropDownStyle == ComboBoxStyle.DropDownList) idx = cb.Items.Add(editValue);
                 }
                 cb.SelectedIndex = idx;
                 if (idx < 0 && cb.DropDownStyle == ComboBoxStyle.DropDown) cb.Text = Convert.ToString(editValue);
@@ -445,12 +456,21 @@ namespace DevExpress.XtraBars
     {
         private readonly BarItemLinkCollection itemLinks = new BarItemLinkCollection();
         private readonly LinksInfo linksPersistInfo;
-        public PopupMenu() { linksPersistInfo = new LinksInfo(itemLinks); }
+        private DevExpress.XtraBars.Ribbon.RibbonControl ribbon;
+        public PopupMenu() { linksPersistInfo = new LinksInfo(itemLinks); itemLinks.Changed += (s, e) => RegisterItems(); }
         public PopupMenu(IContainer container) : this() { if (container != null) container.Add(this); }
         public BarItemLinkCollection ItemLinks { get { return itemLinks; } }
         public LinksInfo LinksPersistInfo { get { return linksPersistInfo; } }
-        public DevExpress.XtraBars.Ribbon.RibbonControl Ribbon { get; set; }
         public string Name { get; set; }
+
+        /// <summary>The ribbon the menu's items belong to: items linked in the menu are registered in its Items
+        /// (so their shortcuts work in the ribbon's form).</summary>
+        public DevExpress.XtraBars.Ribbon.RibbonControl Ribbon { get { return ribbon; } set { ribbon = value; RegisterItems(); } }
+
+        private void RegisterItems()
+        {
+            if (ribbon != null) foreach (var l in itemLinks) if (l.Item != null) ribbon.Items.Add(l.Item);
+        }
 
         /// <summary>A menu whose items are rebuilt from the links each time it opens.</summary>
         public ToolStripDropDown CreateDropDown()
