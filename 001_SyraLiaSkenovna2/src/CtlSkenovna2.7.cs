@@ -656,13 +656,13 @@ namespace SyraLia.Skenovna2
                 }
                 if (MiniImage != null)
                 {
-                    this.MiniImage.Dispose();
+                    // MiniImage is still the last page's Thumbnail: only the reference is dropped.
                     MiniImage = null;
                 }
 
                 lsvThumbs.Clear();
                 lsvThumbs.Items.Clear();
-                // Images are disposed before the lists are cleared and memory is collected, so no
+                // Image is disposed before the lists are cleared and memory is collected, so no
                 // file stays locked by a bitmap.
                 ImageFiles = null;
                 imglstThumbs.Images.Clear();
