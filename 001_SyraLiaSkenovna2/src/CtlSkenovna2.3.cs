@@ -501,6 +501,7 @@ namespace SyraLia.Skenovna2
 
                     TDocument newdoc = Batch.ActiveDocument();
                     CurrentDocument = newdoc;
+                    ActiveDocument = newdoc;
                     ShowScanItemProperties(newdoc);
                     LoadImageToThumbnailList(newdoc);
 
