@@ -153,9 +153,6 @@ namespace SyraLia.Skenovna2
                     switch (((CtlSkenovna2.KeyImportType)Enum.Parse(typeof(CtlSkenovna2.KeyImportType), scImportDir.Import)))
                     {
                         case CtlSkenovna2.KeyImportType.IMG:
-                            // ".tiff" files are not matched by these patterns, unlike the
-                            // single-file check. A name can match more than one pattern and then
-                            // appear twice.
                             this.FilesInDirectory = TempFolderGetFiles(scImportDir.ImportWatchFolder, "*.jpg|*.tif|*.bmp|*.gif");
                             break;
                         case CtlSkenovna2.KeyImportType.PDF:
@@ -231,8 +228,8 @@ namespace SyraLia.Skenovna2
         }
 
         /// <summary>
-        /// Splits "*.jpg|*.tif" into separate GetFiles calls because GetFiles accepts only one
-        /// pattern per call. The results are concatenated in pattern order.
+        /// Splits "*.jpg|*.tif" into separate patterns, each matched against the folder's files.
+        /// The results are concatenated in pattern order.
         /// </summary>
         private string[] TempFolderGetFiles(string path, string searchPattern)
         {
@@ -241,7 +238,9 @@ namespace SyraLia.Skenovna2
 
             foreach (string pattern in patterns)
             {
-                files.AddRange(Directory.GetFiles(path, pattern));
+                // As on Windows, "*.tif" takes ".TIF" and ".tiff" too (Mono's GetFiles matches the
+                // pattern case-sensitively and exactly).
+                files.AddRange(Array.FindAll(Directory.GetFiles(path), f => Path.GetExtension(f).ToUpper().StartsWith(pattern.Substring(1).ToUpper())));
             }
             return files.ToArray();
         }
