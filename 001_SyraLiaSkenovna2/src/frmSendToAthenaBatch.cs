@@ -705,7 +705,10 @@ namespace SyraLia.Skenovna2
                             if (dgvSeznamDokumentu.Rows[i].Cells["ColumnPisemnostEC"].Value != null && ((string)dgvSeznamDokumentu.Rows[i].Cells["ColumnPisemnostEC"].Value).Trim() != "")
                             {
                                 currentDocument.EvidencniCislo = ((string)dgvSeznamDokumentu.Rows[i].Cells["ColumnPisemnostEC"].Value);
-                                currentDocument.ZpusobSkenovani = ((string)dgvSeznamDokumentu.Rows[i].Cells["ColumnZpusob"].Value);
+                                // Mono's combo cell keeps the shown text of a changed row where Windows keeps
+                                // the ValueMember, so the value is looked up in the data source.
+                                object zpusob = dgvSeznamDokumentu.Rows[i].Cells["ColumnZpusob"].Value;
+                                currentDocument.ZpusobSkenovani = (string)fZpusobDataSource.Find(z => z.Value.Equals(zpusob) || z.DisplayName.Equals(zpusob)).Value;
                             }
                             else
                             {
