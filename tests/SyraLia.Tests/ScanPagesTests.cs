@@ -193,6 +193,23 @@ namespace SyraLia.Tests
             Start();
         }
 
+        /// <summary>The profile's scanner watches <paramref name="folder"/> (made here).</summary>
+        void WatchFolder(string folder)
+        {
+            Directory.CreateDirectory(folder);
+            XmlDocument config = new XmlDocument();
+            config.Load(Path.Combine(binDir, "config.xml"));
+            config.SelectSingleNode("configdata/scanners/scanner/className").InnerText = "TScanImageWatchFolder";
+            config.SelectSingleNode("configdata/scanners/scanner/watchFolder").InnerText = folder;
+            config.Save(Path.Combine(binDir, "config.xml"));
+        }
+
+        /// <summary>Raises a control's event through its protected On… method, as Windows Forms does.</summary>
+        static void Raise(Control control, string on, EventArgs e)
+        {
+            control.GetType().GetMethod(on, BindingFlags.Instance | BindingFlags.NonPublic).Invoke(control, new object[] { e });
+        }
+
         [Fact]
         public void ImportOfTwoImagesAndATwoPagePdfGivesThePagesInOrder()
         {
@@ -222,6 +239,25 @@ namespace SyraLia.Tests
             Assert.Equal(new[] { "B_000000001", "B_000000002" }, Documents.Select(d => d.BarCode));
             Assert.Equal(new[] { 1, 2 }, Documents.Select(d => d.Children.Count));
             Assert.Equal(3.0, Math.Round(Ratio(((TPage)Documents[0].Children[0]).FilePath), 1));
+        }
+
+        [Fact]
+        public void DragOfAPageAfterAnotherDocumentIsRenamedKeepsEveryPageAndFile()
+        {
+            string[] files = { Image("1.jpg", 800, 600, "B_000000001"), Image("2.jpg", 300, 100), Image("3.jpg", 800, 600, "B_000000002"), Image("4.jpg", 100, 100), Image("5.jpg", 200, 100), Image("6.jpg", 100, 300) };
+            Separation();
+            Run("buttonScan_Click", ChooseFiles(files));
+            TreeView tree = (TreeView)Field("treeViewLayout");
+            TreeNode pages = tree.Nodes[0].Nodes[1];
+
+            Raise(tree, "OnAfterLabelEdit", new NodeLabelEditEventArgs(tree.Nodes[0].Nodes[0], "B_000000003"));   // the label typed
+            Raise(tree, "OnMouseDown", new MouseEventArgs(MouseButtons.Left, 1, pages.Nodes[2].Bounds.X + 5, pages.Nodes[2].Bounds.Y + 5, 0));
+            Point drop = tree.PointToScreen(new Point(pages.Nodes[0].Bounds.X + 5, pages.Nodes[0].Bounds.Y + 5));
+            Raise(tree, "OnDragDrop", new DragEventArgs(null, 0, drop.X, drop.Y, DragDropEffects.Move, DragDropEffects.Move));   // page 3 onto page 1
+
+            Assert.Equal("B_000000003", Documents[0].Name);
+            Assert.Equal(new[] { "001.jpg", "002.jpg", "003.jpg" }, Directory.GetFiles(Documents[1].Directory).Select(Path.GetFileName).OrderBy(f => f));
+            Assert.Equal(new[] { 1.0, 0.3, 2.0 }, Documents[1].Children.Cast<TPage>().Select(p => Math.Round(Ratio(p.FilePath), 1)));
         }
 
         [Fact]
@@ -289,6 +325,33 @@ namespace SyraLia.Tests
             Assert.Equal(new[] { "001.jpg", "002.jpg", "003.jpg" }, document.Children.Cast<TPage>().Select(p => p.FileName));
             TreeNode node = ((TreeView)Field("treeViewLayout")).Nodes[0].Nodes[name];
             Assert.Equal(3, node.Nodes.Count);
+        }
+
+        [Fact]
+        public void ACaptureAddingNoPageAfterARecoveryShowsNoError()
+        {
+            string folder = ImagesDir + "B_8" + DateTime.Now.ToString("HHmmssfff").Substring(0, 8);
+            Directory.CreateDirectory(folder);
+            File.Copy(Image("x1.jpg", 300, 100), folder + "\\001.jpg");
+            WatchFolder(Path.Combine(work, "empty"));
+            Start(d => Click(d, "Yes"));
+
+            Run("buttonScan_Click");   // watching an empty folder: no page, no message box
+            Run("buttonScan_Click");   // watching stops
+        }
+
+        [Fact]
+        public void WatchingTakesAnUpperCaseJpgAlreadyInTheFolder()
+        {
+            string folder = Path.Combine(work, "watch");
+            WatchFolder(folder);
+            File.Move(Image("w4.jpg", 300, 100), Path.Combine(folder, "W4.JPG"));
+            Start();
+
+            Run("buttonScan_Click");
+            Run("buttonScan_Click");   // watching stops
+
+            Assert.Equal(3.0, Math.Round(Ratio(((TPage)Documents.Single().Children.Single()).FilePath), 1));
         }
     }
 }
