@@ -242,6 +242,34 @@ namespace SyraLia.Tests
         }
 
         [Fact]
+        public void F4BatchRowWithAChangedZpusobIsStoredWithItsValue()
+        {
+            XmlDocument config = Config();
+            Set(config, "configdata/releases/release[@key='Athena']/setPisemnostEC", "1");
+            config.Save(configFile);
+            Scans("B_000000001", "B_000000002");
+            answers = new Dictionary<string, Action<Form>>
+            {
+                { "frmSendToAthenaBatch", f =>
+                    {
+                        DataGridView grid = Find<DataGridView>(f, "dgvSeznamDokumentu");
+                        DataGridViewRow row = grid.Rows.Cast<DataGridViewRow>().Single(r => (string)r.Cells["ColumnBarCode"].Value == "B_000000002");
+                        int column = grid.Columns["ColumnZpusob"].Index;
+                        Click(grid, column, row.Index);
+                        Click(grid, column, row.Index);   // the second click opens the cell's combo box
+                        ComboBox combo = (ComboBox)grid.EditingControl;
+                        combo.SelectedIndex = combo.FindStringExact("Přiskenování");
+                        Click(grid, grid.Columns["ColumnObsah"].Index, row.Index);
+                        Find<Button>(f, "btn_OK").PerformClick();
+                    } },
+                { "frmConfirmSentToAthena", f => Find<Button>(f, "btnOK").PerformClick() },
+            };
+            Drive(() => Press("Uložit"));
+
+            Assert.Equal(new[] { "KDoskenovani", "Skenovana" }, Stored().Select(d => (string)d.Attribute("ZpusobSkenovani")).OrderBy(z => z));
+        }
+
+        [Fact]
         public void F4RefusesAFileOverTheServersSizeLimitAndKeepsTheScansWhenCancelled()
         {
             XDocument athena = XDocument.Load(Path.Combine(data, "athena.xml"));
