@@ -144,11 +144,12 @@ Public Class rfMain
         splash.Status = ""
 
         ' Length counts every plug-in, allowed or not. With exactly one, it is opened at once and
-        ' the module page is hidden; if it fails to load, the window closes.
+        ' an embedded module's pages replace the module page; after a dialog module the module page
+        ' stays, so the dialog can be opened again. If it fails to load, the window closes.
         If plugins.ModulesPlugins.Length = 1 Then
             Try
                 LoadModule(plugins.ModulesPlugins(0))
-                rpModuly.Visible = False
+                rpModuly.Visible = ActiveModuleInfo Is Nothing
             Catch ex As Exception
                 Me.Close()
             End Try
@@ -164,6 +165,12 @@ Public Class rfMain
             Me.Cursor = Cursors.WaitCursor
             Try
                 LoadModule(mp)
+                ' A dialog module's item is unchecked again once its dialog closes, so the next click
+                ' opens the dialog again.
+                If TypeOf mp.GetModuleInfos(0).Module Is IDialogModule Then
+                    bbi.AllowAllUp = True
+                    bbi.Checked = False
+                End If
             Catch ex As Exception
                 ' Plug-in items share GroupIndex 1, so a checked one cannot be unchecked by the
                 ' group alone; AllowAllUp lets it go back to unchecked, and disabling it stops the

@@ -97,6 +97,35 @@ Public Class HostTests
     End Sub
 
     <Fact>
+    Public Sub RfMain_DialogModuleOpensOnEachClick()
+        ' Closes each test plug-in dialog that comes up, counting them; the answer is given on every
+        ' tick, as the dialog may reset it while it is being shown.
+        Dim opened As New HashSet(Of Form)
+        Dim timer As New Timer With {.Interval = 100}
+        AddHandler timer.Tick, Sub()
+                                   For Each dlg As Form In Application.OpenForms.OfType(Of frmPluginTest).Where(Function(f) f.Visible).ToList
+                                       opened.Add(dlg)
+                                       dlg.DialogResult = DialogResult.Cancel
+                                   Next
+                               End Sub
+        timer.Start()
+        WithSources(SourcesXml(Reader, Loader, "<Plugin assembly='SyraLiaBase.dll' class='SyraLia.TestPlugin'/>"),
+                    Sub()
+                        ' The only modules plug-in is a dialog: it opens at once, and page "Moduly" stays.
+                        Dim form As New rfMain
+                        form.Show()
+                        Assert.Equal(1, opened.Count)
+                        Assert.True(form.Ribbon.Pages(0).Visible)
+                        Dim item = form.Ribbon.Pages(0).Groups(0).ItemLinks(0).Item
+                        item.PerformClick()
+                        item.PerformClick()
+                        Assert.Equal(3, opened.Count)
+                        form.Close()
+                    End Sub)
+        timer.Dispose()
+    End Sub
+
+    <Fact>
     Public Sub LogPlugin_WritesUnderTheLogSettings()
         Dim key As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.CreateSubKey(LogPlugin.SetupRegKey)
         Dim names As String() = {"PouzivatLogovani", "LogSeverity", "LogMaximalSize", "PocetLogSouboru"}
