@@ -76,7 +76,8 @@ Public Class frmViewLog
         ' Only the file on screen is protected; OverwritePrompt is False, so any other existing
         ' file is replaced without asking.
         If SaveFileDialogLog.FileName <> fOpenFile Then
-          rtbFile.SaveFile(SaveFileDialogLog.FileName, RichTextBoxStreamType.PlainText)
+          ' Written as UTF-8, as the log file is; SaveFile's PlainText writes ASCII under Mono.
+          File.WriteAllText(SaveFileDialogLog.FileName, rtbFile.Text)
           ' The saved copy becomes the open file, which re-enables opening the current log.
           OpenFile = SaveFileDialogLog.FileName
         Else
