@@ -190,6 +190,10 @@ namespace SyraLia.Skenovna2
                     xmlConfig.ReloadConfig();
                     UpdateProfileCombo();
                 }
+                // Restarted here, once the dialog's own loop has ended: under Mono, a restart from
+                // inside that loop leaves the program's main loop running.
+                if (frm.fRestartAfterClose)
+                    Application.Restart();
             }
             catch (Exception ex)
             {
@@ -219,6 +223,10 @@ namespace SyraLia.Skenovna2
                     xmlConfig.ReloadConfig();
                     UpdateProfileCombo();
                 }
+                // Restarted here, once the dialog's own loop has ended: under Mono, a restart from
+                // inside that loop leaves the program's main loop running.
+                if (frm.fRestartAfterClose)
+                    Application.Restart();
             }
             catch (Exception ex)
             {

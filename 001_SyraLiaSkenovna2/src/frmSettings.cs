@@ -33,6 +33,10 @@ namespace SyraLia.Skenovna2
     /// </summary>
     private CtlSkenovna2.ProfileAkce Akce;
     private TabPage SelectedTabPage = null;
+    /// <summary>
+    /// Set when the user chose to restart on closing; the caller restarts once ShowDialog has returned.
+    /// </summary>
+    public bool fRestartAfterClose;
 
     private IContainer components;
     private Panel panSeznam;
@@ -146,7 +150,7 @@ namespace SyraLia.Skenovna2
             // repeat.
             Administration.fChangeExpressionAfterRestart = false;
             ucHotKeys.fChangeExpressionAfterRestart = false;
-            Application.Restart();
+            fRestartAfterClose = true;
           }
         }
       }

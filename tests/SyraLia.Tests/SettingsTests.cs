@@ -288,6 +288,102 @@ namespace SyraLia.Tests
             Assert.False(SyraLiaBootPluginLoader.LogPlugin.IsLogged(Logging.LogSeverity.SOAP));
         }
 
+        /// <summary>
+        /// SyraLia started as a program (mono SyraLia.Tests.exe MARKER), behind the licence line. In the first run the
+        /// driver opens the module, changes the barcode mask in "Upravit profil" and answers Yes to the restart
+        /// question; in the run that the restart starts, it notes that the window is shown and ends. Each step is
+        /// written to the marker file.
+        /// </summary>
+        public static class RestartRun
+        {
+            [STAThread]
+            public static int Main(string[] args)
+            {
+                bool restarted = File.ReadAllText(args[0]).Length > 0;
+                File.AppendAllText(args[0], "started\n");
+                Aspose.LicenseStandIn.Accept = true;
+                new System.Threading.Thread(() => Drive(args[0], restarted)) { IsBackground = true }.Start();
+                typeof(SyraLia.rfMain).Assembly.EntryPoint.Invoke(null, null);
+                return 0;
+            }
+
+            static T Wait<T>(Func<T> find) where T : class
+            {
+                for (int i = 0; i < 600; i++, System.Threading.Thread.Sleep(100))
+                {
+                    try { T found = find(); if (found != null) return found; }
+                    catch (InvalidOperationException) { } // the form list changed while it was read
+                }
+                throw new TimeoutException();
+            }
+
+            static T Visible<T>() where T : Form
+            {
+                return Wait(() => Application.OpenForms.OfType<T>().FirstOrDefault(f => f.Visible));
+            }
+
+            static void Drive(string marker, bool restarted)
+            {
+                try
+                {
+                    SyraLia.rfMain main = Visible<SyraLia.rfMain>();
+                    if (restarted)
+                    {
+                        File.AppendAllText(marker, "shown\n");
+                        Environment.Exit(0);
+                    }
+                    // Moduly → Skenovna2, once rfMain's Load has listed the plug-ins.
+                    var item = Wait(() => main.Ribbon.Pages[0].Groups[0].ItemLinks.FirstOrDefault(l => l.Item.Tag is global::Skenovna2));
+                    main.Invoke((Action)(() => item.Item.PerformClick()));
+                    CtlSkenovna2 ctl = Wait(() => (CtlSkenovna2)main.Invoke((Func<CtlSkenovna2>)(() => Find(main))));
+                    main.BeginInvoke((Action)(() => Click(ctl, "buttonEditProfile_Click")));
+                    frmSettings frm = Visible<frmSettings>();
+                    frm.Invoke((Action)(() =>
+                    {
+                        Page(frm, "rb5_Administration");
+                        ((Control)Get(Get(frm, "Administration"), "txtBarCodeMask")).Text = "C_######";
+                    }));
+                    frm.BeginInvoke((Action)(() => Click(frm, "btnOK_Click")));
+                    Form box = Wait(() => Application.OpenForms.Cast<Form>().FirstOrDefault(f => f.Visible && f.Modal && !(f is frmSettings)));
+                    File.AppendAllText(marker, "asked " + box.Text + "\n");
+                    System.Threading.Thread.Sleep(300);
+                    box.Invoke((Action)(() => box.DialogResult = DialogResult.Yes));
+                }
+                catch (Exception ex)
+                {
+                    File.AppendAllText(marker, ex + "\n");
+                    Environment.Exit(1);
+                }
+            }
+
+            static CtlSkenovna2 Find(Control c)
+            {
+                return c as CtlSkenovna2 ?? c.Controls.Cast<Control>().Select(Find).FirstOrDefault(f => f != null);
+            }
+        }
+
+        [Fact]
+        public void YesOnTheRestartQuestionEndsThisSyraLiaAndStartsANewOne()
+        {
+            string marker = Path.GetTempFileName();
+            Process first = Process.Start(new ProcessStartInfo("mono", "\"" + typeof(RestartRun).Assembly.Location + "\" \"" + marker + "\"")
+            {
+                UseShellExecute = false,
+                WorkingDirectory = binDir
+            });
+            bool ended = first.WaitForExit(60000);
+            if (!ended) first.Kill();
+            for (Stopwatch clock = Stopwatch.StartNew(); !File.ReadAllText(marker).Contains("shown") && clock.Elapsed.TotalSeconds < 60; )
+                System.Threading.Thread.Sleep(200);
+            string log = File.ReadAllText(marker);
+            File.Delete(marker);
+
+            Assert.Contains("asked Informace", log);
+            Assert.True(ended, "the first SyraLia still runs after Yes: " + log);
+            Assert.EndsWith("started\nshown\n", log);
+            Assert.Equal("C_######", Text("configdata/settings/barcodemask"));
+        }
+
         [Fact]
         public void UpgradeOfAnOldConfigAddsWhatItLacks()
         {
