@@ -73,11 +73,13 @@ namespace SyraLia.Skenovna2
             // pocetStran is the 1-based number of the chunk's first page; pdfNumber counts chunks.
             Int32 convertedVel = 0, pocetStran = 1, pdfNumber = 1;
             string LastPDF = filesNameList[filesNameList.Count - 1];
+            List<Aspose.Pdf.Document> openedDocuments = new List<Aspose.Pdf.Document>();
             foreach (string PDF in filesNameList)
             {
                 pb_Status.performStep();
                 lbl_detailedInfo.setText("Stránka " + filesNameList.IndexOf(PDF) + " z " + filesNameList.Count);
                 Aspose.Pdf.Document pageToConvert = new Aspose.Pdf.Document(PDF);
+                openedDocuments.Add(pageToConvert);
                 // The size is read from disk; a file above Int32.MaxValue bytes wraps when cast.
                 Int32 pageSize = (Int32)new System.IO.FileInfo(PDF).Length;
                 if (convertedDocument.Pages.Count > 0)
@@ -140,6 +142,10 @@ namespace SyraLia.Skenovna2
             }
             // Source files are deleted only after every save; an exception before this point
             // leaves them on disk.
+            foreach (Aspose.Pdf.Document openedDocument in openedDocuments)
+            {
+                openedDocument.Dispose();
+            }
             foreach (string path in filesNameList)
             {
                 System.IO.File.Delete(path);
@@ -272,7 +278,7 @@ namespace SyraLia.Skenovna2
 
             MemoryStream MemStream = new MemoryStream();
             TiffDevice TiffDevice = new TiffDevice(Resolution, TiffSettings);
-            TiffDevice.Process(fPDFDocument, 1, 1, MemStream);
+            TiffDevice.Process(fPDFDocument, PageNo, PageNo, MemStream);
             return new Bitmap(MemStream);
         }
     }
