@@ -381,10 +381,9 @@ namespace SyraLia.Skenovna2
                     item.Value = entry.Value;
                     item.DisplayName = entry.Value.Name;                    
                     
-                    // A null ShortKey throws on Trim, which is caught below and makes the method
-                    // return null.
+                    // A null or empty ShortKey leaves the item without a shortcut.
                     string shortkey = ((ProfileConfig)entry.Value).ShortKey;
-                        if (shortkey.Trim() != "")
+                        if (shortkey != null && shortkey.Trim() != "")
                         {
                             KeysConverter kc = new KeysConverter();
 
