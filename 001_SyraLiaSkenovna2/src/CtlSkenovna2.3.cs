@@ -469,7 +469,10 @@ namespace SyraLia.Skenovna2
                             img.LoadImage(Path.Combine(doc.Directory, scn.FileName));
                             // The thumbnail is a fixed 320x320 size, and a black frame is drawn
                             // inset by 2 pixels.
-                            MiniImage = img.CreateBitmap().GetThumbnailImage(320, 320, null, System.IntPtr.Zero);
+                            using (var fullBitmap = img.CreateBitmap())
+                            {
+                                MiniImage = fullBitmap.GetThumbnailImage(320, 320, null, System.IntPtr.Zero);
+                            }
 
                             using (Graphics g = Graphics.FromImage(MiniImage))
                             {
@@ -646,10 +649,14 @@ namespace SyraLia.Skenovna2
                     }
 
                     // Retries until the rename succeeds, releasing thumbnails and waiting for the
-                    // file between attempts. If RenameFile keeps returning false for a reason
-                    // other than a lock, this loop never exits.
+                    // file between attempts. If the target already exists, nothing is moved and
+                    // "" is returned.
                     while (!RenameFile(oldfile, newfile))
                     {
+                        if (File.Exists(newfile))
+                        {
+                            return "";
+                        }
                         GC.Collect();
                         ClearThumbnails();
                         WaitForFile(oldfile);
@@ -721,14 +728,17 @@ namespace SyraLia.Skenovna2
                         lsvThumbs.Items.Remove(itm);
                         Application.DoEvents();
                         // The file is deleted after the page is removed from the model and UI.
-                        // Deletion is retried until it succeeds, releasing the cached Image each
-                        // time.
+                        // Deletion is retried while there is a cached Image to release.
                         while (!Delete(Path.Combine(document.Directory, itm.Name)))
                         {
                             if (Image != null)
                             {
                                 Image.Dispose();
                                 Image = null;
+                            }
+                            else
+                            {
+                                break;
                             }
                         }
                     }
