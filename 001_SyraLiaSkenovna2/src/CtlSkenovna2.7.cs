@@ -408,14 +408,14 @@ namespace SyraLia.Skenovna2
 
                         if (File.Exists(Path.Combine(CurrentDocument.Directory, page.FileName)))
                         {
-                            // The delete is repeated until it succeeds, waiting on the file and
-                            // collecting garbage between tries so that image handles holding the
-                            // file are released; a file that stays locked keeps this loop running.
-                            while (this.Delete(Path.Combine(CurrentDocument.Directory, page.FileName)) == false)
+                            // If the delete fails, it waits on the file and collects garbage so
+                            // that image handles holding the file are released, then tries once more.
+                            if (this.Delete(Path.Combine(CurrentDocument.Directory, page.FileName)) == false)
                             {
                                 Utils.LogWrite("Je voláno mazání " + page.FilePath, "CtlSkenovna2.deleteItem_Click", Logging.LogSeverity.Info);
                                 this.WaitForFile(page.FilePath);
                                 this.Collect();
+                                this.Delete(Path.Combine(CurrentDocument.Directory, page.FileName));
                             }
                         }
                     }
@@ -493,15 +493,15 @@ namespace SyraLia.Skenovna2
                         // item before the file is deleted.
                         System.Windows.Forms.Application.DoEvents();
 
-                        // This retries until the file is gone; it only releases Image between
-                        // tries, so it can spin if something else holds the file.
-                        while (Delete(Path.Combine(this.CurrentDocument.Directory, page.FileName)) == false)
+                        // If the delete fails, Image is released and the delete is tried once more.
+                        if (Delete(Path.Combine(this.CurrentDocument.Directory, page.FileName)) == false)
                         {
                             if (Image != null)
                             {
                                 Image.Dispose();
                                 Image = null;
                             }          
+                            Delete(Path.Combine(this.CurrentDocument.Directory, page.FileName));
                         }
                     }
                     // Remaining pages are renumbered before the tree and thumbnails are rebuilt
