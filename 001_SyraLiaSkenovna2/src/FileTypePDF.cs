@@ -38,6 +38,7 @@ namespace SyraLia.Skenovna2
                     // must be under 2 GB.
                     byte[] buffer = new byte[fs1.Length];
                     IntPtr hMemBuffer = Marshal.AllocHGlobal(buffer.Length);
+                    hMem = hMemBuffer;
                     fs1.Read(buffer, 0, (int)fs1.Length);
                     Marshal.Copy(buffer, 0, hMemBuffer, (int)fs1.Length);
 
@@ -53,9 +54,12 @@ namespace SyraLia.Skenovna2
             }
             finally
             {
-                Marshal.FreeHGlobal(hMem);
-                Marshal.FreeCoTaskMem(hMem);
-                hMem = IntPtr.Zero;
+                // The buffer must stay valid while the document is open; ClosePdf frees it.
+                if (fDocument == 0 && hMem != IntPtr.Zero)
+                {
+                    Marshal.FreeHGlobal(hMem);
+                    hMem = IntPtr.Zero;
+                }
                 // Collect, wait for finalizers, then collect again so objects released by
                 // finalizers are reclaimed too.
                 GC.Collect();
@@ -165,6 +169,11 @@ namespace SyraLia.Skenovna2
             {
                 // Closes a loaded PDF document.
                 FPDFView.FPDF_CloseDocument(fDocument);
+                if (hMem != IntPtr.Zero)
+                {
+                    Marshal.FreeHGlobal(hMem);
+                    hMem = IntPtr.Zero;
+                }
                 GC.WaitForPendingFinalizers();
                 GC.Collect();
             }
