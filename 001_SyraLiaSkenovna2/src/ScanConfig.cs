@@ -146,8 +146,12 @@ namespace SyraLia.Skenovna2
         {
             string className = node.SelectSingleNode(CLASSNAMENODE).InnerText;
             IScan scaner = ConstructScaner(className, scs);
-            // ConstructScaner returns null for an unknown class, and this line then throws
-            // NullReferenceException.
+            // ConstructScaner returns null for an unknown class, and null is then returned as it is.
+            if (scaner == null)
+            {
+                return null;
+            }
+
             scaner.Key = ((XmlElement)node).GetAttribute("key");
             scaner.DisplayName = ((XmlElement)node).GetAttribute("name");
             
