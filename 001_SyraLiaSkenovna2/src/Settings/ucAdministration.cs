@@ -22,6 +22,7 @@ namespace SyraLia.Skenovna2.Settings
         private string LogDirectory;
         private IRelease release;
         public string sentToAthenaValue;
+        private bool fInitialized;
 
         private System.ComponentModel.IContainer components = null;
         private System.Windows.Forms.Label lbl_SoapURL;
@@ -50,6 +51,7 @@ namespace SyraLia.Skenovna2.Settings
 
         public void InitControl(ConfigManager xmlConfig)
         {
+            fInitialized = false;
             try
             {
                 Settings = xmlConfig;
@@ -104,6 +106,7 @@ namespace SyraLia.Skenovna2.Settings
                 uc_LogAdmin.JeAktivniPocetSouboru = Utils.IsUserAdministrator();
                 uc_LogAdmin.JeAktivniMaximalniVelikost = Utils.IsUserAdministrator();
                 gc_Authentication.Enabled = Utils.IsUserAdministrator();
+                fInitialized = true;
             }
             catch (Exception exc)
             {
@@ -119,7 +122,7 @@ namespace SyraLia.Skenovna2.Settings
         {
             try
             {
-                if (Utils.IsUserAdministrator())
+                if (Utils.IsUserAdministrator() && fInitialized)
                 {
 
                     // Runs before the assignments below, so the stored "0"/"1" is compared with
