@@ -288,6 +288,24 @@ namespace SyraLia.Tests
             Assert.False(SyraLiaBootPluginLoader.LogPlugin.IsLogged(Logging.LogSeverity.SOAP));
         }
 
+        [Fact]
+        public void AButtonSavedWithoutAHotKeyShowsNoneAndEveryButtonCanStillBeSetToNone()
+        {
+            // "Není" is saved as "0".
+            XmlDocument config = Load();
+            config.SelectSingleNode("//button[@name='btnClearAll']/@hotkey").Value = "0";
+            config.Save(configPath);
+            Open();
+            Drive(() => Click(ctl, "buttonEditProfile_Click"), frm =>
+            {
+                DataGridView grid = (DataGridView)Get(Get(frm, "ucHotKeys"), "dgvHotKeys");
+                foreach (DataGridViewRow row in grid.Rows)
+                    Assert.Contains((List<DictionaryComboItem>)((DataGridViewComboBoxCell)row.Cells["ColumnHotKey"]).DataSource, i => i.DisplayName == "Není");
+                Assert.Equal(0, grid.Rows.Cast<DataGridViewRow>().Single(r => (string)r.Cells["ColumnName"].Value == "btnClearAll").Cells["ColumnHotKey"].Value);
+                return DialogResult.Cancel;
+            });
+        }
+
         /// <summary>
         /// SyraLia started as a program (mono SyraLia.Tests.exe MARKER), behind the licence line. In the first run the
         /// driver opens the module, changes the barcode mask in "Upravit profil" and answers Yes to the restart

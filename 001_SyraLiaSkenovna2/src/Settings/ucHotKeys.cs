@@ -63,7 +63,7 @@ namespace SyraLia.Skenovna2.Settings
                     {
                         if (currentHotKey == di.Value.ToString())
                         {
-                            cbHotKeys.Value = currentHotKey;
+                            cbHotKeys.Value = di.Value;
                             break;
                         }
                     }
@@ -146,7 +146,7 @@ namespace SyraLia.Skenovna2.Settings
                 {
                     // The row's own key is kept even though it is in UsedHotKeys, so the combo can
                     // still show the current assignment.
-                    if (UsedHotKeys.Contains(di.Value.ToString()) && CurrentHotKey != di.Value.ToString())
+                    if (UsedHotKeys.Contains(di.Value.ToString()) && CurrentHotKey != di.Value.ToString() && di.Value.ToString() != "0")
                         ds.Remove(di);
                 }
                 return ds;
