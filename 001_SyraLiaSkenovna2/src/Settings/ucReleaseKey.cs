@@ -383,7 +383,10 @@ namespace SyraLia.Skenovna2.Settings
             {
                 Utils.LogWrite(ex.Message, "ucRelease.btnDelete_Click");
             }
-            Utils.EndWork();
+            finally
+            {
+                Utils.EndWork();
+            }
         }
 
         //--- pokud se smaze release, je treba do profilu nastavit take novy release
