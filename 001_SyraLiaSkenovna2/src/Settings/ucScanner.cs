@@ -170,7 +170,7 @@ namespace SyraLia.Skenovna2.Settings
 								{
 									if (Scanner.Source.Trim() == ((string)this.cmbSource.Items[i]))
 									{
-										this.cmbSource.SelectedItem = Scanner.Source;
+										this.cmbSource.SelectedItem = this.cmbSource.Items[i];
 										break;
 									}
 									else
