@@ -422,7 +422,10 @@ namespace SyraLia.Skenovna2.Settings
             {
                 Utils.LogWrite(ex.Message, _cMyClass + System.Reflection.MethodInfo.GetCurrentMethod().Name);
             }
-            Utils.EndWork();
+            finally
+            {
+                Utils.EndWork();
+            }
         }
         /// <summary>
         /// Dojde ke změně klíče separátoru v profilech
