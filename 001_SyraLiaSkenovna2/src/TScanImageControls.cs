@@ -146,6 +146,7 @@ namespace SyraLia.Skenovna2
                 // profile changes take effect without rebuilding this object.
                 scanner = CtlSkenovna2.Scanner; separator = CtlSkenovna2.Separator;
                 axKScan = frmComponents.AxKScan;
+                axKImgp = frmComponents.AxKImgp;
                 if (axKScan.DeviceAlias == "" || axKScan.DeviceAlias == null)
                 {
                     MessageBox.Show("Scanner není nastaven! Prosím, upravte nastavení profilu nebo kontaktujte administrátora!", "Chyba skenování", MessageBoxButtons.OK, MessageBoxIcon.Error);
@@ -159,6 +160,7 @@ namespace SyraLia.Skenovna2
                 {
                     new frmComponents(scanner);
                     axKScan = frmComponents.AxKScan;
+                    axKImgp = frmComponents.AxKImgp;
                     Utils.LogWrite("Skener [" + axKScan.DeviceAlias + "] připraven k skenováni!", _cMyClass + "Scan", Logging.LogSeverity.Info);
                 }
 
@@ -180,6 +182,7 @@ namespace SyraLia.Skenovna2
             catch (Exception ex)
             {
                 Utils.LogWrite(ex.Message, _cMyClass + "Scan");
+                RemoveScanEventHandler();
                 return false;
             }
         }
@@ -261,6 +264,7 @@ namespace SyraLia.Skenovna2
                     // Counter first, then name. The third page with the "TIF" extension becomes
                     // "003.tif" in the temp folder.
                     this.PageCount += 1;
+                    IsBlankPage = false;
 
                     AxKScanFileName = Path.Combine(this.strTempImageFolder,
                                      string.Format("{0:000}", this.PageCount) + "." + this.axKScan.IOStgFltExt.ToLower());
@@ -299,6 +303,7 @@ namespace SyraLia.Skenovna2
                         // The device then saves the page to whatever path the host left in
                         // page.FilePath.
                         axKScan.PEFileName = page.FilePath;
+                        AxKScanFileName = page.FilePath;
 
                         IsBlankPage = false;
                         Thread.Sleep(1);
