@@ -165,15 +165,15 @@ namespace SyraLia.Skenovna2
                 }
                 #endregion
 
-                // Files are deleted only after the dialog closes, whether it was confirmed or
-                // cancelled.
+                // Files are deleted only after the dialog closes and only when it was confirmed.
                 if (FilesInDirectory != null && FilesInDirectory.Length > 0)
                 {
                     this.ImageManager = new frmImageManager(FilesInDirectory);
                     ImageManager.OnPageAdd += new PageAddEventHandler(pageAdd);
                     ImageManager.OnPageDone += new PageDoneEventHandler(pageDone);
 
-                    if (ImageManager.ShowDialog() == DialogResult.OK)
+                    bool imported = ImageManager.ShowDialog() == DialogResult.OK;
+                    if (imported)
                     {
                         Utils.LogWrite("--> Import adresáře úspěšně dokončen! Celkový čas: [" + Convert.ToString(Convert.ToInt32(DateTime.Now.Subtract(dtStart).TotalMilliseconds)) + " ms]", _cMyClass + "Scan", Logging.LogSeverity.Info);
                     }
@@ -183,7 +183,7 @@ namespace SyraLia.Skenovna2
                     }
 
                     // Smazat soubor?
-                    if (scImportDir.ImportDeleteFile == "1")
+                    if (imported && scImportDir.ImportDeleteFile == "1")
                     {
                         foreach (string file in FilesInDirectory)
                         {
@@ -198,11 +198,16 @@ namespace SyraLia.Skenovna2
                                     ImageManager.Dispose();
                                     ImageManager = null;
                                 }
+                                if (FileAccessDenied(file))
+                                    break;
                                 WaitForFile(file);
                                 Collect();
                                 GC.Collect();
                             }
-                            Utils.LogWrite(string.Format("Soubor: {0} byl úspěšně smazán", file), _cMyClass + "Scan", Logging.LogSeverity.Info);
+                            if (!File.Exists(file))
+                                Utils.LogWrite(string.Format("Soubor: {0} byl úspěšně smazán", file), _cMyClass + "Scan", Logging.LogSeverity.Info);
+                            else
+                                Utils.LogWrite(string.Format("Soubor: {0} nelze smazat", file), _cMyClass + "Scan");
                         }
                     }
                     return true;
@@ -243,6 +248,23 @@ namespace SyraLia.Skenovna2
                 files.AddRange(Array.FindAll(Directory.GetFiles(path), f => Path.GetExtension(f).ToUpper().StartsWith(pattern.Substring(1).ToUpper())));
             }
             return files.ToArray();
+        }
+
+        private bool FileAccessDenied(string fileName)
+        {
+            try
+            {
+                using (FileStream fs = new FileStream(fileName, FileMode.Open, FileAccess.ReadWrite)) { }
+                return false;
+            }
+            catch (UnauthorizedAccessException)
+            {
+                return true;
+            }
+            catch
+            {
+                return false;
+            }
         }
 
         private bool DeleteFileAfterImport(string deletefile)

@@ -369,5 +369,24 @@ namespace SyraLia.Tests
 
             Assert.Equal(3.0, Math.Round(Ratio(((TPage)Documents.Single().Children.Single()).FilePath), 1));
         }
+
+        [Fact]
+        public void WithDeleteAfterImportAFileThatFailsToImportStaysInTheFolder()
+        {
+            string folder = Path.Combine(work, "watch");
+            WatchFolder(folder);
+            XmlDocument config = new XmlDocument();
+            config.Load(Path.Combine(binDir, "config.xml"));
+            config.SelectSingleNode("configdata/scanners/scanner/deleteFile").InnerText = "1";
+            config.Save(Path.Combine(binDir, "config.xml"));
+            string damaged = Path.Combine(folder, "w5.jpg");
+            File.WriteAllText(damaged, "no image");
+            Start();
+
+            Run("buttonScan_Click");
+            Run("buttonScan_Click");   // watching stops
+
+            Assert.True(File.Exists(damaged));
+        }
     }
 }
