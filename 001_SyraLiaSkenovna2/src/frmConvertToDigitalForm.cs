@@ -172,6 +172,7 @@ namespace SyraLia.Skenovna2
 			catch (Exception ex)
 			{
 				Utils.LogWrite(ex.Message, _cMyClass + "frmSendToAthena_Load");
+				fResult = ex.Message;
 				IsDocGenerationDone = true;
 			}
 		}
