@@ -720,11 +720,11 @@ namespace SyraLia.Skenovna2
                         }
 
                         if (dgvSeznamDokumentu.Rows[i].Cells["ColumnObsah"].Value != null)
-                            currentDocument.Obsah = (string)dgvSeznamDokumentu.Rows[i].Cells["ColumnObsah"].Value;
+                            currentDocument.Obsah = Convert.ToString(dgvSeznamDokumentu.Rows[i].Cells["ColumnObsah"].Value);
 
                         // A missing sheet count stops the batch at this row and opens the cell for
                         // editing. Rows before it have already been sent.
-                        if (dgvSeznamDokumentu.Rows[i].Cells["ColumnPocetListu"].Value != null)
+                        if (dgvSeznamDokumentu.Rows[i].Cells["ColumnPocetListu"].Value != null && !(dgvSeznamDokumentu.Rows[i].Cells["ColumnPocetListu"].Value is DBNull))
                         {
                             currentDocument.PocetListu = (string)dgvSeznamDokumentu.Rows[i].Cells["ColumnPocetListu"].Value;
                         }
