@@ -1116,7 +1116,10 @@ namespace SyraLia.Skenovna2.Settings
 			{
 				Utils.LogWrite(ex.Message, _cMyClass + "btnDelete_Click");
 			}
-			Utils.EndWork();
+			finally
+			{
+				Utils.EndWork();
+			}
 		}
  
 		/// <summary>
