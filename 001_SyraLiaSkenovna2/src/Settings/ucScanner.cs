@@ -170,7 +170,7 @@ namespace SyraLia.Skenovna2.Settings
 								{
 									if (Scanner.Source.Trim() == ((string)this.cmbSource.Items[i]))
 									{
-										this.cmbSource.SelectedItem = Scanner.Source;
+										this.cmbSource.SelectedItem = this.cmbSource.Items[i];
 										break;
 									}
 									else
@@ -1116,7 +1116,10 @@ namespace SyraLia.Skenovna2.Settings
 			{
 				Utils.LogWrite(ex.Message, _cMyClass + "btnDelete_Click");
 			}
-			Utils.EndWork();
+			finally
+			{
+				Utils.EndWork();
+			}
 		}
  
 		/// <summary>
