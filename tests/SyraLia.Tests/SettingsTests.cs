@@ -13,7 +13,7 @@ using Xunit;
 namespace SyraLia.Tests
 {
     /// <summary>
-    /// The scanning module's settings (issue 8): frmSettings opened from the control's ribbon handlers, the
+    /// The scanning module's settings: frmSettings opened from the control's ribbon handlers, the
     /// profile menu, the config upgrade at start and the log settings in the registry. Run as root, the module
     /// takes the administrator's path: its config is config.xml beside the assembly.
     /// </summary>
