@@ -30,17 +30,15 @@ namespace KViewLib {
             /// </summary>
             private void Init()
             {
-                IConnectionPoint tmp = null;
-                // These 16 bytes are the interface ID requested from the container. Under COM
+                IConnectionPoint connectionPoint = null;
+                // The interface ID of _DKViewEvents is requested from the container. Under COM
                 // rules, a sink passed to Advise on the returned point must implement the
                 // interface with this ID.
-                Guid eventsGuid = new Guid(new byte[] {
-                    162, 197, 14, 158, 253, 35, 207, 17,
-                    175, 190, 0, 170, 0, 107, 119, 203 });
+                Guid eventsGuid = typeof(_DKViewEvents).GUID;
                 // A failing HRESULT from this call surfaces as an exception before either field is
                 // set. The lock is then released, and the next add tries Init again.
-                m_ConnectionPointContainer.FindConnectionPoint(ref eventsGuid, out tmp);
-                m_ConnectionPoint = (IConnectionPoint)tmp;
+                m_ConnectionPointContainer.FindConnectionPoint(ref eventsGuid, out connectionPoint);
+                m_ConnectionPoint = connectionPoint;
                 // A fresh list means helpers from an earlier subscription can never be unadvised
                 // against this new connection point.
                 m_aEventSinkHelpers = new ArrayList();
@@ -52,9 +50,9 @@ namespace KViewLib {
             /// subscriptions.
             /// </summary>
             public void add_Paint(_DKViewEvents_PaintEventHandler
-                _DKViewEvents_PaintEventHandler_Delegate)
+                handler)
             {
-                _DKViewEvents_SinkHelper _DKViewEvents_SinkHelper;
+                _DKViewEvents_SinkHelper helper;
                 int dwCookie;
                 // Locks on the provider itself, so adds and removes of every event kind are
                 // serialized over the shared list and connection point.
@@ -66,23 +64,23 @@ namespace KViewLib {
                     {
                         Init();
                     }
-                    _DKViewEvents_SinkHelper =
+                    helper =
                         new _DKViewEvents_SinkHelper();
                     dwCookie = 0;
                     // Advise runs before the helper is recorded. If it throws, the list is
                     // unchanged and no cookie is kept, but a connection point that Init just
                     // fetched stays held.
-                    m_ConnectionPoint.Advise(_DKViewEvents_SinkHelper, out
+                    m_ConnectionPoint.Advise(helper, out
                         dwCookie);
                     // The cookie is the only handle Unadvise accepts, so it is kept on the helper
                     // for the matching remove.
-                    _DKViewEvents_SinkHelper.m_dwCookie = dwCookie;
+                    helper.m_dwCookie = dwCookie;
                     // Only the Paint field is set on this helper. Remove methods find helpers by
                     // testing their own field for non-null, so each helper belongs to exactly one
                     // event kind.
-                    _DKViewEvents_SinkHelper.m_PaintDelegate =
-                        _DKViewEvents_PaintEventHandler_Delegate;
-                    m_aEventSinkHelpers.Add(_DKViewEvents_SinkHelper);
+                    helper.m_PaintDelegate =
+                        handler;
+                    m_aEventSinkHelpers.Add(helper);
                 }
             }
             /// <summary>
@@ -91,11 +89,11 @@ namespace KViewLib {
             /// that was never added, or null, changes nothing.
             /// </summary>
             public void remove_Paint(_DKViewEvents_PaintEventHandler
-                _DKViewEvents_PaintEventHandler_Delegate)
+                handler)
             {
                 int Size;
                 int Index;
-                _DKViewEvents_SinkHelper _DKViewEvents_SinkHelper;
+                _DKViewEvents_SinkHelper helper;
                 lock (this)
                 {
                     // The list is null when nothing was ever added or the last handler was already
@@ -109,18 +107,18 @@ namespace KViewLib {
                         // stale Size are never used.
                         for (Index = 0; Index < Size; Index = Index + 1)
                         {
-                            _DKViewEvents_SinkHelper =
+                            helper =
                                 ((_DKViewEvents_SinkHelper)(m_aEventSinkHelpers[Index]));
                             // Delegate equality compares target and method, so a new delegate
                             // built from the same instance method matches the one that was added.
-                            if (((_DKViewEvents_SinkHelper.m_PaintDelegate !=
+                            if (((helper.m_PaintDelegate !=
                                         null)
-                                        && _DKViewEvents_SinkHelper.m_PaintDelegate.Equals(_DKViewEvents_PaintEventHandler_Delegate)))
+                                        && helper.m_PaintDelegate.Equals(handler)))
                             {
                                 // The helper leaves the list before Unadvise. If Unadvise throws,
                                 // the helper is already gone and the connection point is kept.
                                 m_aEventSinkHelpers.RemoveAt(Index);
-                                m_ConnectionPoint.Unadvise(_DKViewEvents_SinkHelper.m_dwCookie);
+                                m_ConnectionPoint.Unadvise(helper.m_dwCookie);
                                 // Size is the count before removal. Above one, other helpers of
                                 // any kind remain advised on this connection point, so it must
                                 // stay. Example: helpers for Paint, Click and Click give Size 3;
@@ -149,9 +147,9 @@ namespace KViewLib {
             /// helper and gets its own cookie.
             /// </summary>
             public void add_Resize(_DKViewEvents_ResizeEventHandler
-                _DKViewEvents_ResizeEventHandler_Delegate)
+                handler)
             {
-                _DKViewEvents_SinkHelper _DKViewEvents_SinkHelper;
+                _DKViewEvents_SinkHelper helper;
                 int dwCookie;
                 lock (this)
                 {
@@ -159,15 +157,15 @@ namespace KViewLib {
                     {
                         Init();
                     }
-                    _DKViewEvents_SinkHelper =
+                    helper =
                         new _DKViewEvents_SinkHelper();
                     dwCookie = 0;
-                    m_ConnectionPoint.Advise(_DKViewEvents_SinkHelper, out
+                    m_ConnectionPoint.Advise(helper, out
                         dwCookie);
-                    _DKViewEvents_SinkHelper.m_dwCookie = dwCookie;
-                    _DKViewEvents_SinkHelper.m_ResizeDelegate =
-                        _DKViewEvents_ResizeEventHandler_Delegate;
-                    m_aEventSinkHelpers.Add(_DKViewEvents_SinkHelper);
+                    helper.m_dwCookie = dwCookie;
+                    helper.m_ResizeDelegate =
+                        handler;
+                    m_aEventSinkHelpers.Add(helper);
                 }
             }
             /// <summary>
@@ -175,11 +173,11 @@ namespace KViewLib {
             /// only if this was the last helper of any kind.
             /// </summary>
             public void remove_Resize(_DKViewEvents_ResizeEventHandler
-                _DKViewEvents_ResizeEventHandler_Delegate)
+                handler)
             {
                 int Size;
                 int Index;
-                _DKViewEvents_SinkHelper _DKViewEvents_SinkHelper;
+                _DKViewEvents_SinkHelper helper;
                 lock (this)
                 {
                     if (m_aEventSinkHelpers != null)
@@ -187,14 +185,14 @@ namespace KViewLib {
                         Size = m_aEventSinkHelpers.Count;
                         for (Index = 0; Index < Size; Index = Index + 1)
                         {
-                            _DKViewEvents_SinkHelper =
+                            helper =
                                 ((_DKViewEvents_SinkHelper)(m_aEventSinkHelpers[Index]));
-                            if (((_DKViewEvents_SinkHelper.m_ResizeDelegate !=
+                            if (((helper.m_ResizeDelegate !=
                                         null)
-                                        && _DKViewEvents_SinkHelper.m_ResizeDelegate.Equals(_DKViewEvents_ResizeEventHandler_Delegate)))
+                                        && helper.m_ResizeDelegate.Equals(handler)))
                             {
                                 m_aEventSinkHelpers.RemoveAt(Index);
-                                m_ConnectionPoint.Unadvise(_DKViewEvents_SinkHelper.m_dwCookie);
+                                m_ConnectionPoint.Unadvise(helper.m_dwCookie);
                                 if ((Size > 1))
                                 {
                                     break;
@@ -213,9 +211,9 @@ namespace KViewLib {
             /// sink helper.
             /// </summary>
             public void add_DisplayChange(_DKViewEvents_DisplayChangeEventHandler
-                _DKViewEvents_DisplayChangeEventHandler_Delegate)
+                handler)
             {
-                _DKViewEvents_SinkHelper _DKViewEvents_SinkHelper;
+                _DKViewEvents_SinkHelper helper;
                 int dwCookie;
                 lock (this)
                 {
@@ -223,15 +221,15 @@ namespace KViewLib {
                     {
                         Init();
                     }
-                    _DKViewEvents_SinkHelper =
+                    helper =
                         new _DKViewEvents_SinkHelper();
                     dwCookie = 0;
-                    m_ConnectionPoint.Advise(_DKViewEvents_SinkHelper, out
+                    m_ConnectionPoint.Advise(helper, out
                         dwCookie);
-                    _DKViewEvents_SinkHelper.m_dwCookie = dwCookie;
-                    _DKViewEvents_SinkHelper.m_DisplayChangeDelegate =
-                        _DKViewEvents_DisplayChangeEventHandler_Delegate;
-                    m_aEventSinkHelpers.Add(_DKViewEvents_SinkHelper);
+                    helper.m_dwCookie = dwCookie;
+                    helper.m_DisplayChangeDelegate =
+                        handler;
+                    m_aEventSinkHelpers.Add(helper);
                 }
             }
             /// <summary>
@@ -239,11 +237,11 @@ namespace KViewLib {
             /// delegate is unadvised per call.
             /// </summary>
             public void remove_DisplayChange(_DKViewEvents_DisplayChangeEventHandler
-                _DKViewEvents_DisplayChangeEventHandler_Delegate)
+                handler)
             {
                 int Size;
                 int Index;
-                _DKViewEvents_SinkHelper _DKViewEvents_SinkHelper;
+                _DKViewEvents_SinkHelper helper;
                 lock (this)
                 {
                     if (m_aEventSinkHelpers != null)
@@ -251,14 +249,14 @@ namespace KViewLib {
                         Size = m_aEventSinkHelpers.Count;
                         for (Index = 0; Index < Size; Index = Index + 1)
                         {
-                            _DKViewEvents_SinkHelper =
+                            helper =
                                 ((_DKViewEvents_SinkHelper)(m_aEventSinkHelpers[Index]));
-                            if (((_DKViewEvents_SinkHelper.m_DisplayChangeDelegate !=
+                            if (((helper.m_DisplayChangeDelegate !=
                                         null)
-                                        && _DKViewEvents_SinkHelper.m_DisplayChangeDelegate.Equals(_DKViewEvents_DisplayChangeEventHandler_Delegate)))
+                                        && helper.m_DisplayChangeDelegate.Equals(handler)))
                             {
                                 m_aEventSinkHelpers.RemoveAt(Index);
-                                m_ConnectionPoint.Unadvise(_DKViewEvents_SinkHelper.m_dwCookie);
+                                m_ConnectionPoint.Unadvise(helper.m_dwCookie);
                                 if ((Size > 1))
                                 {
                                     break;
@@ -277,9 +275,9 @@ namespace KViewLib {
             /// helper.
             /// </summary>
             public void add_Prepaint(_DKViewEvents_PrepaintEventHandler
-                _DKViewEvents_PrepaintEventHandler_Delegate)
+                handler)
             {
-                _DKViewEvents_SinkHelper _DKViewEvents_SinkHelper;
+                _DKViewEvents_SinkHelper helper;
                 int dwCookie;
                 lock (this)
                 {
@@ -287,15 +285,15 @@ namespace KViewLib {
                     {
                         Init();
                     }
-                    _DKViewEvents_SinkHelper =
+                    helper =
                         new _DKViewEvents_SinkHelper();
                     dwCookie = 0;
-                    m_ConnectionPoint.Advise(_DKViewEvents_SinkHelper, out
+                    m_ConnectionPoint.Advise(helper, out
                         dwCookie);
-                    _DKViewEvents_SinkHelper.m_dwCookie = dwCookie;
-                    _DKViewEvents_SinkHelper.m_PrepaintDelegate =
-                        _DKViewEvents_PrepaintEventHandler_Delegate;
-                    m_aEventSinkHelpers.Add(_DKViewEvents_SinkHelper);
+                    helper.m_dwCookie = dwCookie;
+                    helper.m_PrepaintDelegate =
+                        handler;
+                    m_aEventSinkHelpers.Add(helper);
                 }
             }
             /// <summary>
@@ -303,11 +301,11 @@ namespace KViewLib {
             /// the connection point alive.
             /// </summary>
             public void remove_Prepaint(_DKViewEvents_PrepaintEventHandler
-                _DKViewEvents_PrepaintEventHandler_Delegate)
+                handler)
             {
                 int Size;
                 int Index;
-                _DKViewEvents_SinkHelper _DKViewEvents_SinkHelper;
+                _DKViewEvents_SinkHelper helper;
                 lock (this)
                 {
                     if (m_aEventSinkHelpers != null)
@@ -315,14 +313,14 @@ namespace KViewLib {
                         Size = m_aEventSinkHelpers.Count;
                         for (Index = 0; Index < Size; Index = Index + 1)
                         {
-                            _DKViewEvents_SinkHelper =
+                            helper =
                                 ((_DKViewEvents_SinkHelper)(m_aEventSinkHelpers[Index]));
-                            if (((_DKViewEvents_SinkHelper.m_PrepaintDelegate !=
+                            if (((helper.m_PrepaintDelegate !=
                                         null)
-                                        && _DKViewEvents_SinkHelper.m_PrepaintDelegate.Equals(_DKViewEvents_PrepaintEventHandler_Delegate)))
+                                        && helper.m_PrepaintDelegate.Equals(handler)))
                             {
                                 m_aEventSinkHelpers.RemoveAt(Index);
-                                m_ConnectionPoint.Unadvise(_DKViewEvents_SinkHelper.m_dwCookie);
+                                m_ConnectionPoint.Unadvise(helper.m_dwCookie);
                                 if ((Size > 1))
                                 {
                                     break;
@@ -341,9 +339,9 @@ namespace KViewLib {
             /// helper.
             /// </summary>
             public void add_ZoneMove(_DKViewEvents_ZoneMoveEventHandler
-                _DKViewEvents_ZoneMoveEventHandler_Delegate)
+                handler)
             {
-                _DKViewEvents_SinkHelper _DKViewEvents_SinkHelper;
+                _DKViewEvents_SinkHelper helper;
                 int dwCookie;
                 lock (this)
                 {
@@ -351,15 +349,15 @@ namespace KViewLib {
                     {
                         Init();
                     }
-                    _DKViewEvents_SinkHelper =
+                    helper =
                         new _DKViewEvents_SinkHelper();
                     dwCookie = 0;
-                    m_ConnectionPoint.Advise(_DKViewEvents_SinkHelper, out
+                    m_ConnectionPoint.Advise(helper, out
                         dwCookie);
-                    _DKViewEvents_SinkHelper.m_dwCookie = dwCookie;
-                    _DKViewEvents_SinkHelper.m_ZoneMoveDelegate =
-                        _DKViewEvents_ZoneMoveEventHandler_Delegate;
-                    m_aEventSinkHelpers.Add(_DKViewEvents_SinkHelper);
+                    helper.m_dwCookie = dwCookie;
+                    helper.m_ZoneMoveDelegate =
+                        handler;
+                    m_aEventSinkHelpers.Add(helper);
                 }
             }
             /// <summary>
@@ -367,11 +365,11 @@ namespace KViewLib {
             /// subscription exists.
             /// </summary>
             public void remove_ZoneMove(_DKViewEvents_ZoneMoveEventHandler
-                _DKViewEvents_ZoneMoveEventHandler_Delegate)
+                handler)
             {
                 int Size;
                 int Index;
-                _DKViewEvents_SinkHelper _DKViewEvents_SinkHelper;
+                _DKViewEvents_SinkHelper helper;
                 lock (this)
                 {
                     if (m_aEventSinkHelpers != null)
@@ -379,14 +377,14 @@ namespace KViewLib {
                         Size = m_aEventSinkHelpers.Count;
                         for (Index = 0; Index < Size; Index = Index + 1)
                         {
-                            _DKViewEvents_SinkHelper =
+                            helper =
                                 ((_DKViewEvents_SinkHelper)(m_aEventSinkHelpers[Index]));
-                            if (((_DKViewEvents_SinkHelper.m_ZoneMoveDelegate !=
+                            if (((helper.m_ZoneMoveDelegate !=
                                         null)
-                                        && _DKViewEvents_SinkHelper.m_ZoneMoveDelegate.Equals(_DKViewEvents_ZoneMoveEventHandler_Delegate)))
+                                        && helper.m_ZoneMoveDelegate.Equals(handler)))
                             {
                                 m_aEventSinkHelpers.RemoveAt(Index);
-                                m_ConnectionPoint.Unadvise(_DKViewEvents_SinkHelper.m_dwCookie);
+                                m_ConnectionPoint.Unadvise(helper.m_dwCookie);
                                 if ((Size > 1))
                                 {
                                     break;
@@ -405,9 +403,9 @@ namespace KViewLib {
             /// helper.
             /// </summary>
             public void add_ZoneResize(_DKViewEvents_ZoneResizeEventHandler
-                _DKViewEvents_ZoneResizeEventHandler_Delegate)
+                handler)
             {
-                _DKViewEvents_SinkHelper _DKViewEvents_SinkHelper;
+                _DKViewEvents_SinkHelper helper;
                 int dwCookie;
                 lock (this)
                 {
@@ -415,15 +413,15 @@ namespace KViewLib {
                     {
                         Init();
                     }
-                    _DKViewEvents_SinkHelper =
+                    helper =
                         new _DKViewEvents_SinkHelper();
                     dwCookie = 0;
-                    m_ConnectionPoint.Advise(_DKViewEvents_SinkHelper, out
+                    m_ConnectionPoint.Advise(helper, out
                         dwCookie);
-                    _DKViewEvents_SinkHelper.m_dwCookie = dwCookie;
-                    _DKViewEvents_SinkHelper.m_ZoneResizeDelegate =
-                        _DKViewEvents_ZoneResizeEventHandler_Delegate;
-                    m_aEventSinkHelpers.Add(_DKViewEvents_SinkHelper);
+                    helper.m_dwCookie = dwCookie;
+                    helper.m_ZoneResizeDelegate =
+                        handler;
+                    m_aEventSinkHelpers.Add(helper);
                 }
             }
             /// <summary>
@@ -431,11 +429,11 @@ namespace KViewLib {
             /// released only when the list would become empty.
             /// </summary>
             public void remove_ZoneResize(_DKViewEvents_ZoneResizeEventHandler
-                _DKViewEvents_ZoneResizeEventHandler_Delegate)
+                handler)
             {
                 int Size;
                 int Index;
-                _DKViewEvents_SinkHelper _DKViewEvents_SinkHelper;
+                _DKViewEvents_SinkHelper helper;
                 lock (this)
                 {
                     if (m_aEventSinkHelpers != null)
@@ -443,14 +441,14 @@ namespace KViewLib {
                         Size = m_aEventSinkHelpers.Count;
                         for (Index = 0; Index < Size; Index = Index + 1)
                         {
-                            _DKViewEvents_SinkHelper =
+                            helper =
                                 ((_DKViewEvents_SinkHelper)(m_aEventSinkHelpers[Index]));
-                            if (((_DKViewEvents_SinkHelper.m_ZoneResizeDelegate !=
+                            if (((helper.m_ZoneResizeDelegate !=
                                         null)
-                                        && _DKViewEvents_SinkHelper.m_ZoneResizeDelegate.Equals(_DKViewEvents_ZoneResizeEventHandler_Delegate)))
+                                        && helper.m_ZoneResizeDelegate.Equals(handler)))
                             {
                                 m_aEventSinkHelpers.RemoveAt(Index);
-                                m_ConnectionPoint.Unadvise(_DKViewEvents_SinkHelper.m_dwCookie);
+                                m_ConnectionPoint.Unadvise(helper.m_dwCookie);
                                 if ((Size > 1))
                                 {
                                     break;
@@ -469,9 +467,9 @@ namespace KViewLib {
             /// helper.
             /// </summary>
             public void add_ZoneCreate(_DKViewEvents_ZoneCreateEventHandler
-                _DKViewEvents_ZoneCreateEventHandler_Delegate)
+                handler)
             {
-                _DKViewEvents_SinkHelper _DKViewEvents_SinkHelper;
+                _DKViewEvents_SinkHelper helper;
                 int dwCookie;
                 lock (this)
                 {
@@ -479,15 +477,15 @@ namespace KViewLib {
                     {
                         Init();
                     }
-                    _DKViewEvents_SinkHelper =
+                    helper =
                         new _DKViewEvents_SinkHelper();
                     dwCookie = 0;
-                    m_ConnectionPoint.Advise(_DKViewEvents_SinkHelper, out
+                    m_ConnectionPoint.Advise(helper, out
                         dwCookie);
-                    _DKViewEvents_SinkHelper.m_dwCookie = dwCookie;
-                    _DKViewEvents_SinkHelper.m_ZoneCreateDelegate =
-                        _DKViewEvents_ZoneCreateEventHandler_Delegate;
-                    m_aEventSinkHelpers.Add(_DKViewEvents_SinkHelper);
+                    helper.m_dwCookie = dwCookie;
+                    helper.m_ZoneCreateDelegate =
+                        handler;
+                    m_aEventSinkHelpers.Add(helper);
                 }
             }
             /// <summary>
@@ -495,11 +493,11 @@ namespace KViewLib {
             /// delegate is unadvised per call.
             /// </summary>
             public void remove_ZoneCreate(_DKViewEvents_ZoneCreateEventHandler
-                _DKViewEvents_ZoneCreateEventHandler_Delegate)
+                handler)
             {
                 int Size;
                 int Index;
-                _DKViewEvents_SinkHelper _DKViewEvents_SinkHelper;
+                _DKViewEvents_SinkHelper helper;
                 lock (this)
                 {
                     if (m_aEventSinkHelpers != null)
@@ -507,14 +505,14 @@ namespace KViewLib {
                         Size = m_aEventSinkHelpers.Count;
                         for (Index = 0; Index < Size; Index = Index + 1)
                         {
-                            _DKViewEvents_SinkHelper =
+                            helper =
                                 ((_DKViewEvents_SinkHelper)(m_aEventSinkHelpers[Index]));
-                            if (((_DKViewEvents_SinkHelper.m_ZoneCreateDelegate !=
+                            if (((helper.m_ZoneCreateDelegate !=
                                         null)
-                                        && _DKViewEvents_SinkHelper.m_ZoneCreateDelegate.Equals(_DKViewEvents_ZoneCreateEventHandler_Delegate)))
+                                        && helper.m_ZoneCreateDelegate.Equals(handler)))
                             {
                                 m_aEventSinkHelpers.RemoveAt(Index);
-                                m_ConnectionPoint.Unadvise(_DKViewEvents_SinkHelper.m_dwCookie);
+                                m_ConnectionPoint.Unadvise(helper.m_dwCookie);
                                 if ((Size > 1))
                                 {
                                     break;
@@ -533,9 +531,9 @@ namespace KViewLib {
             /// helper.
             /// </summary>
             public void add_ZoneDelete(_DKViewEvents_ZoneDeleteEventHandler
-                _DKViewEvents_ZoneDeleteEventHandler_Delegate)
+                handler)
             {
-                _DKViewEvents_SinkHelper _DKViewEvents_SinkHelper;
+                _DKViewEvents_SinkHelper helper;
                 int dwCookie;
                 lock (this)
                 {
@@ -543,15 +541,15 @@ namespace KViewLib {
                     {
                         Init();
                     }
-                    _DKViewEvents_SinkHelper =
+                    helper =
                         new _DKViewEvents_SinkHelper();
                     dwCookie = 0;
-                    m_ConnectionPoint.Advise(_DKViewEvents_SinkHelper, out
+                    m_ConnectionPoint.Advise(helper, out
                         dwCookie);
-                    _DKViewEvents_SinkHelper.m_dwCookie = dwCookie;
-                    _DKViewEvents_SinkHelper.m_ZoneDeleteDelegate =
-                        _DKViewEvents_ZoneDeleteEventHandler_Delegate;
-                    m_aEventSinkHelpers.Add(_DKViewEvents_SinkHelper);
+                    helper.m_dwCookie = dwCookie;
+                    helper.m_ZoneDeleteDelegate =
+                        handler;
+                    m_aEventSinkHelpers.Add(helper);
                 }
             }
             /// <summary>
@@ -559,11 +557,11 @@ namespace KViewLib {
             /// the connection point alive.
             /// </summary>
             public void remove_ZoneDelete(_DKViewEvents_ZoneDeleteEventHandler
-                _DKViewEvents_ZoneDeleteEventHandler_Delegate)
+                handler)
             {
                 int Size;
                 int Index;
-                _DKViewEvents_SinkHelper _DKViewEvents_SinkHelper;
+                _DKViewEvents_SinkHelper helper;
                 lock (this)
                 {
                     if (m_aEventSinkHelpers != null)
@@ -571,14 +569,14 @@ namespace KViewLib {
                         Size = m_aEventSinkHelpers.Count;
                         for (Index = 0; Index < Size; Index = Index + 1)
                         {
-                            _DKViewEvents_SinkHelper =
+                            helper =
                                 ((_DKViewEvents_SinkHelper)(m_aEventSinkHelpers[Index]));
-                            if (((_DKViewEvents_SinkHelper.m_ZoneDeleteDelegate !=
+                            if (((helper.m_ZoneDeleteDelegate !=
                                         null)
-                                        && _DKViewEvents_SinkHelper.m_ZoneDeleteDelegate.Equals(_DKViewEvents_ZoneDeleteEventHandler_Delegate)))
+                                        && helper.m_ZoneDeleteDelegate.Equals(handler)))
                             {
                                 m_aEventSinkHelpers.RemoveAt(Index);
-                                m_ConnectionPoint.Unadvise(_DKViewEvents_SinkHelper.m_dwCookie);
+                                m_ConnectionPoint.Unadvise(helper.m_dwCookie);
                                 if ((Size > 1))
                                 {
                                     break;
@@ -597,9 +595,9 @@ namespace KViewLib {
             /// helper.
             /// </summary>
             public void add_ZoneClick(_DKViewEvents_ZoneClickEventHandler
-                _DKViewEvents_ZoneClickEventHandler_Delegate)
+                handler)
             {
-                _DKViewEvents_SinkHelper _DKViewEvents_SinkHelper;
+                _DKViewEvents_SinkHelper helper;
                 int dwCookie;
                 lock (this)
                 {
@@ -607,15 +605,15 @@ namespace KViewLib {
                     {
                         Init();
                     }
-                    _DKViewEvents_SinkHelper =
+                    helper =
                         new _DKViewEvents_SinkHelper();
                     dwCookie = 0;
-                    m_ConnectionPoint.Advise(_DKViewEvents_SinkHelper, out
+                    m_ConnectionPoint.Advise(helper, out
                         dwCookie);
-                    _DKViewEvents_SinkHelper.m_dwCookie = dwCookie;
-                    _DKViewEvents_SinkHelper.m_ZoneClickDelegate =
-                        _DKViewEvents_ZoneClickEventHandler_Delegate;
-                    m_aEventSinkHelpers.Add(_DKViewEvents_SinkHelper);
+                    helper.m_dwCookie = dwCookie;
+                    helper.m_ZoneClickDelegate =
+                        handler;
+                    m_aEventSinkHelpers.Add(helper);
                 }
             }
             /// <summary>
@@ -623,11 +621,11 @@ namespace KViewLib {
             /// subscription exists.
             /// </summary>
             public void remove_ZoneClick(_DKViewEvents_ZoneClickEventHandler
-                _DKViewEvents_ZoneClickEventHandler_Delegate)
+                handler)
             {
                 int Size;
                 int Index;
-                _DKViewEvents_SinkHelper _DKViewEvents_SinkHelper;
+                _DKViewEvents_SinkHelper helper;
                 lock (this)
                 {
                     if (m_aEventSinkHelpers != null)
@@ -635,14 +633,14 @@ namespace KViewLib {
                         Size = m_aEventSinkHelpers.Count;
                         for (Index = 0; Index < Size; Index = Index + 1)
                         {
-                            _DKViewEvents_SinkHelper =
+                            helper =
                                 ((_DKViewEvents_SinkHelper)(m_aEventSinkHelpers[Index]));
-                            if (((_DKViewEvents_SinkHelper.m_ZoneClickDelegate !=
+                            if (((helper.m_ZoneClickDelegate !=
                                         null)
-                                        && _DKViewEvents_SinkHelper.m_ZoneClickDelegate.Equals(_DKViewEvents_ZoneClickEventHandler_Delegate)))
+                                        && helper.m_ZoneClickDelegate.Equals(handler)))
                             {
                                 m_aEventSinkHelpers.RemoveAt(Index);
-                                m_ConnectionPoint.Unadvise(_DKViewEvents_SinkHelper.m_dwCookie);
+                                m_ConnectionPoint.Unadvise(helper.m_dwCookie);
                                 if ((Size > 1))
                                 {
                                     break;
@@ -661,9 +659,9 @@ namespace KViewLib {
             /// sink helper.
             /// </summary>
             public void add_ZonePreDelete(_DKViewEvents_ZonePreDeleteEventHandler
-                _DKViewEvents_ZonePreDeleteEventHandler_Delegate)
+                handler)
             {
-                _DKViewEvents_SinkHelper _DKViewEvents_SinkHelper;
+                _DKViewEvents_SinkHelper helper;
                 int dwCookie;
                 lock (this)
                 {
@@ -671,15 +669,15 @@ namespace KViewLib {
                     {
                         Init();
                     }
-                    _DKViewEvents_SinkHelper =
+                    helper =
                         new _DKViewEvents_SinkHelper();
                     dwCookie = 0;
-                    m_ConnectionPoint.Advise(_DKViewEvents_SinkHelper, out
+                    m_ConnectionPoint.Advise(helper, out
                         dwCookie);
-                    _DKViewEvents_SinkHelper.m_dwCookie = dwCookie;
-                    _DKViewEvents_SinkHelper.m_ZonePreDeleteDelegate =
-                        _DKViewEvents_ZonePreDeleteEventHandler_Delegate;
-                    m_aEventSinkHelpers.Add(_DKViewEvents_SinkHelper);
+                    helper.m_dwCookie = dwCookie;
+                    helper.m_ZonePreDeleteDelegate =
+                        handler;
+                    m_aEventSinkHelpers.Add(helper);
                 }
             }
             /// <summary>
@@ -687,11 +685,11 @@ namespace KViewLib {
             /// released only when the list would become empty.
             /// </summary>
             public void remove_ZonePreDelete(_DKViewEvents_ZonePreDeleteEventHandler
-                _DKViewEvents_ZonePreDeleteEventHandler_Delegate)
+                handler)
             {
                 int Size;
                 int Index;
-                _DKViewEvents_SinkHelper _DKViewEvents_SinkHelper;
+                _DKViewEvents_SinkHelper helper;
                 lock (this)
                 {
                     if (m_aEventSinkHelpers != null)
@@ -699,14 +697,14 @@ namespace KViewLib {
                         Size = m_aEventSinkHelpers.Count;
                         for (Index = 0; Index < Size; Index = Index + 1)
                         {
-                            _DKViewEvents_SinkHelper =
+                            helper =
                                 ((_DKViewEvents_SinkHelper)(m_aEventSinkHelpers[Index]));
-                            if (((_DKViewEvents_SinkHelper.m_ZonePreDeleteDelegate !=
+                            if (((helper.m_ZonePreDeleteDelegate !=
                                         null)
-                                        && _DKViewEvents_SinkHelper.m_ZonePreDeleteDelegate.Equals(_DKViewEvents_ZonePreDeleteEventHandler_Delegate)))
+                                        && helper.m_ZonePreDeleteDelegate.Equals(handler)))
                             {
                                 m_aEventSinkHelpers.RemoveAt(Index);
-                                m_ConnectionPoint.Unadvise(_DKViewEvents_SinkHelper.m_dwCookie);
+                                m_ConnectionPoint.Unadvise(helper.m_dwCookie);
                                 if ((Size > 1))
                                 {
                                     break;
@@ -725,9 +723,9 @@ namespace KViewLib {
             /// helper.
             /// </summary>
             public void add_ZoneDblClick(_DKViewEvents_ZoneDblClickEventHandler
-                _DKViewEvents_ZoneDblClickEventHandler_Delegate)
+                handler)
             {
-                _DKViewEvents_SinkHelper _DKViewEvents_SinkHelper;
+                _DKViewEvents_SinkHelper helper;
                 int dwCookie;
                 lock (this)
                 {
@@ -735,15 +733,15 @@ namespace KViewLib {
                     {
                         Init();
                     }
-                    _DKViewEvents_SinkHelper =
+                    helper =
                         new _DKViewEvents_SinkHelper();
                     dwCookie = 0;
-                    m_ConnectionPoint.Advise(_DKViewEvents_SinkHelper, out
+                    m_ConnectionPoint.Advise(helper, out
                         dwCookie);
-                    _DKViewEvents_SinkHelper.m_dwCookie = dwCookie;
-                    _DKViewEvents_SinkHelper.m_ZoneDblClickDelegate =
-                        _DKViewEvents_ZoneDblClickEventHandler_Delegate;
-                    m_aEventSinkHelpers.Add(_DKViewEvents_SinkHelper);
+                    helper.m_dwCookie = dwCookie;
+                    helper.m_ZoneDblClickDelegate =
+                        handler;
+                    m_aEventSinkHelpers.Add(helper);
                 }
             }
             /// <summary>
@@ -751,11 +749,11 @@ namespace KViewLib {
             /// delegate is unadvised per call.
             /// </summary>
             public void remove_ZoneDblClick(_DKViewEvents_ZoneDblClickEventHandler
-                _DKViewEvents_ZoneDblClickEventHandler_Delegate)
+                handler)
             {
                 int Size;
                 int Index;
-                _DKViewEvents_SinkHelper _DKViewEvents_SinkHelper;
+                _DKViewEvents_SinkHelper helper;
                 lock (this)
                 {
                     if (m_aEventSinkHelpers != null)
@@ -763,14 +761,14 @@ namespace KViewLib {
                         Size = m_aEventSinkHelpers.Count;
                         for (Index = 0; Index < Size; Index = Index + 1)
                         {
-                            _DKViewEvents_SinkHelper =
+                            helper =
                                 ((_DKViewEvents_SinkHelper)(m_aEventSinkHelpers[Index]));
-                            if (((_DKViewEvents_SinkHelper.m_ZoneDblClickDelegate !=
+                            if (((helper.m_ZoneDblClickDelegate !=
                                         null)
-                                        && _DKViewEvents_SinkHelper.m_ZoneDblClickDelegate.Equals(_DKViewEvents_ZoneDblClickEventHandler_Delegate)))
+                                        && helper.m_ZoneDblClickDelegate.Equals(handler)))
                             {
                                 m_aEventSinkHelpers.RemoveAt(Index);
-                                m_ConnectionPoint.Unadvise(_DKViewEvents_SinkHelper.m_dwCookie);
+                                m_ConnectionPoint.Unadvise(helper.m_dwCookie);
                                 if ((Size > 1))
                                 {
                                     break;
@@ -789,9 +787,9 @@ namespace KViewLib {
             /// sink helper.
             /// </summary>
             public void add_MouseMoveActual(_DKViewEvents_MouseMoveActualEventHandler
-                _DKViewEvents_MouseMoveActualEventHandler_Delegate)
+                handler)
             {
-                _DKViewEvents_SinkHelper _DKViewEvents_SinkHelper;
+                _DKViewEvents_SinkHelper helper;
                 int dwCookie;
                 lock (this)
                 {
@@ -799,15 +797,15 @@ namespace KViewLib {
                     {
                         Init();
                     }
-                    _DKViewEvents_SinkHelper =
+                    helper =
                         new _DKViewEvents_SinkHelper();
                     dwCookie = 0;
-                    m_ConnectionPoint.Advise(_DKViewEvents_SinkHelper, out
+                    m_ConnectionPoint.Advise(helper, out
                         dwCookie);
-                    _DKViewEvents_SinkHelper.m_dwCookie = dwCookie;
-                    _DKViewEvents_SinkHelper.m_MouseMoveActualDelegate =
-                        _DKViewEvents_MouseMoveActualEventHandler_Delegate;
-                    m_aEventSinkHelpers.Add(_DKViewEvents_SinkHelper);
+                    helper.m_dwCookie = dwCookie;
+                    helper.m_MouseMoveActualDelegate =
+                        handler;
+                    m_aEventSinkHelpers.Add(helper);
                 }
             }
             /// <summary>
@@ -815,11 +813,11 @@ namespace KViewLib {
             /// a separate field and is never matched here.
             /// </summary>
             public void remove_MouseMoveActual(_DKViewEvents_MouseMoveActualEventHandler
-                _DKViewEvents_MouseMoveActualEventHandler_Delegate)
+                handler)
             {
                 int Size;
                 int Index;
-                _DKViewEvents_SinkHelper _DKViewEvents_SinkHelper;
+                _DKViewEvents_SinkHelper helper;
                 lock (this)
                 {
                     if (m_aEventSinkHelpers != null)
@@ -827,14 +825,14 @@ namespace KViewLib {
                         Size = m_aEventSinkHelpers.Count;
                         for (Index = 0; Index < Size; Index = Index + 1)
                         {
-                            _DKViewEvents_SinkHelper =
+                            helper =
                                 ((_DKViewEvents_SinkHelper)(m_aEventSinkHelpers[Index]));
-                            if (((_DKViewEvents_SinkHelper.m_MouseMoveActualDelegate !=
+                            if (((helper.m_MouseMoveActualDelegate !=
                                         null)
-                                        && _DKViewEvents_SinkHelper.m_MouseMoveActualDelegate.Equals(_DKViewEvents_MouseMoveActualEventHandler_Delegate)))
+                                        && helper.m_MouseMoveActualDelegate.Equals(handler)))
                             {
                                 m_aEventSinkHelpers.RemoveAt(Index);
-                                m_ConnectionPoint.Unadvise(_DKViewEvents_SinkHelper.m_dwCookie);
+                                m_ConnectionPoint.Unadvise(helper.m_dwCookie);
                                 if ((Size > 1))
                                 {
                                     break;
@@ -853,9 +851,9 @@ namespace KViewLib {
             /// helper.
             /// </summary>
             public void add_Click(_DKViewEvents_ClickEventHandler
-                _DKViewEvents_ClickEventHandler_Delegate)
+                handler)
             {
-                _DKViewEvents_SinkHelper _DKViewEvents_SinkHelper;
+                _DKViewEvents_SinkHelper helper;
                 int dwCookie;
                 lock (this)
                 {
@@ -863,15 +861,15 @@ namespace KViewLib {
                     {
                         Init();
                     }
-                    _DKViewEvents_SinkHelper =
+                    helper =
                         new _DKViewEvents_SinkHelper();
                     dwCookie = 0;
-                    m_ConnectionPoint.Advise(_DKViewEvents_SinkHelper, out
+                    m_ConnectionPoint.Advise(helper, out
                         dwCookie);
-                    _DKViewEvents_SinkHelper.m_dwCookie = dwCookie;
-                    _DKViewEvents_SinkHelper.m_ClickDelegate =
-                        _DKViewEvents_ClickEventHandler_Delegate;
-                    m_aEventSinkHelpers.Add(_DKViewEvents_SinkHelper);
+                    helper.m_dwCookie = dwCookie;
+                    helper.m_ClickDelegate =
+                        handler;
+                    m_aEventSinkHelpers.Add(helper);
                 }
             }
             /// <summary>
@@ -879,11 +877,11 @@ namespace KViewLib {
             /// are never matched here.
             /// </summary>
             public void remove_Click(_DKViewEvents_ClickEventHandler
-                _DKViewEvents_ClickEventHandler_Delegate)
+                handler)
             {
                 int Size;
                 int Index;
-                _DKViewEvents_SinkHelper _DKViewEvents_SinkHelper;
+                _DKViewEvents_SinkHelper helper;
                 lock (this)
                 {
                     if (m_aEventSinkHelpers != null)
@@ -891,14 +889,14 @@ namespace KViewLib {
                         Size = m_aEventSinkHelpers.Count;
                         for (Index = 0; Index < Size; Index = Index + 1)
                         {
-                            _DKViewEvents_SinkHelper =
+                            helper =
                                 ((_DKViewEvents_SinkHelper)(m_aEventSinkHelpers[Index]));
-                            if (((_DKViewEvents_SinkHelper.m_ClickDelegate !=
+                            if (((helper.m_ClickDelegate !=
                                         null)
-                                        && _DKViewEvents_SinkHelper.m_ClickDelegate.Equals(_DKViewEvents_ClickEventHandler_Delegate)))
+                                        && helper.m_ClickDelegate.Equals(handler)))
                             {
                                 m_aEventSinkHelpers.RemoveAt(Index);
-                                m_ConnectionPoint.Unadvise(_DKViewEvents_SinkHelper.m_dwCookie);
+                                m_ConnectionPoint.Unadvise(helper.m_dwCookie);
                                 if ((Size > 1))
                                 {
                                     break;
@@ -917,9 +915,9 @@ namespace KViewLib {
             /// helper.
             /// </summary>
             public void add_DblClick(_DKViewEvents_DblClickEventHandler
-                _DKViewEvents_DblClickEventHandler_Delegate)
+                handler)
             {
-                _DKViewEvents_SinkHelper _DKViewEvents_SinkHelper;
+                _DKViewEvents_SinkHelper helper;
                 int dwCookie;
                 lock (this)
                 {
@@ -927,15 +925,15 @@ namespace KViewLib {
                     {
                         Init();
                     }
-                    _DKViewEvents_SinkHelper =
+                    helper =
                         new _DKViewEvents_SinkHelper();
                     dwCookie = 0;
-                    m_ConnectionPoint.Advise(_DKViewEvents_SinkHelper, out
+                    m_ConnectionPoint.Advise(helper, out
                         dwCookie);
-                    _DKViewEvents_SinkHelper.m_dwCookie = dwCookie;
-                    _DKViewEvents_SinkHelper.m_DblClickDelegate =
-                        _DKViewEvents_DblClickEventHandler_Delegate;
-                    m_aEventSinkHelpers.Add(_DKViewEvents_SinkHelper);
+                    helper.m_dwCookie = dwCookie;
+                    helper.m_DblClickDelegate =
+                        handler;
+                    m_aEventSinkHelpers.Add(helper);
                 }
             }
             /// <summary>
@@ -943,11 +941,11 @@ namespace KViewLib {
             /// the connection point alive.
             /// </summary>
             public void remove_DblClick(_DKViewEvents_DblClickEventHandler
-                _DKViewEvents_DblClickEventHandler_Delegate)
+                handler)
             {
                 int Size;
                 int Index;
-                _DKViewEvents_SinkHelper _DKViewEvents_SinkHelper;
+                _DKViewEvents_SinkHelper helper;
                 lock (this)
                 {
                     if (m_aEventSinkHelpers != null)
@@ -955,14 +953,14 @@ namespace KViewLib {
                         Size = m_aEventSinkHelpers.Count;
                         for (Index = 0; Index < Size; Index = Index + 1)
                         {
-                            _DKViewEvents_SinkHelper =
+                            helper =
                                 ((_DKViewEvents_SinkHelper)(m_aEventSinkHelpers[Index]));
-                            if (((_DKViewEvents_SinkHelper.m_DblClickDelegate !=
+                            if (((helper.m_DblClickDelegate !=
                                         null)
-                                        && _DKViewEvents_SinkHelper.m_DblClickDelegate.Equals(_DKViewEvents_DblClickEventHandler_Delegate)))
+                                        && helper.m_DblClickDelegate.Equals(handler)))
                             {
                                 m_aEventSinkHelpers.RemoveAt(Index);
-                                m_ConnectionPoint.Unadvise(_DKViewEvents_SinkHelper.m_dwCookie);
+                                m_ConnectionPoint.Unadvise(helper.m_dwCookie);
                                 if ((Size > 1))
                                 {
                                     break;
@@ -981,9 +979,9 @@ namespace KViewLib {
             /// helper.
             /// </summary>
             public void add_KeyDown(_DKViewEvents_KeyDownEventHandler
-                _DKViewEvents_KeyDownEventHandler_Delegate)
+                handler)
             {
-                _DKViewEvents_SinkHelper _DKViewEvents_SinkHelper;
+                _DKViewEvents_SinkHelper helper;
                 int dwCookie;
                 lock (this)
                 {
@@ -991,15 +989,15 @@ namespace KViewLib {
                     {
                         Init();
                     }
-                    _DKViewEvents_SinkHelper =
+                    helper =
                         new _DKViewEvents_SinkHelper();
                     dwCookie = 0;
-                    m_ConnectionPoint.Advise(_DKViewEvents_SinkHelper, out
+                    m_ConnectionPoint.Advise(helper, out
                         dwCookie);
-                    _DKViewEvents_SinkHelper.m_dwCookie = dwCookie;
-                    _DKViewEvents_SinkHelper.m_KeyDownDelegate =
-                        _DKViewEvents_KeyDownEventHandler_Delegate;
-                    m_aEventSinkHelpers.Add(_DKViewEvents_SinkHelper);
+                    helper.m_dwCookie = dwCookie;
+                    helper.m_KeyDownDelegate =
+                        handler;
+                    m_aEventSinkHelpers.Add(helper);
                 }
             }
             /// <summary>
@@ -1007,11 +1005,11 @@ namespace KViewLib {
             /// subscription exists.
             /// </summary>
             public void remove_KeyDown(_DKViewEvents_KeyDownEventHandler
-                _DKViewEvents_KeyDownEventHandler_Delegate)
+                handler)
             {
                 int Size;
                 int Index;
-                _DKViewEvents_SinkHelper _DKViewEvents_SinkHelper;
+                _DKViewEvents_SinkHelper helper;
                 lock (this)
                 {
                     if (m_aEventSinkHelpers != null)
@@ -1019,14 +1017,14 @@ namespace KViewLib {
                         Size = m_aEventSinkHelpers.Count;
                         for (Index = 0; Index < Size; Index = Index + 1)
                         {
-                            _DKViewEvents_SinkHelper =
+                            helper =
                                 ((_DKViewEvents_SinkHelper)(m_aEventSinkHelpers[Index]));
-                            if (((_DKViewEvents_SinkHelper.m_KeyDownDelegate !=
+                            if (((helper.m_KeyDownDelegate !=
                                         null)
-                                        && _DKViewEvents_SinkHelper.m_KeyDownDelegate.Equals(_DKViewEvents_KeyDownEventHandler_Delegate)))
+                                        && helper.m_KeyDownDelegate.Equals(handler)))
                             {
                                 m_aEventSinkHelpers.RemoveAt(Index);
-                                m_ConnectionPoint.Unadvise(_DKViewEvents_SinkHelper.m_dwCookie);
+                                m_ConnectionPoint.Unadvise(helper.m_dwCookie);
                                 if ((Size > 1))
                                 {
                                     break;
@@ -1045,9 +1043,9 @@ namespace KViewLib {
             /// helper.
             /// </summary>
             public void add_KeyPress(_DKViewEvents_KeyPressEventHandler
-                _DKViewEvents_KeyPressEventHandler_Delegate)
+                handler)
             {
-                _DKViewEvents_SinkHelper _DKViewEvents_SinkHelper;
+                _DKViewEvents_SinkHelper helper;
                 int dwCookie;
                 lock (this)
                 {
@@ -1055,15 +1053,15 @@ namespace KViewLib {
                     {
                         Init();
                     }
-                    _DKViewEvents_SinkHelper =
+                    helper =
                         new _DKViewEvents_SinkHelper();
                     dwCookie = 0;
-                    m_ConnectionPoint.Advise(_DKViewEvents_SinkHelper, out
+                    m_ConnectionPoint.Advise(helper, out
                         dwCookie);
-                    _DKViewEvents_SinkHelper.m_dwCookie = dwCookie;
-                    _DKViewEvents_SinkHelper.m_KeyPressDelegate =
-                        _DKViewEvents_KeyPressEventHandler_Delegate;
-                    m_aEventSinkHelpers.Add(_DKViewEvents_SinkHelper);
+                    helper.m_dwCookie = dwCookie;
+                    helper.m_KeyPressDelegate =
+                        handler;
+                    m_aEventSinkHelpers.Add(helper);
                 }
             }
             /// <summary>
@@ -1071,11 +1069,11 @@ namespace KViewLib {
             /// is unadvised per call.
             /// </summary>
             public void remove_KeyPress(_DKViewEvents_KeyPressEventHandler
-                _DKViewEvents_KeyPressEventHandler_Delegate)
+                handler)
             {
                 int Size;
                 int Index;
-                _DKViewEvents_SinkHelper _DKViewEvents_SinkHelper;
+                _DKViewEvents_SinkHelper helper;
                 lock (this)
                 {
                     if (m_aEventSinkHelpers != null)
@@ -1083,14 +1081,14 @@ namespace KViewLib {
                         Size = m_aEventSinkHelpers.Count;
                         for (Index = 0; Index < Size; Index = Index + 1)
                         {
-                            _DKViewEvents_SinkHelper =
+                            helper =
                                 ((_DKViewEvents_SinkHelper)(m_aEventSinkHelpers[Index]));
-                            if (((_DKViewEvents_SinkHelper.m_KeyPressDelegate !=
+                            if (((helper.m_KeyPressDelegate !=
                                         null)
-                                        && _DKViewEvents_SinkHelper.m_KeyPressDelegate.Equals(_DKViewEvents_KeyPressEventHandler_Delegate)))
+                                        && helper.m_KeyPressDelegate.Equals(handler)))
                             {
                                 m_aEventSinkHelpers.RemoveAt(Index);
-                                m_ConnectionPoint.Unadvise(_DKViewEvents_SinkHelper.m_dwCookie);
+                                m_ConnectionPoint.Unadvise(helper.m_dwCookie);
                                 if ((Size > 1))
                                 {
                                     break;
@@ -1109,9 +1107,9 @@ namespace KViewLib {
             /// helper.
             /// </summary>
             public void add_KeyUp(_DKViewEvents_KeyUpEventHandler
-                _DKViewEvents_KeyUpEventHandler_Delegate)
+                handler)
             {
-                _DKViewEvents_SinkHelper _DKViewEvents_SinkHelper;
+                _DKViewEvents_SinkHelper helper;
                 int dwCookie;
                 lock (this)
                 {
@@ -1119,15 +1117,15 @@ namespace KViewLib {
                     {
                         Init();
                     }
-                    _DKViewEvents_SinkHelper =
+                    helper =
                         new _DKViewEvents_SinkHelper();
                     dwCookie = 0;
-                    m_ConnectionPoint.Advise(_DKViewEvents_SinkHelper, out
+                    m_ConnectionPoint.Advise(helper, out
                         dwCookie);
-                    _DKViewEvents_SinkHelper.m_dwCookie = dwCookie;
-                    _DKViewEvents_SinkHelper.m_KeyUpDelegate =
-                        _DKViewEvents_KeyUpEventHandler_Delegate;
-                    m_aEventSinkHelpers.Add(_DKViewEvents_SinkHelper);
+                    helper.m_dwCookie = dwCookie;
+                    helper.m_KeyUpDelegate =
+                        handler;
+                    m_aEventSinkHelpers.Add(helper);
                 }
             }
             /// <summary>
@@ -1135,11 +1133,11 @@ namespace KViewLib {
             /// only when the list would become empty.
             /// </summary>
             public void remove_KeyUp(_DKViewEvents_KeyUpEventHandler
-                _DKViewEvents_KeyUpEventHandler_Delegate)
+                handler)
             {
                 int Size;
                 int Index;
-                _DKViewEvents_SinkHelper _DKViewEvents_SinkHelper;
+                _DKViewEvents_SinkHelper helper;
                 lock (this)
                 {
                     if (m_aEventSinkHelpers != null)
@@ -1147,14 +1145,14 @@ namespace KViewLib {
                         Size = m_aEventSinkHelpers.Count;
                         for (Index = 0; Index < Size; Index = Index + 1)
                         {
-                            _DKViewEvents_SinkHelper =
+                            helper =
                                 ((_DKViewEvents_SinkHelper)(m_aEventSinkHelpers[Index]));
-                            if (((_DKViewEvents_SinkHelper.m_KeyUpDelegate !=
+                            if (((helper.m_KeyUpDelegate !=
                                         null)
-                                        && _DKViewEvents_SinkHelper.m_KeyUpDelegate.Equals(_DKViewEvents_KeyUpEventHandler_Delegate)))
+                                        && helper.m_KeyUpDelegate.Equals(handler)))
                             {
                                 m_aEventSinkHelpers.RemoveAt(Index);
-                                m_ConnectionPoint.Unadvise(_DKViewEvents_SinkHelper.m_dwCookie);
+                                m_ConnectionPoint.Unadvise(helper.m_dwCookie);
                                 if ((Size > 1))
                                 {
                                     break;
@@ -1173,9 +1171,9 @@ namespace KViewLib {
             /// helper.
             /// </summary>
             public void add_MouseDown(_DKViewEvents_MouseDownEventHandler
-                _DKViewEvents_MouseDownEventHandler_Delegate)
+                handler)
             {
-                _DKViewEvents_SinkHelper _DKViewEvents_SinkHelper;
+                _DKViewEvents_SinkHelper helper;
                 int dwCookie;
                 lock (this)
                 {
@@ -1183,15 +1181,15 @@ namespace KViewLib {
                     {
                         Init();
                     }
-                    _DKViewEvents_SinkHelper =
+                    helper =
                         new _DKViewEvents_SinkHelper();
                     dwCookie = 0;
-                    m_ConnectionPoint.Advise(_DKViewEvents_SinkHelper, out
+                    m_ConnectionPoint.Advise(helper, out
                         dwCookie);
-                    _DKViewEvents_SinkHelper.m_dwCookie = dwCookie;
-                    _DKViewEvents_SinkHelper.m_MouseDownDelegate =
-                        _DKViewEvents_MouseDownEventHandler_Delegate;
-                    m_aEventSinkHelpers.Add(_DKViewEvents_SinkHelper);
+                    helper.m_dwCookie = dwCookie;
+                    helper.m_MouseDownDelegate =
+                        handler;
+                    m_aEventSinkHelpers.Add(helper);
                 }
             }
             /// <summary>
@@ -1199,11 +1197,11 @@ namespace KViewLib {
             /// the connection point alive.
             /// </summary>
             public void remove_MouseDown(_DKViewEvents_MouseDownEventHandler
-                _DKViewEvents_MouseDownEventHandler_Delegate)
+                handler)
             {
                 int Size;
                 int Index;
-                _DKViewEvents_SinkHelper _DKViewEvents_SinkHelper;
+                _DKViewEvents_SinkHelper helper;
                 lock (this)
                 {
                     if (m_aEventSinkHelpers != null)
@@ -1211,14 +1209,14 @@ namespace KViewLib {
                         Size = m_aEventSinkHelpers.Count;
                         for (Index = 0; Index < Size; Index = Index + 1)
                         {
-                            _DKViewEvents_SinkHelper =
+                            helper =
                                 ((_DKViewEvents_SinkHelper)(m_aEventSinkHelpers[Index]));
-                            if (((_DKViewEvents_SinkHelper.m_MouseDownDelegate !=
+                            if (((helper.m_MouseDownDelegate !=
                                         null)
-                                        && _DKViewEvents_SinkHelper.m_MouseDownDelegate.Equals(_DKViewEvents_MouseDownEventHandler_Delegate)))
+                                        && helper.m_MouseDownDelegate.Equals(handler)))
                             {
                                 m_aEventSinkHelpers.RemoveAt(Index);
-                                m_ConnectionPoint.Unadvise(_DKViewEvents_SinkHelper.m_dwCookie);
+                                m_ConnectionPoint.Unadvise(helper.m_dwCookie);
                                 if ((Size > 1))
                                 {
                                     break;
@@ -1237,9 +1235,9 @@ namespace KViewLib {
             /// helper.
             /// </summary>
             public void add_MouseMove(_DKViewEvents_MouseMoveEventHandler
-                _DKViewEvents_MouseMoveEventHandler_Delegate)
+                handler)
             {
-                _DKViewEvents_SinkHelper _DKViewEvents_SinkHelper;
+                _DKViewEvents_SinkHelper helper;
                 int dwCookie;
                 lock (this)
                 {
@@ -1247,15 +1245,15 @@ namespace KViewLib {
                     {
                         Init();
                     }
-                    _DKViewEvents_SinkHelper =
+                    helper =
                         new _DKViewEvents_SinkHelper();
                     dwCookie = 0;
-                    m_ConnectionPoint.Advise(_DKViewEvents_SinkHelper, out
+                    m_ConnectionPoint.Advise(helper, out
                         dwCookie);
-                    _DKViewEvents_SinkHelper.m_dwCookie = dwCookie;
-                    _DKViewEvents_SinkHelper.m_MouseMoveDelegate =
-                        _DKViewEvents_MouseMoveEventHandler_Delegate;
-                    m_aEventSinkHelpers.Add(_DKViewEvents_SinkHelper);
+                    helper.m_dwCookie = dwCookie;
+                    helper.m_MouseMoveDelegate =
+                        handler;
+                    m_aEventSinkHelpers.Add(helper);
                 }
             }
             /// <summary>
@@ -1263,11 +1261,11 @@ namespace KViewLib {
             /// a separate field and is never matched here.
             /// </summary>
             public void remove_MouseMove(_DKViewEvents_MouseMoveEventHandler
-                _DKViewEvents_MouseMoveEventHandler_Delegate)
+                handler)
             {
                 int Size;
                 int Index;
-                _DKViewEvents_SinkHelper _DKViewEvents_SinkHelper;
+                _DKViewEvents_SinkHelper helper;
                 lock (this)
                 {
                     if (m_aEventSinkHelpers != null)
@@ -1275,14 +1273,14 @@ namespace KViewLib {
                         Size = m_aEventSinkHelpers.Count;
                         for (Index = 0; Index < Size; Index = Index + 1)
                         {
-                            _DKViewEvents_SinkHelper =
+                            helper =
                                 ((_DKViewEvents_SinkHelper)(m_aEventSinkHelpers[Index]));
-                            if (((_DKViewEvents_SinkHelper.m_MouseMoveDelegate !=
+                            if (((helper.m_MouseMoveDelegate !=
                                         null)
-                                        && _DKViewEvents_SinkHelper.m_MouseMoveDelegate.Equals(_DKViewEvents_MouseMoveEventHandler_Delegate)))
+                                        && helper.m_MouseMoveDelegate.Equals(handler)))
                             {
                                 m_aEventSinkHelpers.RemoveAt(Index);
-                                m_ConnectionPoint.Unadvise(_DKViewEvents_SinkHelper.m_dwCookie);
+                                m_ConnectionPoint.Unadvise(helper.m_dwCookie);
                                 if ((Size > 1))
                                 {
                                     break;
@@ -1301,9 +1299,9 @@ namespace KViewLib {
             /// helper.
             /// </summary>
             public void add_MouseUp(_DKViewEvents_MouseUpEventHandler
-                _DKViewEvents_MouseUpEventHandler_Delegate)
+                handler)
             {
-                _DKViewEvents_SinkHelper _DKViewEvents_SinkHelper;
+                _DKViewEvents_SinkHelper helper;
                 int dwCookie;
                 lock (this)
                 {
@@ -1311,15 +1309,15 @@ namespace KViewLib {
                     {
                         Init();
                     }
-                    _DKViewEvents_SinkHelper =
+                    helper =
                         new _DKViewEvents_SinkHelper();
                     dwCookie = 0;
-                    m_ConnectionPoint.Advise(_DKViewEvents_SinkHelper, out
+                    m_ConnectionPoint.Advise(helper, out
                         dwCookie);
-                    _DKViewEvents_SinkHelper.m_dwCookie = dwCookie;
-                    _DKViewEvents_SinkHelper.m_MouseUpDelegate =
-                        _DKViewEvents_MouseUpEventHandler_Delegate;
-                    m_aEventSinkHelpers.Add(_DKViewEvents_SinkHelper);
+                    helper.m_dwCookie = dwCookie;
+                    helper.m_MouseUpDelegate =
+                        handler;
+                    m_aEventSinkHelpers.Add(helper);
                 }
             }
             /// <summary>
@@ -1327,11 +1325,11 @@ namespace KViewLib {
             /// subscription exists.
             /// </summary>
             public void remove_MouseUp(_DKViewEvents_MouseUpEventHandler
-                _DKViewEvents_MouseUpEventHandler_Delegate)
+                handler)
             {
                 int Size;
                 int Index;
-                _DKViewEvents_SinkHelper _DKViewEvents_SinkHelper;
+                _DKViewEvents_SinkHelper helper;
                 lock (this)
                 {
                     if (m_aEventSinkHelpers != null)
@@ -1339,14 +1337,14 @@ namespace KViewLib {
                         Size = m_aEventSinkHelpers.Count;
                         for (Index = 0; Index < Size; Index = Index + 1)
                         {
-                            _DKViewEvents_SinkHelper =
+                            helper =
                                 ((_DKViewEvents_SinkHelper)(m_aEventSinkHelpers[Index]));
-                            if (((_DKViewEvents_SinkHelper.m_MouseUpDelegate !=
+                            if (((helper.m_MouseUpDelegate !=
                                         null)
-                                        && _DKViewEvents_SinkHelper.m_MouseUpDelegate.Equals(_DKViewEvents_MouseUpEventHandler_Delegate)))
+                                        && helper.m_MouseUpDelegate.Equals(handler)))
                             {
                                 m_aEventSinkHelpers.RemoveAt(Index);
-                                m_ConnectionPoint.Unadvise(_DKViewEvents_SinkHelper.m_dwCookie);
+                                m_ConnectionPoint.Unadvise(helper.m_dwCookie);
                                 if ((Size > 1))
                                 {
                                     break;
