@@ -119,27 +119,27 @@ namespace GaldeTor
         private void wb_DocumentCompleted(object sender, WebBrowserDocumentCompletedEventArgs e)
         {
             WebBrowser wb = (WebBrowser)sender;
-            HtmlElement heHeader = wb.Document.GetElementById("PageHeight");
-            if (heHeader != null)
+            HtmlElement heElement = wb.Document.GetElementById("PageHeight");
+            if (heElement != null)
             {
-                wb.Parent.Height = Convert.ToInt32(heHeader.InnerText);
+                wb.Parent.Height = Convert.ToInt32(heElement.InnerText);
             }
-            heHeader = null;
-            heHeader = wb.Document.GetElementById("PageWidth");
-            if (heHeader != null)
+            heElement = null;
+            heElement = wb.Document.GetElementById("PageWidth");
+            if (heElement != null)
             {
-                wb.Parent.Width = Convert.ToInt32(heHeader.InnerText);
+                wb.Parent.Width = Convert.ToInt32(heElement.InnerText);
             }
-            heHeader = null;
+            heElement = null;
 
             wb.Parent.Top = (Screen.PrimaryScreen.Bounds.Height - wb.Parent.Height) / 2;
             wb.Parent.Left = (Screen.PrimaryScreen.Bounds.Width - wb.Parent.Width) / 2;
 
 
-            heHeader = wb.Document.GetElementById("UploadPage");
-            if (heHeader != null)
+            heElement = wb.Document.GetElementById("UploadPage");
+            if (heElement != null)
             {
-                switch (heHeader.InnerText.ToUpper())
+                switch (heElement.InnerText.ToUpper())
                 {
                     case "DOKUMENT":
                         string strJmenoSouboru = wb.Document.GetElementById("JmenoSouboru_DokumentVerze").GetAttribute("value");
@@ -179,12 +179,12 @@ namespace GaldeTor
                         ((Form)wb.Parent).DialogResult = DialogResult.Cancel;
                         break;
                     default:
-                        string strBoundary = "-----------------------------" + Environment.NewLine;
-                        strBoundary += "Content-Disposition: form-data; name=\"filer\"; kod=\"BASE64\"; filename=\"" + CP.Soubor + "\"" + Environment.NewLine;
-                        strBoundary += "Content-Type: application/octet-stream" + Environment.NewLine + Environment.NewLine;
-                        strBoundary += ReadFileAsBase64(CP.Soubor) + Environment.NewLine;
-                        strBoundary += "-----------------------------" + Environment.NewLine;
-                        wb.Navigate(heHeader.InnerText, null, Encoding.Default.GetBytes(strBoundary), "");
+                        string strPostData = "-----------------------------" + Environment.NewLine;
+                        strPostData += "Content-Disposition: form-data; name=\"filer\"; kod=\"BASE64\"; filename=\"" + CP.Soubor + "\"" + Environment.NewLine;
+                        strPostData += "Content-Type: application/octet-stream" + Environment.NewLine + Environment.NewLine;
+                        strPostData += ReadFileAsBase64(CP.Soubor) + Environment.NewLine;
+                        strPostData += "-----------------------------" + Environment.NewLine;
+                        wb.Navigate(heElement.InnerText, null, Encoding.Default.GetBytes(strPostData), "");
                         break;
                 }
             }
