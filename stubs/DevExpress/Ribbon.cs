@@ -396,9 +396,8 @@ namespace DevExpress.XtraBars.Ribbon
             {
                 if (gallery.ShowGroupCaption && !string.IsNullOrEmpty(g.Caption))
                     menu.Items.Add(new ToolStripLabel(g.Caption) { Font = new Font(menu.Font, FontStyle.Bold) });
-                foreach (var it in g.Items)
+                foreach (var item in g.Items)
                 {
-                    var item = it;
                     var mi = new ToolStripMenuItem(gallery.ShowItemText ? item.Caption : "", item.Image);
                     mi.Click += (s, e) => GalleryItemClick?.Invoke(this, new GalleryItemClickEventArgs(gallery, item));
                     menu.Items.Add(mi);

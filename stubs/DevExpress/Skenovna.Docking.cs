@@ -403,7 +403,7 @@ namespace DevExpress.XtraBars.Docking
                 {
                     // A container shows while one of its panels does.
                     container.visibility = container.ChildPanels.Any(c => c.visibility == DockVisibility.Visible) ? DockVisibility.Visible : DockVisibility.Hidden;
-                    ((Control)container).Visible = container.visibility == DockVisibility.Visible;
+                    container.Visible = container.visibility == DockVisibility.Visible;
                     container.PerformLayout();
                 }
             }

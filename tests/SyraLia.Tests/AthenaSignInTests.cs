@@ -88,7 +88,7 @@ namespace SyraLia.Tests
         }
 
         readonly string binDir = Path.GetDirectoryName(typeof(global::Skenovna2).Assembly.Location);
-        readonly string data = Path.Combine(Path.GetTempPath(), "athena-i5-" + Guid.NewGuid().ToString("N"));
+        readonly string data = Path.Combine(Path.GetTempPath(), "AthenaSignInTests-" + Guid.NewGuid().ToString("N"));
         readonly string configText;
         /// <summary>Document folders a test makes in the module's temp folder, removed at the end.</summary>
         readonly List<string> documents = new List<string>();

@@ -160,12 +160,12 @@ namespace SyraLia.Tests
 
             // The ribbon's profile menu switches back to Import.
             AACMenuItemDropDownButton menu = (AACMenuItemDropDownButton)Get(ctl, "ddb_Profiles");
-            AACMenuItem import = menu.Items.Cast<AACMenuItem>().Single(i => ((ProfileConfig)((AACMenuItemBase)i).Value).Key == "Import");
+            AACMenuItem import = menu.Items.Single(i => ((ProfileConfig)i.Value).Key == "Import");
             Call(ctl, "profileComboBox_SelectedValueChanged", import, EventArgs.Empty);
             Assert.Equal("Import", new ConfigManager().Profiles.ActiveProfile.Key);
 
             // Deleting removes the active profile (back to P8 first) and makes the remaining one active.
-            AACMenuItem p8 = menu.Items.Cast<AACMenuItem>().Single(i => ((ProfileConfig)((AACMenuItemBase)i).Value).Key == "P8");
+            AACMenuItem p8 = menu.Items.Single(i => ((ProfileConfig)i.Value).Key == "P8");
             Call(ctl, "profileComboBox_SelectedValueChanged", p8, EventArgs.Empty);
             Drive(() => Click(ctl, "buttonRemoveProfile_Click"), box => DialogResult.Yes);
             Assert.Null(Load().SelectSingleNode("//profile[@key='P8']"));
