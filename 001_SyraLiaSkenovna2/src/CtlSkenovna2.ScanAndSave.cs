@@ -305,7 +305,7 @@ namespace SyraLia.Skenovna2
                 ActiveDocument.ID = Batch.Children.Count;
 
                 //Pokuď je vše ok Dokument je uložen do hlavní batch/ 
-                Batch.Children.Add((TScanItem)ActiveDocument);
+                Batch.Children.Add(ActiveDocument);
                 Batch.SetActiveDocument(ActiveDocument);
                 CurrentDocument = ActiveDocument;
 
@@ -461,7 +461,7 @@ namespace SyraLia.Skenovna2
                     // The default name is "D" plus a nine-digit number one above the current
                     // count: with 2 documents present, the new one is "D000000003" with ID 2.
                     ActiveDocument = new TDocument(string.Format("D{0:000000000}", Batch.Children.Count + 1), Batch.Children.Count);
-                    Batch.Children.Add((TScanItem)ActiveDocument);
+                    Batch.Children.Add(ActiveDocument);
                     Batch.SetActiveDocument(ActiveDocument);
                     AddDocumentToTreeView(ActiveDocument);
                 }
@@ -476,7 +476,7 @@ namespace SyraLia.Skenovna2
                 CurrentPage = Page;
                 // The page must be in Children before AddPageToTreeView, and the next line selects
                 // the tree's last node, which is this page.
-                ActiveDocument.Children.Add((TScanItem)Page);
+                ActiveDocument.Children.Add(Page);
                 //Zde se v TreeView uklada dokument s jedne straje do stromu
                 AddPageToTreeView(ActiveDocument, Page);
 
@@ -565,15 +565,15 @@ namespace SyraLia.Skenovna2
                     // result goes on to the next document.
                     foreach (TDocument Dokument in Batch.Children.ToArray())
                     {                    
-                        string isReturned = SaveDocument(Dokument);
-                        if (isReturned == null) return;
+                        string saveResult = SaveDocument(Dokument);
+                        if (saveResult == null) return;
                         //Ošetreni chybovych hlaseni
-                        if (isReturned == "Nemate právo odesílání do aplikace. Přihlašte se prosím!") return;
-                        if (isReturned == "Ke vzdálenému serveru se nelze připojit.") return;
-                        if (isReturned == "Špatná cesta SOAP rozhraní! Prosím, kontaktujte administrátora!") return;
-                        if (isReturned == "Při vytváření dokumentu XML došlo k chybě") return;
-                        if (isReturned == "Cesta napojení na aplikace nemůže být prázdná!") return;
-                        if (isReturned == "Nazev aplikace nemůže být prázdný!") return;
+                        if (saveResult == "Nemate právo odesílání do aplikace. Přihlašte se prosím!") return;
+                        if (saveResult == "Ke vzdálenému serveru se nelze připojit.") return;
+                        if (saveResult == "Špatná cesta SOAP rozhraní! Prosím, kontaktujte administrátora!") return;
+                        if (saveResult == "Při vytváření dokumentu XML došlo k chybě") return;
+                        if (saveResult == "Cesta napojení na aplikace nemůže být prázdná!") return;
+                        if (saveResult == "Nazev aplikace nemůže být prázdný!") return;
 
                         TreeViewLayoutRefresh(Batch);
                     }
@@ -598,7 +598,7 @@ namespace SyraLia.Skenovna2
                 return null;
             }
 
-            string isReturned;
+            string saveResult;
 
             try
             {
@@ -606,8 +606,8 @@ namespace SyraLia.Skenovna2
                 if (fThemisConnector != null)
                 {
                     this.saveToUrl(Dokument);
-                    isReturned = string.Empty;
-                    return isReturned;
+                    saveResult = string.Empty;
+                    return saveResult;
                 }
                 if (release.GetType() == typeof(TReleaseInteractiveApplicationSOAP))
                 {
@@ -616,13 +616,13 @@ namespace SyraLia.Skenovna2
                         MessageBox.Show(string.Format("Nemate právo ukložit {0} do aplikace. Přihlašte se prosím!", Utils.Lokalizace("Dokument", "Dokument").ToLower()),
                             "Chyba při ukládání", MessageBoxButtons.OK, MessageBoxIcon.Error);
 
-                        isReturned = string.Format("Nemate právo uložit {0} do aplikace. Přihlašte se prosím!", Utils.Lokalizace("Dokument", "Dokument").ToLower());
-                        return isReturned;
+                        saveResult = string.Format("Nemate právo uložit {0} do aplikace. Přihlašte se prosím!", Utils.Lokalizace("Dokument", "Dokument").ToLower());
+                        return saveResult;
                     }
                 }
                 #endregion
 
-                isReturned = string.Empty;
+                saveResult = string.Empty;
                 // Processing is set only after the login checks. The finally block resets it on
                 // every path, including the early returns.
                 Processing = true;
@@ -630,15 +630,15 @@ namespace SyraLia.Skenovna2
                 // result.
                 if (Dokument.Status == TDocument.DocumentStatus.Saved)
                 {
-                    isReturned = string.Empty;
-                    return isReturned;
+                    saveResult = string.Empty;
+                    return saveResult;
                 }
                 else
                 {
                     if (Dokument.Children.Count == 0) 
                     {
-                        isReturned = string.Empty;
-                        return isReturned;
+                        saveResult = string.Empty;
+                        return saveResult;
                     }
                     if (release.GetType().Equals(typeof(TReleaseInteractiveApplicationSOAP))) //Interaktivni aplikace
                     {
@@ -652,8 +652,8 @@ namespace SyraLia.Skenovna2
                         }
 
                         frmSendBarcode.ZpusobSkenovaniStav = AktualniZpusobSkenovani;
-                        // SetPisemnostEC "1" selects mode 0 and any other value selects mode 1.
-                        frmSendBarcode.SendToAthenaMode((SendToAthena)(release.SetPisemnostEC == "1" ? 0 : 1));
+                        // SetPisemnostEC "1" selects EvCislo and any other value selects BarCode.
+                        frmSendBarcode.SendToAthenaMode(release.SetPisemnostEC == "1" ? SendToAthena.EvCislo : SendToAthena.BarCode);
 
                         if (frmSendBarcode.ShowDialog() == DialogResult.OK)
                         {
@@ -687,7 +687,7 @@ namespace SyraLia.Skenovna2
                                         Dokument.ConvertToPDFA();
                                     }
                                 }
-                                isReturned = release.Release(xmlConfig, Dokument);
+                                saveResult = release.Release(xmlConfig, Dokument);
                                 break;
                             case "TIFF":
                                 if (Dokument.Children.Count > 0)
@@ -700,7 +700,7 @@ namespace SyraLia.Skenovna2
                                         Dokument.FileName = tempPath2;
                                     }
                                 }
-                                isReturned = release.Release(xmlConfig, Dokument);
+                                saveResult = release.Release(xmlConfig, Dokument);
                                 break;
                         }
                     }
@@ -728,7 +728,7 @@ namespace SyraLia.Skenovna2
                         }
                         foreach (TPage soubor in ListPage)
                         {
-                            Dokument.Children.Remove((TScanItem)soubor);
+                            Dokument.Children.Remove(soubor);
                             if (File.Exists(soubor.FilePath))
                             {
                                 // Repeats until Delete succeeds, calling WaitForFile and Collect
@@ -741,7 +741,7 @@ namespace SyraLia.Skenovna2
                                 }
                             }
                         }
-                        Batch.Children.Remove((TScanItem)Dokument);
+                        Batch.Children.Remove(Dokument);
                         if (Directory.Exists(Dokument.Directory))
                         {
                             // Directory.Delete without the recursive flag throws if anything else
@@ -749,7 +749,7 @@ namespace SyraLia.Skenovna2
                             Directory.Delete(Dokument.Directory);
                         }
                         Utils.LogWrite("Je odstraněn dokument: " + Dokument.Directory, "CtlSkenovna2.SaveDocument", Logging.LogSeverity.Info);
-                        ((TBatch)Batch).IndexingDocumnet();
+                        Batch.IndexingDocumnet();
                         Utils.LogWrite("Indexování dokumentu v dávce", "CtlSkenovna2.SaveDocument", Logging.LogSeverity.Info);
                         // The node is looked up by Dokument.ID, following the same rule that the
                         // document's ID is its index under the batch node.
@@ -769,7 +769,7 @@ namespace SyraLia.Skenovna2
                         }
                     }
                     #endregion
-                    return isReturned;
+                    return saveResult;
                 }
             }
             catch (Exception ex)
@@ -825,8 +825,7 @@ namespace SyraLia.Skenovna2
             try
             {
                 frmSaveThemis saveToThemisForm = new frmSaveThemis(themisConnector, fThemisAppInfo);
-                DialogResult d = saveToThemisForm.ShowDialog(this);
-                if (d == DialogResult.OK)
+                if (saveToThemisForm.ShowDialog(this) == DialogResult.OK)
                 {
                     int IdSlozkaNad;
                     IdSlozkaNad = saveToThemisForm.ID_slozkaNad;
@@ -837,10 +836,9 @@ namespace SyraLia.Skenovna2
                         MessageBox.Show("Nepodařilo se uložit soubory.");
                         throw (new Exception("Nepodařilo se načíst ID_SlozkaNad"));
                     }
-                    frmThemisUpload themisUpload = new frmThemisUpload(dokument, IdSlozkaNad, release, themisConnector, fThemisAppInfo, Scanner);                       
-                    DialogResult _dr = themisUpload.ShowDialog(this);
+                    frmThemisUpload uploadForm = new frmThemisUpload(dokument, IdSlozkaNad, release, themisConnector, fThemisAppInfo, Scanner);                       
 
-                    if(_dr == DialogResult.OK)
+                    if(uploadForm.ShowDialog(this) == DialogResult.OK)
                     {
                         MessageBox.Show("Uložení PDF proběhlo v pořádku.");
                     }
@@ -859,7 +857,7 @@ namespace SyraLia.Skenovna2
                         }
                         foreach (TPage soubor in ListPage)
                         {
-                            dokument.Children.Remove((TScanItem)soubor);
+                            dokument.Children.Remove(soubor);
                             if (File.Exists(soubor.FilePath))
                             {
                                 while (!Delete(soubor.FilePath))
@@ -869,13 +867,13 @@ namespace SyraLia.Skenovna2
                                 }
                             }
                         }
-                        Batch.Children.Remove((TScanItem)dokument);
+                        Batch.Children.Remove(dokument);
                         if (Directory.Exists(dokument.Directory))
                         {
                             Directory.Delete(dokument.Directory);
                         }
                         Utils.LogWrite("Je odstraněn dokument: " + dokument.Directory, "CtlSkenovna2.SaveToUrl", Logging.LogSeverity.Info);
-                        ((TBatch)Batch).IndexingDocumnet();
+                        Batch.IndexingDocumnet();
                         Utils.LogWrite("Indexování dokumentu v dávce", "CtlSkenovna2.SaveToUrl", Logging.LogSeverity.Info);
                         treeViewLayout.Nodes[0].Nodes[dokument.ID].Remove();
                         if (Batch.Children.Count == 0)
@@ -969,15 +967,15 @@ namespace SyraLia.Skenovna2
                     // other result goes on to the next document.
                     foreach (TDocument dokument in Batch.Children.ToArray())
                     {
-                        string isReturned = SaveDocumentWithReport(dokument);
-                        if (isReturned == null) return;
+                        string saveResult = SaveDocumentWithReport(dokument);
+                        if (saveResult == null) return;
                         //Ošetreni chybovych hlaseni
-                        if (isReturned == "Nemate právo odesílání do aplikace. Přihlašte se prosím!") return;
-                        if (isReturned == "Ke vzdálenému serveru se nelze připojit.") return;
-                        if (isReturned == "Špatná cesta SOAP rozhraní! Prosím, kontaktujte administrátora!") return;
-                        if (isReturned == "Při vytváření dokumentu XML došlo k chybě") return;
-                        if (isReturned == "Cesta napojení na aplikace nemůže být prázdná!") return;
-                        if (isReturned == "Nazev aplikace nemůže být prázdný!") return;
+                        if (saveResult == "Nemate právo odesílání do aplikace. Přihlašte se prosím!") return;
+                        if (saveResult == "Ke vzdálenému serveru se nelze připojit.") return;
+                        if (saveResult == "Špatná cesta SOAP rozhraní! Prosím, kontaktujte administrátora!") return;
+                        if (saveResult == "Při vytváření dokumentu XML došlo k chybě") return;
+                        if (saveResult == "Cesta napojení na aplikace nemůže být prázdná!") return;
+                        if (saveResult == "Nazev aplikace nemůže být prázdný!") return;
 
                         TreeViewLayoutRefresh(Batch);
                     }
