@@ -41,7 +41,7 @@ namespace SyraLia.Skenovna2
         }
 
         /// <summary>
-        /// Values are the IOCompression codes that SetScannerImageFormat writes as literals for the
+        /// Values are the IOCompression codes that SetScannerImageFormat writes for the
         /// matching names.
         /// </summary>
         public enum Compression
@@ -444,11 +444,11 @@ namespace SyraLia.Skenovna2
                     {
                         if (ImageFileCompression == "None")
                         {
-                            axKScan.IOCompression = 0x10;
+                            axKScan.IOCompression = (int)Compression.Uncompressed;
                         }
                         else if (ImageFileCompression == "LZW")
                         {
-                            axKScan.IOCompression = 0x80;
+                            axKScan.IOCompression = (int)Compression.LZW;
                         }
                         else if (ImageFileCompression == "ZIP")
                         {
@@ -456,11 +456,11 @@ namespace SyraLia.Skenovna2
                         }
                         else if (ImageFileCompression == "CCITT4")
                         {
-                            axKScan.IOCompression = 8;
+                            axKScan.IOCompression = (int)Compression.CCITT4;
                         }
                         else if (ImageFileCompression == "JPEG")
                         {
-                            axKScan.IOCompression = 0x2000;
+                            axKScan.IOCompression = (int)Compression.JPEG;
                         }
                     }
                 }
@@ -469,7 +469,7 @@ namespace SyraLia.Skenovna2
                     // JPEG always uses compression code 0x2000, whatever compression the profile
                     // names.
                     axKScan.IOStgFlt = "JPG";
-                    axKScan.IOCompression = 0x2000;
+                    axKScan.IOCompression = (int)Compression.JPEG;
                 }
                 return true;
             }
@@ -537,35 +537,35 @@ namespace SyraLia.Skenovna2
                 {
                     if (paperSize == "A4")
                     {
-                        axKScan.ScanSize = 0x10;
+                        axKScan.ScanSize = (int)PaperSize.A4;
                     }
                     else if (paperSize == "A5")
                     {
-                        axKScan.ScanSize = 0x20;
+                        axKScan.ScanSize = (int)PaperSize.A5;
                     }
                     else if (paperSize == "Letter")
                     {
-                        axKScan.ScanSize = 0x80;
+                        axKScan.ScanSize = (int)PaperSize.Letter;
                     }
                     else if (paperSize == "B5")
                     {
-                        axKScan.ScanSize = 0x2000;
+                        axKScan.ScanSize = (int)PaperSize.B5;
                     }
                     else if (paperSize == "B6")
                     {
-                        axKScan.ScanSize = 0x4000;
+                        axKScan.ScanSize = (int)PaperSize.B6;
                     }
                     else if (paperSize == "Legal")
                     {
-                        axKScan.ScanSize = 0x8000;
+                        axKScan.ScanSize = (int)PaperSize.Legal;
                     }
                     else if (paperSize == "Maximum")
                     {
-                        axKScan.ScanSize = 0x400000;
+                        axKScan.ScanSize = (int)PaperSize.Maximum;
                     }
                     else if (paperSize == "Minimum")
                     {
-                        axKScan.ScanSize = 0x2000000;
+                        axKScan.ScanSize = (int)PaperSize.Minimum;
                     }
                 }
                 return true;
@@ -670,7 +670,7 @@ namespace SyraLia.Skenovna2
                     // Glass scanning always forces duplex off and ignores Side.
                     if (Source == "Sklo")
                     {
-                        axKScan.ScanSource = (short)1;
+                        axKScan.ScanSource = 1;
                         axKScan.ScanDuplex = false;
                         if (Process != null)
                         {
@@ -692,7 +692,7 @@ namespace SyraLia.Skenovna2
                     }
                     if (Source == "Podavač")
                     {
-                        axKScan.ScanSource = (short)2;
+                        axKScan.ScanSource = 2;
                         if (Process != null)
                         {
                             if (!(Process == "Single"))
@@ -733,7 +733,7 @@ namespace SyraLia.Skenovna2
                     Scanner.Source = "Sklo";
                     Scanner.Process = "Single";
                     Scanner.Side = "SingleSide";
-                    axKScan.ScanSource = (short)1;
+                    axKScan.ScanSource = 1;
                     axKScan.DeviceMethod = KScanLib.enumDeviceMethod.cMethodDefault;
                     axKScan.ScanDuplex = false;
                     return true;
@@ -743,7 +743,7 @@ namespace SyraLia.Skenovna2
                     Scanner.Source = "Podavač";
                     Scanner.Process = "Batch";
                     Scanner.Side = "Duplex";
-                    axKScan.ScanSource = (short)2;
+                    axKScan.ScanSource = 2;
                     axKScan.DeviceMethod = KScanLib.enumDeviceMethod.cMethodDeviceDialog;
                     axKScan.ScanDuplex = true;
                 }
