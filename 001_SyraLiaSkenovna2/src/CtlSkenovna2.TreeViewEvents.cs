@@ -21,10 +21,10 @@ namespace SyraLia.Skenovna2
 		{
 			try
 			{
-				TreeNode selectedNodes = e.Node;
-				if (selectedNodes is ScanTreeNode)
+				TreeNode collapsedNode = e.Node;
+				if (collapsedNode is ScanTreeNode)
 				{
-					ScanTreeNode scanTreeNode = (ScanTreeNode)selectedNodes;
+					ScanTreeNode scanTreeNode = (ScanTreeNode)collapsedNode;
                     if (scanTreeNode.ScanItem is TBatch)
 					{
                         // Collapsing the batch node collapses the whole tree and clears the
@@ -145,14 +145,14 @@ namespace SyraLia.Skenovna2
 			{
 				if ((e.Button == MouseButtons.Right) && (selectNode != null) && (selectNode is ScanTreeNode))
 				{
-					ScanTreeNode selectedNodes = (ScanTreeNode)selectNode;
+					ScanTreeNode selectedScanNode = (ScanTreeNode)selectNode;
 
-					if (selectedNodes.ScanItem is TPage)
+					if (selectedScanNode.ScanItem is TPage)
 					{
 						oldSelectNode = treeViewLayout.SelectedNode;
 						treeViewLayout.SelectedNode = selectNode;
 					}
-					if (selectedNodes.ScanItem is TDocument)
+					if (selectedScanNode.ScanItem is TDocument)
                     {
                         oldSelectNode = treeViewLayout.SelectedNode;
 						treeViewLayout.SelectedNode = selectNode;
@@ -279,7 +279,7 @@ namespace SyraLia.Skenovna2
                     {
                         cells.Add("Typ", Utils.Lokalizace("Dokument", "Dokument"));
                     }
-                    else if (((TDocument)ScanItem).Type == TDocument.DocumentType.Attachment)
+                    else if (doc.Type == TDocument.DocumentType.Attachment)
                     {
                         cells.Add("Typ", "Příloha");
                     }
@@ -675,17 +675,17 @@ namespace SyraLia.Skenovna2
                     dropNodeDocument.Children.Clear();
                     dropNodeDocument.Thumbnails.Images.Clear();
 
-                    TreeNode nodewho;
+                    TreeNode targetDocumentNode;
                     if (dropNode.Tag.ToString().ToLower().Contains("page"))
                     {
-                        nodewho = dropNode.Parent;
+                        targetDocumentNode = dropNode.Parent;
                     }
                     else
                     {
-                        nodewho = dropNode;
+                        targetDocumentNode = dropNode;
                     }
 
-                    foreach (TreeNode node in nodewho.Nodes)
+                    foreach (TreeNode node in targetDocumentNode.Nodes)
                     {
                         int index = node.Index + 1;
                         node.Name = string.Format("Stránka {0}", index);
@@ -728,10 +728,10 @@ namespace SyraLia.Skenovna2
         /// </summary>
         private string checkForExistingFile(string filePath, string fileExt, string fileName)
         {
-            string hfn = Path.Combine(filePath, string.Format("{0}{1}", fileName, fileExt));
-            if (!File.Exists(hfn))
+            string candidatePath = Path.Combine(filePath, string.Format("{0}{1}", fileName, fileExt));
+            if (!File.Exists(candidatePath))
             {
-                return hfn;
+                return candidatePath;
             }
             else
             {
@@ -759,8 +759,8 @@ namespace SyraLia.Skenovna2
                             for (int childIndex = 0; childIndex < document.Children.Count; childIndex++)
                             {
                                 ScanTreeNode node = new ScanTreeNode(document.Children[childIndex], document.Children[childIndex].Name);
-                                node.ImageIndex = 10;
-                                node.SelectedImageIndex = 10;
+                                node.ImageIndex = (int)ScanItemsImageIndex.iPage;
+                                node.SelectedImageIndex = (int)ScanItemsImageIndex.iPage;
                                 node.Tag = node.ScanItem.GetType();
                                 treeViewLayout.Nodes[0].Nodes[
                                     nodeDoc.Index].Nodes.Add(node);
