@@ -48,8 +48,6 @@ namespace SyraLia.Skenovna2
 
                 Processing = true;
 
-                string msg = String.Empty;
-
                 // An empty document returns before anything else happens, but the finally block
                 // still resets the status and Processing.
                 if (Dokument.Children.Count == 0)                                       //Ošetření ukládání dokumentu s nulovým počtem obrázků
@@ -144,7 +142,7 @@ namespace SyraLia.Skenovna2
                     }
                 }
 
-                return msg;
+                return String.Empty;
             }
             catch (Exception ex)
             {
@@ -382,7 +380,7 @@ namespace SyraLia.Skenovna2
                     CurrentDocument.Status = TDocument.DocumentStatus.Corrected;
 
                     //Uložení miniatury po změnách
-                    MiniImage = ieViewer1.Image.CreateBitmap().GetThumbnailImage(125, 125, null, (IntPtr)0);
+                    MiniImage = ieViewer1.Image.CreateBitmap().GetThumbnailImage(125, 125, null, IntPtr.Zero);
                     using (Graphics g = Graphics.FromImage(MiniImage))
                     {
                         // The border is drawn 2 px inside the right and bottom edges; on a 125x125
@@ -433,9 +431,7 @@ namespace SyraLia.Skenovna2
         {
             try
             {
-                double zoom = Convert.ToDouble(((AACComboItem)sender).DisplayName.Trim());
-
-                ieViewer1.Zoom = zoom;
+                ieViewer1.Zoom = Convert.ToDouble(((AACComboItem)sender).DisplayName.Trim());
             }
             catch (Exception ex)
             {
@@ -548,10 +544,10 @@ namespace SyraLia.Skenovna2
             {
                 // The help file must sit next to the executing assembly; if it is missing, the
                 // error is logged and shown to the user.
-                ProcessStartInfo ThumbnailView = new ProcessStartInfo(Path.Combine(Path.GetDirectoryName(Assembly.GetExecutingAssembly().Location), "SyraLiaSkenovna.chm"));
-                Process PDFViewer = new Process();
-                PDFViewer.StartInfo = ThumbnailView;
-                PDFViewer.Start();
+                ProcessStartInfo helpStartInfo = new ProcessStartInfo(Path.Combine(Path.GetDirectoryName(Assembly.GetExecutingAssembly().Location), "SyraLiaSkenovna.chm"));
+                Process helpProcess = new Process();
+                helpProcess.StartInfo = helpStartInfo;
+                helpProcess.Start();
             }
             catch (Exception ex)
             {
@@ -681,7 +677,7 @@ namespace SyraLia.Skenovna2
                     if (item.GetType() == typeof(AACMenuItemCheckBox) && item.ID == e.Panel.Name)
                     {
                         ((AACMenuItemCheckBox)item).IsChecked = false;
-                        ((AACMenuItem)(AACMenuItemCheckBox)item).RaiseStateChanged();
+                        item.RaiseStateChanged();
                     }
                 }
             }
@@ -952,11 +948,11 @@ namespace SyraLia.Skenovna2
                 {
                     if (Batch.Children.Count > 0)
                     {
-                        foreach (ScanTreeNode TreeNode in treeViewLayout.Nodes[0].Nodes)
+                        foreach (ScanTreeNode documentNode in treeViewLayout.Nodes[0].Nodes)
                         {
-                            if (TreeNode.ScanItem is TDocument)
+                            if (documentNode.ScanItem is TDocument)
                             {
-                                SetTreeViewNodeIcon(TreeNode, (TDocument)TreeNode.ScanItem);
+                                SetTreeViewNodeIcon(documentNode, (TDocument)documentNode.ScanItem);
                             }
                         }
                     }
