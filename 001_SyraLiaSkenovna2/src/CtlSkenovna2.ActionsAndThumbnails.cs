@@ -92,7 +92,7 @@ namespace SyraLia.Skenovna2
                                         imgLoadUniv.LoadImage(Path.Combine(barCodeInTree.Directory, pageIns.FileName));
                                         // A 320 by 320 thumbnail gets a black frame drawn just
                                         // inside its edges, so thumbnails stand apart in the list.
-                                        MiniImage = imgLoadUniv.CreateBitmap().GetThumbnailImage(320, 320, null, (IntPtr)0);
+                                        MiniImage = imgLoadUniv.CreateBitmap().GetThumbnailImage(320, 320, null, IntPtr.Zero);
                                         using (Graphics gr = Graphics.FromImage(MiniImage))
                                         {
                                             gr.DrawRectangle(Pens.Black, 0, 0, MiniImage.Width - 2, MiniImage.Height - 2);
@@ -187,9 +187,9 @@ namespace SyraLia.Skenovna2
                         int actualDocumentCountChildren = actualDokument.Children.Count;
 
                         //hledam v kolekci stranek dokumentu aktualni stranku
-                        foreach (TScanItem ddd in actualDokument.Children)
+                        foreach (TScanItem scanItem in actualDokument.Children)
                         {
-                            if (ddd == actualPage)
+                            if (scanItem == actualPage)
                             {
                                 //index, na kterem je stranka
                                 int indexOfPage = actualPage.ID - 1;
@@ -230,17 +230,17 @@ namespace SyraLia.Skenovna2
                                     {
                                         if (!barCodeInTree.Thumbnails.Images.ContainsKey(pageIns.FileName))
                                         {
-                                            IEImage IEImage1 = new IEImage();
-                                            IEImage1.LoadImage(Path.Combine(barCodeInTree.Directory, pageIns.FileName));
-                                            MiniImage = IEImage1.CreateBitmap().GetThumbnailImage(320, 320, null, (IntPtr)0);
+                                            IEImage pageImage = new IEImage();
+                                            pageImage.LoadImage(Path.Combine(barCodeInTree.Directory, pageIns.FileName));
+                                            MiniImage = pageImage.CreateBitmap().GetThumbnailImage(320, 320, null, IntPtr.Zero);
                                             using (Graphics gr = Graphics.FromImage(MiniImage))
                                             {
                                                 gr.DrawRectangle(Pens.Black, 0, 0, MiniImage.Width - 2, MiniImage.Height - 2);
                                             }
                                             pageIns.Thumbnail = MiniImage;
                                             barCodeInTree.Thumbnails.Images.Add(pageIns.FileName, MiniImage);
-                                            IEImage1.Clear();
-                                            IEImage1.Dispose();
+                                            pageImage.Clear();
+                                            pageImage.Dispose();
                                         }
                                     }
                                 }
@@ -310,18 +310,18 @@ namespace SyraLia.Skenovna2
                         this.MoveFile(page.FilePath, pageIns.FilePath, true);
                         if (File.Exists(pageIns.FilePath))
                         {
-                            IEImage IEImage1 = new IEImage();
-                            IEImage1.LoadImage(pageIns.FilePath);
-                            MiniImage = IEImage1.CreateBitmap().GetThumbnailImage(320, 320, null, (IntPtr)0);
+                            IEImage pageImage = new IEImage();
+                            pageImage.LoadImage(pageIns.FilePath);
+                            MiniImage = pageImage.CreateBitmap().GetThumbnailImage(320, 320, null, IntPtr.Zero);
                             using (Graphics gr = Graphics.FromImage(MiniImage))
                             {
                                 gr.DrawRectangle(Pens.Black, 0, 0, MiniImage.Width - 2, MiniImage.Height - 2);
                             }
                             pageIns.Thumbnail = MiniImage;
                             ToDocument.Thumbnails.Images.Add(pageIns.FileName, MiniImage);
-                            IEImage1.Clear();
-                            IEImage1.Dispose();
-                            IEImage1 = null;
+                            pageImage.Clear();
+                            pageImage.Dispose();
+                            pageImage = null;
                         }
                         Utils.LogWrite("Stránka: " + filePathTemp + " vložená do dokumentu " + ToDocument.Name, "CtlSkenovna2.akce_RemoveBarCode_Click", Logging.LogSeverity.Info);
                     }
@@ -788,10 +788,10 @@ namespace SyraLia.Skenovna2
         private void btn_CloseDocumentTree_Click(object sender, EventArgs e)
         {
             if (MessageBox.Show("Opravdu chcete skrýt strukturu dokumentu?", "Struktura", MessageBoxButtons.YesNo, MessageBoxIcon.Question) != DialogResult.Yes) return;
-            IAdminSettings xmlConfig = CtlSkenovna2.xmlConfig.GetAdminSettings();
+            IAdminSettings settings = CtlSkenovna2.xmlConfig.GetAdminSettings();
             // When thumbnails are shown, the tree sits in splitContainer2, so that splitter is
             // collapsed; otherwise the outer splitter is collapsed and fixed.
-            if (xmlConfig.Thumbnails.Equals("1"))
+            if (settings.Thumbnails.Equals("1"))
             {
                 splitContainer2.Panel1MinSize = 0;
                 splitContainer2.SplitterDistance = 0;
@@ -803,8 +803,8 @@ namespace SyraLia.Skenovna2
                 splitContainer1.SplitterDistance = 0;
             }
             // The hidden state is saved so the panel stays hidden next time.
-            xmlConfig.DocumentTree = "0";
-            CtlSkenovna2.xmlConfig.EditAdminSettingsInConfig(xmlConfig);
+            settings.DocumentTree = "0";
+            CtlSkenovna2.xmlConfig.EditAdminSettingsInConfig(settings);
             System.Windows.Forms.Application.DoEvents();
         }
 
@@ -814,15 +814,15 @@ namespace SyraLia.Skenovna2
         private void btn_CloseThumbnails_Click(object sender, EventArgs e)
         {
             if (MessageBox.Show("Opravdu chcete skrýt miniatury?", "Miniatury", MessageBoxButtons.YesNo, MessageBoxIcon.Question) != DialogResult.Yes) return;
-            IAdminSettings xmlConfig = CtlSkenovna2.xmlConfig.GetAdminSettings();
+            IAdminSettings settings = CtlSkenovna2.xmlConfig.GetAdminSettings();
             
             splitContainer2.Panel2MinSize = 0;
             // Moving the splitter to the full height collapses the thumbnail panel, and the min
             // size of 0 allows that.
             splitContainer2.SplitterDistance = splitContainer2.Size.Height;
            
-            xmlConfig.Thumbnails = "0";
-            CtlSkenovna2.xmlConfig.EditAdminSettingsInConfig(xmlConfig);
+            settings.Thumbnails = "0";
+            CtlSkenovna2.xmlConfig.EditAdminSettingsInConfig(settings);
             System.Windows.Forms.Application.DoEvents();
         }
 
