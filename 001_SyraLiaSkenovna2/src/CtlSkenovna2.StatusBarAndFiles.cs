@@ -54,10 +54,10 @@ namespace SyraLia.Skenovna2
                 AACStatusBar.Instance.StatusBarItems.Add(lblUsers);
                 AACStatusBar.Instance.StatusBarItems.Add(btn_Authentication);
 
-                AACMenuItemLabel rblbl_21 = new AACMenuItemLabel("|");
-                rblbl_21.IsEnabled = false;
+                AACMenuItemLabel rblbl_UserSeparator = new AACMenuItemLabel("|");
+                rblbl_UserSeparator.IsEnabled = false;
 
-                AACStatusBar.Instance.StatusBarItems.Add(rblbl_21);
+                AACStatusBar.Instance.StatusBarItems.Add(rblbl_UserSeparator);
 
                 #endregion
                 #region Lok bar - pozice
@@ -87,12 +87,12 @@ namespace SyraLia.Skenovna2
                     
                     AACStatusBar.Instance.StatusBarItems.Add(cmb_Pozice);
 
-                    AACMenuItemLabel rblbl_22 = new AACMenuItemLabel("|");
-                    rblbl_22.IsEnabled = false;
-                    rblbl_22.Visibility = (fIsLogIn && (xmlConfig.GetAdminSettings().Authentication == "1")) ?
+                    AACMenuItemLabel rblbl_PoziceSeparator = new AACMenuItemLabel("|");
+                    rblbl_PoziceSeparator.IsEnabled = false;
+                    rblbl_PoziceSeparator.Visibility = (fIsLogIn && (xmlConfig.GetAdminSettings().Authentication == "1")) ?
                         AACMenuItemVisibility.Always : AACMenuItemVisibility.Never;
 
-                    AACStatusBar.Instance.StatusBarItems.Add(rblbl_22);
+                    AACStatusBar.Instance.StatusBarItems.Add(rblbl_PoziceSeparator);
                 }
                 #endregion
                 #region Lok bar - Stav
@@ -298,7 +298,7 @@ namespace SyraLia.Skenovna2
                 {
                     combo.SelectedItem = combo.Items[0];
                     combo.RaiseStateChanged();
-                    adminsettings.UserPoziceID = Convert.ToString(combo.Items[0].ID);
+                    adminsettings.UserPoziceID = combo.Items[0].ID;
                     xmlConfig.EditAdminSettingsInConfig(adminsettings);
                 }
             }
@@ -314,7 +314,7 @@ namespace SyraLia.Skenovna2
         {
             try
             {
-                List<AACMenuItem> boj = new List<AACMenuItem>();
+                List<AACMenuItem> items = new List<AACMenuItem>();
 
                 // Without a position list a single placeholder with ID "0" is returned. The list
                 // is therefore never empty, and callers' Count > 0 checks always pass.
@@ -324,7 +324,7 @@ namespace SyraLia.Skenovna2
                         cmi.ID = "0";
                         cmi.Value = "Není";
                         cmi.DisplayName = "Není";
-                        boj.Add(cmi);
+                        items.Add(cmi);
                 }
                 else
                 {
@@ -334,11 +334,11 @@ namespace SyraLia.Skenovna2
                         cmi.ID = itm.ID.ToString();
                         cmi.Value = itm.DisplayName;
                         cmi.DisplayName = itm.DisplayName;
-                        boj.Add(cmi);
+                        items.Add(cmi);
                     }
                 }
 
-                return boj;
+                return items;
             }
             catch (Exception ex)
             {
@@ -543,11 +543,11 @@ namespace SyraLia.Skenovna2
                         // Tree nodes are matched by document name. Page captions are renumbered
                         // from 1 in node order, for example three pages become the names for 1, 2
                         // and 3.
-                        int cpl = 1;
+                        int pageNumber = 1;
                         foreach (TreeNode n in node.Nodes)
                         {
-                            n.Text = NameCreator.TPage_CreateName(cpl);
-                            cpl++;
+                            n.Text = NameCreator.TPage_CreateName(pageNumber);
+                            pageNumber++;
                         }
                         break;
                     }
