@@ -273,12 +273,12 @@ namespace SyraLia.Skenovna2
             {
                 // Each profile item holds its ProfileConfig in Value, as set in
                 // GetProfileDropDownItems.
-                setActiveProfile((ProfileConfig)((AACMenuItemBase)(AACMenuItem)sender).Value);
+                setActiveProfile((ProfileConfig)((AACMenuItem)sender).Value);
                 isButtonSelected = true;
 
                 // Reads the active profile back from xmlConfig, not from the clicked item. If
                 // setActiveProfile made no switch, this is the profile that was already active.
-                scanner = xmlConfig.Scaners.GetScanByKey(((ProfileConfig)xmlConfig.Profiles.ActiveProfile).ScanerKey);
+                scanner = xmlConfig.Scaners.GetScanByKey(xmlConfig.Profiles.ActiveProfile.ScanerKey);
                 // The check compares exact types, so a subclass of TScanImageControls does not
                 // match.
                 if (scanner.GetType() == typeof(TScanImageControls))
@@ -423,8 +423,7 @@ namespace SyraLia.Skenovna2
 
             foreach (string item in list)
             {
-                AACMenuItem returnItem = new AACMenuItemLabel(Convert.ToString(item));
-                returnList.Add(returnItem);
+                returnList.Add(new AACMenuItemLabel(item));
             }
 
             return returnList;
@@ -468,8 +467,7 @@ namespace SyraLia.Skenovna2
                 // The checks compare exact types, so an item of any other type is ignored.
                 if (((AACMenuItem)sender).GetType() == typeof(AACMenuItemButton))
                 {
-                    string data = ((AACMenuItemButton)sender).ID;
-                    switch (data)
+                    switch (((AACMenuItemButton)sender).ID)
                     {
                         // Top docking is used for the horizontal layout and Left for the vertical
                         // one. Focus is returned to the parent form after the change.

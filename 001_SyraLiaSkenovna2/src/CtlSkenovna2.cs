@@ -322,17 +322,17 @@ namespace SyraLia.Skenovna2 {
                 // The position of each icon is its image index in the tree view. For example,
                 // index 0 is the batch icon and index 10 is the plain file icon.
                 il = new ImageList();
-                il.Images.Add((Image)Skenovna2.Properties.Resources.batch);
-                il.Images.Add((Image)Skenovna2.Properties.Resources.closeFolder);
-                il.Images.Add((Image)Skenovna2.Properties.Resources.openFolder);
-                il.Images.Add((Image)Skenovna2.Properties.Resources.openSavedFolder);
-                il.Images.Add((Image)Skenovna2.Properties.Resources.activeFolder);
-                il.Images.Add((Image)Skenovna2.Properties.Resources.activeSavedFolder);
-                il.Images.Add((Image)Skenovna2.Properties.Resources.attachment);
-                il.Images.Add((Image)Skenovna2.Properties.Resources.activeAttachment);
-                il.Images.Add((Image)Skenovna2.Properties.Resources.savedAttachment);
-                il.Images.Add((Image)Skenovna2.Properties.Resources.activeSavedAttachment);
-                il.Images.Add((Image)Skenovna2.Properties.Resources.file);
+                il.Images.Add(Skenovna2.Properties.Resources.batch);
+                il.Images.Add(Skenovna2.Properties.Resources.closeFolder);
+                il.Images.Add(Skenovna2.Properties.Resources.openFolder);
+                il.Images.Add(Skenovna2.Properties.Resources.openSavedFolder);
+                il.Images.Add(Skenovna2.Properties.Resources.activeFolder);
+                il.Images.Add(Skenovna2.Properties.Resources.activeSavedFolder);
+                il.Images.Add(Skenovna2.Properties.Resources.attachment);
+                il.Images.Add(Skenovna2.Properties.Resources.activeAttachment);
+                il.Images.Add(Skenovna2.Properties.Resources.savedAttachment);
+                il.Images.Add(Skenovna2.Properties.Resources.activeSavedAttachment);
+                il.Images.Add(Skenovna2.Properties.Resources.file);
                 treeViewLayout.ImageList = il;
 
                 CreateMenu();
@@ -420,8 +420,7 @@ namespace SyraLia.Skenovna2 {
                         frmAuthentication auth = new frmAuthentication(xmlConfig);
                         auth.NazevFormulare = "Přihlášení";
                         auth.Prihlaseni = UserAuthentication.NewUser;
-                        DialogResult auRes = auth.ShowDialog(this);
-                        if (auRes == DialogResult.OK) {
+                        if (auth.ShowDialog(this) == DialogResult.OK) {
                             if (fAthenaConnector != null) {
                                 fAthenaConnector.Dispose();
                                 fAthenaConnector = null;
