@@ -285,7 +285,7 @@ namespace SyraLia.Skenovna2
       }
 
       List<DictionaryComboItem> MyList = new List<DictionaryComboItem>();
-      string Keys = string.Empty;
+      string shortcutText = string.Empty;
 
       MyList.Add(new DictionaryComboItem("Není", 0));
       MyList.Add(new DictionaryComboItem("F8", "F8"));
@@ -298,16 +298,16 @@ namespace SyraLia.Skenovna2
       // Character codes 65 to 90 are 'A' to 'Z' in ASCII, giving "Ctrl + A" to "Ctrl + Z".
       for (int i = 65; i <= 90; i++)
       {
-        Keys = string.Format("Ctrl + {0}", Convert.ToString((char)i));
-        MyList.Add(new DictionaryComboItem(Keys, Keys));
+        shortcutText = string.Format("Ctrl + {0}", Convert.ToString((char)i));
+        MyList.Add(new DictionaryComboItem(shortcutText, shortcutText));
       }
       MyList.Add(new DictionaryComboItem("--------------", 0));
       // Codes 49 to 57 are '1' to '9'; "Ctrl + 0" is added after them so 0 comes last, as on the
       // keyboard.
       for (int i = 49; i <= 57; i++)
       {
-        Keys = string.Format("Ctrl + {0}", Convert.ToString((char)i));
-        MyList.Add(new DictionaryComboItem(Keys, Keys));
+        shortcutText = string.Format("Ctrl + {0}", Convert.ToString((char)i));
+        MyList.Add(new DictionaryComboItem(shortcutText, shortcutText));
       }
 
       MyList.Add(new DictionaryComboItem("Ctrl + 0", "Ctrl + 0"));
@@ -322,19 +322,19 @@ namespace SyraLia.Skenovna2
 
       // Shortcuts already used by a profile are removed. A new profile loses all of them; an
       // edited profile keeps only those found in its own ShortKey.
-      foreach (DictionaryComboItem Items in TmpList)
+      foreach (DictionaryComboItem item in TmpList)
       {
-        if (ShortCutsInConfig.Contains(Items.DisplayName))
+        if (ShortCutsInConfig.Contains(item.DisplayName))
         {
           if (Akce == CtlSkenovna2.ProfileAkce.New)
           {
-            MyList.Remove(Items);
+            MyList.Remove(item);
             continue;
           }
 
-          if (Settings.Profiles.ActiveProfile.ShortKey == null || !Settings.Profiles.ActiveProfile.ShortKey.Contains(Items.DisplayName))
+          if (Settings.Profiles.ActiveProfile.ShortKey == null || !Settings.Profiles.ActiveProfile.ShortKey.Contains(item.DisplayName))
           {
-            MyList.Remove(Items);
+            MyList.Remove(item);
           }
         }
       }
@@ -398,7 +398,7 @@ namespace SyraLia.Skenovna2
       }
     }
     /// <summary>
-    /// Picking "Não" or a separator line (int value 0) snaps back to index 0, so a separator never
+    /// Picking "Není" or a separator line (int value 0) snaps back to index 0, so a separator never
     /// stays selected.
     /// </summary>
     private void cmbProfileShortCut_SelectedIndexChanged(object sender, EventArgs e)
@@ -595,7 +595,7 @@ namespace SyraLia.Skenovna2
     /// Returns as soon as the image page is present, whichever page is asked for; the hot-key page
     /// can therefore be added only after the image page has been hidden, as rb5 does.
     /// </summary>
-    private void ShowTabPage(string Nazev, string index)
+    private void ShowTabPage(string Nazev, string pageName)
     {
       try
       {
@@ -604,13 +604,13 @@ namespace SyraLia.Skenovna2
         
         // Add(key, text) creates a new page whose Name is the key, so the name lookups above find
         // it; the user control is then moved onto it, which takes it off its previous parent.
-        tbcSettingsView.TabPages.Add(index, Nazev);
-        switch (index.ToLower())
+        tbcSettingsView.TabPages.Add(pageName, Nazev);
+        switch (pageName.ToLower())
         {
           case "tabsettingsimagepage":
-            TabPage TabPageImageSetting = this.TabPageImageSetting();
+            TabPage imagePage = this.TabPageImageSetting();
             ucImage.Dock = DockStyle.Fill;
-            TabPageImageSetting.Controls.Add(ucImage);
+            imagePage.Controls.Add(ucImage);
             break;
           case "tabhotkeyspage":
             TabPage tpHotkeysSetting = this.TabPageHotKeysSetting();
