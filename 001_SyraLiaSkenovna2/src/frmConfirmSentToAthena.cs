@@ -7,10 +7,10 @@ namespace SyraLia.Skenovna2
     {
         public bool checkedIgnore;
 
-        public frmConfirmSentToAthena(string FileName)
+        public frmConfirmSentToAthena(string message)
         {
             InitializeComponent();
-            textLabel.Text = FileName;
+            textLabel.Text = message;
         }
 
         /// <summary>

@@ -294,7 +294,6 @@ namespace SyraLia.Skenovna2
 					CtlSkenovna2.StavApplikace = string.Format("Odesílání --> {0}", Path.GetFileName(fDokument.FileName));
 
 					byte[] ObsahDokumentu = File.ReadAllBytes(fDokument.FileName);
-					string Base64 = Convert.ToBase64String(ObsahDokumentu);
 
 					string strIdDokumentPuvod = "";
 					// The setting is parsed as an integer first; any non-zero value marks the
@@ -372,12 +371,12 @@ namespace SyraLia.Skenovna2
 
 		private List<DictionaryComboItem> CreateZpusobDataSource()
 		{
-			List<DictionaryComboItem> Dictionary = new List<DictionaryComboItem>();
+			List<DictionaryComboItem> items = new List<DictionaryComboItem>();
 			// The display name is shown and the second value is stored as ZpusobSkenovani.
-			Dictionary.Add(new DictionaryComboItem("Doskenování", "KDoskenovani"));
-			Dictionary.Add(new DictionaryComboItem("Přeskenování", "KPreskenovani"));
-			Dictionary.Add(new DictionaryComboItem("Přiskenování", "Skenovana"));
-			return Dictionary;
+			items.Add(new DictionaryComboItem("Doskenování", "KDoskenovani"));
+			items.Add(new DictionaryComboItem("Přeskenování", "KPreskenovani"));
+			items.Add(new DictionaryComboItem("Přiskenování", "Skenovana"));
+			return items;
 		}
 
 		#endregion
@@ -435,8 +434,8 @@ namespace SyraLia.Skenovna2
 				this.fDokument.PocetListu = this.txt_PocetListu.Text;
 
 				List<AA_DokumentVerzeOchrannyPrvek_New_Input> ZajistovaciPrvky = new List<AA_DokumentVerzeOchrannyPrvek_New_Input>();
-				Control.ControlCollection Controls = ucOchrannePrvky.Controls["gc_OchrannePrvky"].Controls;
-				foreach (Control Ctl in Controls)
+				Control.ControlCollection controlCollection = ucOchrannePrvky.Controls["gc_OchrannePrvky"].Controls;
+				foreach (Control Ctl in controlCollection)
 				{
 					if (Ctl.GetType() == typeof(CheckBox) && ((CheckBox)Ctl).Checked)
 					{
@@ -447,7 +446,7 @@ namespace SyraLia.Skenovna2
 						// OK action.
 						if (ZajistovaciPrvek.JePopis)
 						{
-							TextBox txtPopis = (TextBox)Controls["txt_" + ZajistovaciPrvek.ID];
+							TextBox txtPopis = (TextBox)controlCollection["txt_" + ZajistovaciPrvek.ID];
 							if (txtPopis.Text.Equals(""))
 							{
 								MessageBox.Show("Není zadán popis pole Jiný zajišťovací prvek!", "Informace", MessageBoxButtons.OK, MessageBoxIcon.Information);

@@ -100,11 +100,11 @@ namespace SyraLia.Skenovna2
 
         private List<DictionaryComboItem> CreateZpusobDataSource()
         {
-            List<DictionaryComboItem> Dictionary = new List<DictionaryComboItem>();
-            Dictionary.Add(new DictionaryComboItem("Doskenování", "KDoskenovani"));
-            Dictionary.Add(new DictionaryComboItem("Přeskenování", "KPreskenovani"));
-            Dictionary.Add(new DictionaryComboItem("Přiskenování", "Skenovana"));
-            return Dictionary;
+            List<DictionaryComboItem> items = new List<DictionaryComboItem>();
+            items.Add(new DictionaryComboItem("Doskenování", "KDoskenovani"));
+            items.Add(new DictionaryComboItem("Přeskenování", "KPreskenovani"));
+            items.Add(new DictionaryComboItem("Přiskenování", "Skenovana"));
+            return items;
         }
 
         /// <summary>

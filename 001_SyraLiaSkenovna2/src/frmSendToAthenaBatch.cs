@@ -528,7 +528,7 @@ namespace SyraLia.Skenovna2
                 }
                 catch (Exception FileExc)
                 {
-                    Utils.LogWrite(string.Format("Chyba při odesílání dokumentu '{0}': {1}", Path.GetFileName(Dokument.FileName), FileExc.Message.ToString()), _cMyClass + "SendDocumentToApplicationWithSOAP");
+                    Utils.LogWrite(string.Format("Chyba při odesílání dokumentu '{0}': {1}", Path.GetFileName(Dokument.FileName), FileExc.Message), _cMyClass + "SendDocumentToApplicationWithSOAP");
                     if (Release.SetPisemnostEC != "1")
                     {
                         return Utils.ReturnErrorMessage(FileExc.Message, string.Format("se zadaným čárovým kódem \"{0}\"", Dokument.BarCode));
@@ -629,7 +629,7 @@ namespace SyraLia.Skenovna2
                 }
                 catch (Exception FileExc)
                 {
-                    Utils.LogWrite(string.Format("Chyba při převodu dokumentu z analogové do elektronické formy '{0}': {1}", Path.GetFileName(Dokument.FileName), FileExc.Message.ToString()), _cMyClass + System.Reflection.MethodBase.GetCurrentMethod().Name);
+                    Utils.LogWrite(string.Format("Chyba při převodu dokumentu z analogové do elektronické formy '{0}': {1}", Path.GetFileName(Dokument.FileName), FileExc.Message), _cMyClass + System.Reflection.MethodBase.GetCurrentMethod().Name);
                     if (Release.SetPisemnostEC != "1")
                     {
                         return Utils.ReturnErrorMessage(FileExc.Message, string.Format("se zadaným čárovým kódem \"{0}\"", Dokument.BarCode));
@@ -953,7 +953,7 @@ namespace SyraLia.Skenovna2
                 //  Tato podmínka pouze povolí zadat číslo nebo Backspace (smazat znak v buňce)
                 //      Jiné znaky nechá stisknout, ale tím, že nastavý Handled na True v dalších podmínkách, 
                 //      se nezobrazí v buňce
-                if (!Char.IsDigit(e.KeyChar) && e.KeyChar != 8)
+                if (!Char.IsDigit(e.KeyChar) && e.KeyChar != (char)Keys.Back)
                 {
                     e.Handled = true;
                 }
