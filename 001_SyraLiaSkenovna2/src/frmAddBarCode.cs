@@ -53,8 +53,8 @@ namespace SyraLia.Skenovna2
                     string _sBarCode = Utils.ControlBarCode(tbBarCode.Text);
                     // existuje is only ever set to true, is never reset, and does not stop the
                     // code from being accepted. The caller has to read it.
-                    foreach (TDocument title in fBatch.Children)
-                        if (title.Name == _sBarCode)
+                    foreach (TDocument document in fBatch.Children)
+                        if (document.Name == _sBarCode)
                             existuje = true;
                     // An empty result from ControlBarCode means a bad format. Otherwise that
                     // result, not the typed text, is returned in BarCode.
@@ -80,7 +80,7 @@ namespace SyraLia.Skenovna2
         private void tbBarCode_KeyPress(object sender, KeyPressEventArgs e)
         {
             if (e.KeyChar == '\r') NewBarCode();
-            if (e.KeyChar == 27)
+            if (e.KeyChar == (char)Keys.Escape)
             {
                 // Every cancel path leaves BarCode empty, so an empty BarCode tells the caller
                 // that nothing was entered.

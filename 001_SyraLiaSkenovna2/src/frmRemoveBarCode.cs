@@ -14,21 +14,21 @@ namespace SyraLia.Skenovna2
     {
         private const string _cMyClass = "frmRemoveBarCode.";
         public TDocument ToDocument;
-        private TBatch Bath;
+        private TBatch fBatch;
         private System.ComponentModel.IContainer components;
         private System.Windows.Forms.ListBox listSeznamDokumentu;
         private System.Windows.Forms.Button btnPresunout;
         private System.Windows.Forms.Button btnStorno;
         private GroupControl gc_Dokumenty;
 
-        public frmRemoveBarCode(TBatch tBath, TDocument tDocument)
+        public frmRemoveBarCode(TBatch batch, TDocument tDocument)
         {
             InitializeComponent();
 
-            Bath = tBath;
+            fBatch = batch;
             // The source document is left out so pages cannot be moved onto it. The object casts
             // force a reference comparison.
-            foreach (TDocument item in Bath.Children)
+            foreach (TDocument item in fBatch.Children)
                 if ((object)item != (object)tDocument)
                     listSeznamDokumentu.Items.Add(item.Name);
             
@@ -55,7 +55,7 @@ namespace SyraLia.Skenovna2
                 {
                     // The list holds names, so the lookup relies on a document's name working as
                     // its key.
-                    ToDocument = Bath.GetDocumentByKey((string)listSeznamDokumentu.SelectedItem);
+                    ToDocument = fBatch.GetDocumentByKey((string)listSeznamDokumentu.SelectedItem);
                     DialogResult = System.Windows.Forms.DialogResult.OK;
                 }
             }
@@ -70,7 +70,7 @@ namespace SyraLia.Skenovna2
         {
             try
             {
-                ToDocument = Bath.GetDocumentByKey((string)listSeznamDokumentu.SelectedItem);
+                ToDocument = fBatch.GetDocumentByKey((string)listSeznamDokumentu.SelectedItem);
             }
             catch (System.Exception ex)
             {

@@ -209,8 +209,7 @@ namespace SyraLia.Skenovna2
             foreach (TH_ThemisSmlouvaSkenovani_View tSmlouva in output.ThemisSmlouvaSkenovani_Col)
             {
                 listOfView.Add(tSmlouva);
-                string semlouvaText = (tSmlouva.DisplayNameKlient + " " + tSmlouva.ICOKlient + " " + tSmlouva.CisloDokumentu + " " + tSmlouva.CisloDodatku + " " + tSmlouva.CisloDodatkuDatumSeznamu + " " + tSmlouva.DisplayNameDokument);
-                comboBox.Items.Add(semlouvaText);
+                comboBox.Items.Add(tSmlouva.DisplayNameKlient + " " + tSmlouva.ICOKlient + " " + tSmlouva.CisloDokumentu + " " + tSmlouva.CisloDodatku + " " + tSmlouva.CisloDodatkuDatumSeznamu + " " + tSmlouva.DisplayNameDokument);
             }
         }
 
