@@ -45,9 +45,9 @@ namespace SyraLia.Skenovna2
         // Area is a list of names separated by '|' and trimmed. Unknown names are ignored, and an
         // empty list leaves ScanArea at None. WholePage replaces any quarters listed before it,
         // but quarters after it are ORed on top.
-        string[] sa = Separate.Area.Split('|');
+        string[] areaNames = Separate.Area.Split('|');
         bcr.ScanArea = ScanAreaType.None;
-        foreach (string s in sa)
+        foreach (string s in areaNames)
         {
           switch (s.Trim())
           {
@@ -62,8 +62,8 @@ namespace SyraLia.Skenovna2
         // Orientation flags are only ORed onto the reader's initial value, which, unlike ScanArea,
         // is not reset first. Mirrored variants are added only for the directions listed, and only
         // when SearchMirroded converts to a nonzero integer.
-        string[] so = Separate.Orientation.Split('|');
-        foreach (string s in so)
+        string[] orientationNames = Separate.Orientation.Split('|');
+        foreach (string s in orientationNames)
         {
           switch (s.Trim())
           {

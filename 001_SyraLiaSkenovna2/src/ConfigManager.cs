@@ -170,9 +170,9 @@ namespace SyraLia.Skenovna2
 				}
 				else
 				{
-					string gg = Path.Combine(Utils.GetAppSettingsPath(), "SyraLia_Skenovna.xml");
-					if (File.Exists(gg))
-						return gg;
+					string userConfigPath = Path.Combine(Utils.GetAppSettingsPath(), "SyraLia_Skenovna.xml");
+					if (File.Exists(userConfigPath))
+						return userConfigPath;
 				}
 			}
 			catch (Exception ex)

@@ -93,8 +93,7 @@ namespace SyraLia.Skenovna2
 
             // Enum.Parse runs outside the try, so an unknown quality name throws to the caller
             // instead of returning null.
-            CtlSkenovna2.KeyImportQuality Quality2 = (CtlSkenovna2.KeyImportQuality)Enum.Parse(typeof(CtlSkenovna2.KeyImportQuality), Quality);
-            switch (Quality2)
+            switch ((CtlSkenovna2.KeyImportQuality)Enum.Parse(typeof(CtlSkenovna2.KeyImportQuality), Quality))
             {
                 case CtlSkenovna2.KeyImportQuality.OBY:
                     Resolution = 100;
