@@ -790,39 +790,39 @@ namespace SyraLia.Skenovna2
                 // exists only in the collection is not created in the file.
                 foreach (upProfile prf in iProfilesCollection.Values)
                 {
-                    XmlElement profiles = (XmlElement)xDoc.SelectSingleNode(string.Format("{0}/{1}/{2}[@{3}='{4}']", CONFIGNODE, prf.PROFILES, prf.PROFILE, "key", prf.iKeyValue));
-                    if (profiles != null)
+                    XmlElement profileNode = (XmlElement)xDoc.SelectSingleNode(string.Format("{0}/{1}/{2}[@{3}='{4}']", CONFIGNODE, prf.PROFILES, prf.PROFILE, "key", prf.iKeyValue));
+                    if (profileNode != null)
                     {
-                        if ((XmlElement)profiles.SelectSingleNode(prf.iShortKey) == null)
+                        if (profileNode.SelectSingleNode(prf.iShortKey) == null)
                         {
                             newNode = xDoc.CreateElement(prf.iShortKey);
                             newNode.AppendChild(xDoc.CreateTextNode(prf.iShortKeyValue));
-                            profiles.AppendChild(newNode);
+                            profileNode.AppendChild(newNode);
                         }
-                        if ((XmlElement)profiles.SelectSingleNode(prf.iTempPath) == null) 
+                        if (profileNode.SelectSingleNode(prf.iTempPath) == null) 
                         {
                             newNode = xDoc.CreateElement(prf.iTempPath);
                             newNode.AppendChild(xDoc.CreateTextNode(prf.iTempPathValue));
-                            profiles.AppendChild(newNode);
+                            profileNode.AppendChild(newNode);
                         }
 
-                        if ((XmlElement)profiles.SelectSingleNode(prf.iReleaseKey) == null) 
+                        if (profileNode.SelectSingleNode(prf.iReleaseKey) == null) 
                         {
                             newNode = xDoc.CreateElement(prf.iReleaseKey);
                             newNode.AppendChild(xDoc.CreateTextNode(prf.iReleaseKeyValue));
-                            profiles.AppendChild(newNode);
+                            profileNode.AppendChild(newNode);
                         }
-                        if ((XmlElement)profiles.SelectSingleNode(prf.iScanerKey) == null) 
+                        if (profileNode.SelectSingleNode(prf.iScanerKey) == null) 
                         {
                             newNode = xDoc.CreateElement(prf.iScanerKey);
                             newNode.AppendChild(xDoc.CreateTextNode(prf.iScanerKeyValue));
-                            profiles.AppendChild(newNode);
+                            profileNode.AppendChild(newNode);
                         }
-                        if ((XmlElement)profiles.SelectSingleNode(prf.iSeparateKey) == null) 
+                        if (profileNode.SelectSingleNode(prf.iSeparateKey) == null) 
                         {
                             newNode = xDoc.CreateElement(prf.iSeparateKey);
                             newNode.AppendChild(xDoc.CreateTextNode(prf.iSeparateKeyValue));
-                            profiles.AppendChild(newNode);
+                            profileNode.AppendChild(newNode);
                         }
                         xDoc.Save(xmlFilePath);
                     }
@@ -936,10 +936,10 @@ namespace SyraLia.Skenovna2
                 // file; missing ones are never added.
                 foreach (upRelease rel in iReleasesCollection.Values)
                 {
-                    XmlElement releases = (XmlElement)xDoc.SelectSingleNode(string.Format("{0}/{1}/{2}[@{3}='{4}']", CONFIGNODE, rel.RELEASES, rel.RELEASE, "key", rel.iKeyValue));
-                    if (releases == null)
+                    XmlElement existingRelease = (XmlElement)xDoc.SelectSingleNode(string.Format("{0}/{1}/{2}[@{3}='{4}']", CONFIGNODE, rel.RELEASES, rel.RELEASE, "key", rel.iKeyValue));
+                    if (existingRelease == null)
                     {
-                        XmlElement releaseNode = (XmlElement)xDoc.SelectSingleNode(string.Format("{0}/{1}", CONFIGNODE, rel.RELEASES));
+                        XmlElement releasesNode = (XmlElement)xDoc.SelectSingleNode(string.Format("{0}/{1}", CONFIGNODE, rel.RELEASES));
                         XmlNode relNode = xDoc.CreateElement(rel.RELEASE);
                         XmlAttribute atrName = xDoc.CreateAttribute(rel.iName);
                         atrName.Value = rel.iNameValue;
@@ -947,7 +947,7 @@ namespace SyraLia.Skenovna2
                         atrKey.Value = rel.iKeyValue;
                         relNode.Attributes.Append(atrName);
                         relNode.Attributes.Append(atrKey);
-                        releaseNode.AppendChild(relNode);
+                        releasesNode.AppendChild(relNode);
 
                         XmlNode classNode = xDoc.CreateElement(rel.iClassName);
                         classNode.AppendChild(xDoc.CreateTextNode(rel.iClassNameValue));
@@ -1205,13 +1205,12 @@ namespace SyraLia.Skenovna2
                 // kontrola skeneru, pokud v nodu skeneru neni zpracovany total device, potom se touto nove aktivni cestou
                 foreach (upScanner scn in iScannersCollection.Values)
                 {
-                    string xmlQuery = string.Format("{0}/{1}/{2}[@{3}='{4}']", CONFIGNODE, scn.SCANNERS, scn.SCANNER, "key", scn.iKeyValue);
-                    XmlElement scanners = (XmlElement)xDoc.SelectSingleNode(xmlQuery);
+                    XmlElement existingScanner = (XmlElement)xDoc.SelectSingleNode(string.Format("{0}/{1}/{2}[@{3}='{4}']", CONFIGNODE, scn.SCANNERS, scn.SCANNER, "key", scn.iKeyValue));
 
-                    if (scanners == null)
+                    if (existingScanner == null)
                     {
                         // pridej prislusny device pro to cobylo v predchozim configu
-                        XmlElement scanNode = (XmlElement)xDoc.SelectSingleNode(string.Format("{0}/{1}", CONFIGNODE, scn.SCANNERS));
+                        XmlElement scannersNode = (XmlElement)xDoc.SelectSingleNode(string.Format("{0}/{1}", CONFIGNODE, scn.SCANNERS));
                         XmlNode scnNode = xDoc.CreateElement(scn.SCANNER);
                         XmlAttribute atrName = xDoc.CreateAttribute(scn.iName);
                         atrName.Value = scn.iNameValue;
@@ -1219,7 +1218,7 @@ namespace SyraLia.Skenovna2
                         atrKey.Value = scn.iKeyValue;
                         scnNode.Attributes.Append(atrName);
                         scnNode.Attributes.Append(atrKey);
-                        scanNode.AppendChild(scnNode);
+                        scannersNode.AppendChild(scnNode);
 
                         XmlNode classNode = xDoc.CreateElement(scn.iClassName);
                         classNode.AppendChild(xDoc.CreateTextNode(scn.iClassNameValue));
@@ -1365,44 +1364,44 @@ namespace SyraLia.Skenovna2
 
                 // kontrola oddelovani, pokud v nodu oddelovani neni zpracovany cely separator,
                 // pak celý vytvor aby odpovidal tomu co je v aktualni kolekci poskytnuto po prvotnim vytvoreni s defaultnim configu
-                XmlElement sepTemp;
+                XmlElement separatorNode;
                 // As with profiles, only separators already in the file receive missing child
                 // elements. This second pass covers separators whose keys match the collection,
                 // using that entry's values.
                 foreach (upSeparate sep in iSeparatesCollection.Values)
                 {
-                    sepTemp = (XmlElement)xDoc.SelectSingleNode(string.Format("{0}/{1}/{2}[@{3}='{4}']", CONFIGNODE, sep.SEPARATES, sep.SEPARATE, "key", sep.iKeyValue));
-                    if (sepTemp != null)
+                    separatorNode = (XmlElement)xDoc.SelectSingleNode(string.Format("{0}/{1}/{2}[@{3}='{4}']", CONFIGNODE, sep.SEPARATES, sep.SEPARATE, "key", sep.iKeyValue));
+                    if (separatorNode != null)
                     {
-                        if ((XmlElement)sepTemp.SelectSingleNode(sep.iClassName) == null)
+                        if (separatorNode.SelectSingleNode(sep.iClassName) == null)
                         {
                             newNode = xDoc.CreateElement(sep.iClassName);
                             newNode.AppendChild(xDoc.CreateTextNode(sep.iClassNameValue));
-                            sepTemp.AppendChild(newNode);
+                            separatorNode.AppendChild(newNode);
                         }
-                        if ((XmlElement)sepTemp.SelectSingleNode(sep.iArea) == null)
+                        if (separatorNode.SelectSingleNode(sep.iArea) == null)
                         {
                             newNode = xDoc.CreateElement(sep.iArea);
                             newNode.AppendChild(xDoc.CreateTextNode(sep.iAreaValue));
-                            sepTemp.AppendChild(newNode);
+                            separatorNode.AppendChild(newNode);
                         }
-                        if ((XmlElement)sepTemp.SelectSingleNode(sep.iOrientation) == null)
+                        if (separatorNode.SelectSingleNode(sep.iOrientation) == null)
                         {
                             newNode = xDoc.CreateElement(sep.iOrientation);
                             newNode.AppendChild(xDoc.CreateTextNode(sep.iOrientationValue));
-                            sepTemp.AppendChild(newNode);
+                            separatorNode.AppendChild(newNode);
                         }
-                        if ((XmlElement)sepTemp.SelectSingleNode(sep.iSearchMirrored) == null)
+                        if (separatorNode.SelectSingleNode(sep.iSearchMirrored) == null)
                         {
                             newNode = xDoc.CreateElement(sep.iSearchMirrored);
                             newNode.AppendChild(xDoc.CreateTextNode(sep.iSearchMirroredValue));
-                            sepTemp.AppendChild(newNode);
+                            separatorNode.AppendChild(newNode);
                         }
-                        if ((XmlElement)sepTemp.SelectSingleNode(sep.iSearchNegative) == null)
+                        if (separatorNode.SelectSingleNode(sep.iSearchNegative) == null)
                         {
                             newNode = xDoc.CreateElement(sep.iSearchNegative);
                             newNode.AppendChild(xDoc.CreateTextNode(sep.iSearchNegativeValue));
-                            sepTemp.AppendChild(newNode);
+                            separatorNode.AppendChild(newNode);
                         }
                         // kazde prvky nodu separator delej ihned s nodem separator
                         xDoc.Save(xmlFilePath);
@@ -1420,7 +1419,7 @@ namespace SyraLia.Skenovna2
                         // is always kept. For user name and password, this means that credentials
                         // cleared after copying are refilled from the collection, whose values can
                         // come from the ini presets.
-                        if ((XmlElement)stgnode.SelectSingleNode(stg.iAuthentication) == null)
+                        if (stgnode.SelectSingleNode(stg.iAuthentication) == null)
                         {
                             newNode = xDoc.CreateElement(stg.iAuthentication);
                             newNode.AppendChild(xDoc.CreateTextNode(stg.iAuthenticationValue));
@@ -1431,7 +1430,7 @@ namespace SyraLia.Skenovna2
                             stgnode.SelectSingleNode(stg.iAuthentication).InnerText = stg.iAuthenticationValue;
                         }
 
-                        if ((XmlElement)stgnode.SelectSingleNode(stg.iSoapUrl) == null)
+                        if (stgnode.SelectSingleNode(stg.iSoapUrl) == null)
                         {
                             newNode = xDoc.CreateElement(stg.iSoapUrl);
                             newNode.AppendChild(xDoc.CreateTextNode(stg.iSoapUrlValue));
@@ -1442,7 +1441,7 @@ namespace SyraLia.Skenovna2
                             stgnode.SelectSingleNode(stg.iSoapUrl).InnerText = stg.iSoapUrlValue;
                         }
 
-                        if ((XmlElement)stgnode.SelectSingleNode(stg.iBarCodeMask) == null)
+                        if (stgnode.SelectSingleNode(stg.iBarCodeMask) == null)
                         {
                             newNode = xDoc.CreateElement(stg.iBarCodeMask);
                             newNode.AppendChild(xDoc.CreateTextNode(stg.iBarCodeMaskValue));
@@ -1453,7 +1452,7 @@ namespace SyraLia.Skenovna2
                             stgnode.SelectSingleNode(stg.iBarCodeMask).InnerText = stg.iBarCodeMaskValue;
                         }
                         
-                        if ((XmlElement)stgnode.SelectSingleNode(stg.iAuthenticationNT) == null)
+                        if (stgnode.SelectSingleNode(stg.iAuthenticationNT) == null)
                         {
                             newNode = xDoc.CreateElement(stg.iAuthenticationNT);
                             newNode.AppendChild(xDoc.CreateTextNode(stg.iAuthenticationNTValue));
@@ -1464,7 +1463,7 @@ namespace SyraLia.Skenovna2
                             stgnode.SelectSingleNode(stg.iAuthenticationNT).InnerText = stg.iAuthenticationNTValue;
                         }
 
-                        if ((XmlElement)stgnode.SelectSingleNode(stg.iUserName) == null)
+                        if (stgnode.SelectSingleNode(stg.iUserName) == null)
                         {
                             newNode = xDoc.CreateElement(stg.iUserName);
                             newNode.AppendChild(xDoc.CreateTextNode(stg.iUserNameValue));
@@ -1475,7 +1474,7 @@ namespace SyraLia.Skenovna2
                             stgnode.SelectSingleNode(stg.iUserName).InnerText = stg.iUserNameValue;
                         }
                         
-                        if ((XmlElement)stgnode.SelectSingleNode(stg.iUserPassword) == null)
+                        if (stgnode.SelectSingleNode(stg.iUserPassword) == null)
                         {
                             newNode = xDoc.CreateElement(stg.iUserPassword);
                             newNode.AppendChild(xDoc.CreateTextNode(stg.iUserPasswordValue));
@@ -1486,7 +1485,7 @@ namespace SyraLia.Skenovna2
                             stgnode.SelectSingleNode(stg.iUserPassword).InnerText = stg.iUserPasswordValue;
                         }
                         
-                        if ((XmlElement)stgnode.SelectSingleNode(stg.iUserRemember) == null)
+                        if (stgnode.SelectSingleNode(stg.iUserRemember) == null)
                         {
                             newNode = xDoc.CreateElement(stg.iUserRemember);
                             newNode.AppendChild(xDoc.CreateTextNode(stg.iUserRememberValue));
@@ -1500,7 +1499,7 @@ namespace SyraLia.Skenovna2
                         // This element is written from the collection even though neither builder
                         // method shown assigns it. Its text is whatever the settings object starts
                         // with.
-                        if ((XmlElement)stgnode.SelectSingleNode(stg.iUserPoziceID) == null)
+                        if (stgnode.SelectSingleNode(stg.iUserPoziceID) == null)
                         {
                             newNode = xDoc.CreateElement(stg.iUserPoziceID);
                             newNode.AppendChild(xDoc.CreateTextNode(stg.iUserPoziceIDValue));
@@ -1511,7 +1510,7 @@ namespace SyraLia.Skenovna2
                             stgnode.SelectSingleNode(stg.iUserPoziceID).InnerText = stg.iUserPoziceIDValue;
                         }
 
-                        if ((XmlElement)stgnode.SelectSingleNode(stg.iHotKeyInButtonName) == null)
+                        if (stgnode.SelectSingleNode(stg.iHotKeyInButtonName) == null)
                         {
                             newNode = xDoc.CreateElement(stg.iHotKeyInButtonName);
                             newNode.AppendChild(xDoc.CreateTextNode(stg.iHotKeyInButtonNameValue));
@@ -1522,7 +1521,7 @@ namespace SyraLia.Skenovna2
                             stgnode.SelectSingleNode(stg.iHotKeyInButtonName).InnerText = stg.iHotKeyInButtonNameValue;
                         }
 
-                        if ((XmlElement)stgnode.SelectSingleNode(stg.iHotKeyInButtonTitle) == null)
+                        if (stgnode.SelectSingleNode(stg.iHotKeyInButtonTitle) == null)
                         {
                             newNode = xDoc.CreateElement(stg.iHotKeyInButtonTitle);
                             newNode.AppendChild(xDoc.CreateTextNode(stg.iHotKeyInButtonTitleValue));
@@ -1534,7 +1533,7 @@ namespace SyraLia.Skenovna2
                         }
 
                         // kontrola existence uzlu buttons
-                        if ((XmlElement)stgnode.SelectSingleNode("buttons") == null)
+                        if (stgnode.SelectSingleNode("buttons") == null)
                         {
                             XmlElement buttonsNode = xDoc.CreateElement("buttons");
                             stgnode.AppendChild(buttonsNode);
@@ -1591,17 +1590,17 @@ namespace SyraLia.Skenovna2
                         usrRmNode.AppendChild(xDoc.CreateTextNode(stg.iUserRememberValue));
                         stgNode.AppendChild(usrRmNode);
 
-                        XmlNode prfIdNode = xDoc.CreateElement(stg.iUserPoziceID);
-                        prfIdNode.AppendChild(xDoc.CreateTextNode(stg.iUserPoziceIDValue));
-                        stgNode.AppendChild(prfIdNode);
+                        XmlNode poziceIdNode = xDoc.CreateElement(stg.iUserPoziceID);
+                        poziceIdNode.AppendChild(xDoc.CreateTextNode(stg.iUserPoziceIDValue));
+                        stgNode.AppendChild(poziceIdNode);
 
                         XmlNode hkNameNode = xDoc.CreateElement(stg.iHotKeyInButtonName);
                         hkNameNode.AppendChild(xDoc.CreateTextNode(stg.iHotKeyInButtonNameValue));
                         stgNode.AppendChild(hkNameNode);
 
-                        XmlNode hkTitleKeyworkNode = xDoc.CreateElement(stg.iHotKeyInButtonTitle);
-                        hkTitleKeyworkNode.AppendChild(xDoc.CreateTextNode(stg.iHotKeyInButtonTitleValue));
-                        stgNode.AppendChild(hkTitleKeyworkNode);
+                        XmlNode hkTitleNode = xDoc.CreateElement(stg.iHotKeyInButtonTitle);
+                        hkTitleNode.AppendChild(xDoc.CreateTextNode(stg.iHotKeyInButtonTitleValue));
+                        stgNode.AppendChild(hkTitleNode);
 
                         XmlNode buttonsNode = xDoc.CreateElement("buttons");
                         stgNode.AppendChild(buttonsNode);
@@ -1661,14 +1660,14 @@ namespace SyraLia.Skenovna2
                 XmlElement stgnode = (XmlElement)xDoc.SelectSingleNode(string.Format("{0}/{1}", CONFIGNODE, Setting.SETTINGS));
                 // ReplaceChild keeps the child count and positions the same, so the index loop
                 // visits every original child once.
-                for (int xNode = 0; xNode < stgnode.ChildNodes.Count; xNode++)
+                for (int i = 0; i < stgnode.ChildNodes.Count; i++)
                 {
                     // Matching is by element name. Each credential element is swapped for a new
                     // element of the same name with empty text, and its position is kept.
-                    if (stgnode.ChildNodes[xNode].Name == Setting.iUserName)
-                        stgnode.ReplaceChild(CreateSingleElement(stgnode.ChildNodes[xNode].Name, ""), stgnode.ChildNodes[xNode]);
-                    if (stgnode.ChildNodes[xNode].Name == Setting.iUserPassword)
-                        stgnode.ReplaceChild(CreateSingleElement(stgnode.ChildNodes[xNode].Name, ""), stgnode.ChildNodes[xNode]);
+                    if (stgnode.ChildNodes[i].Name == Setting.iUserName)
+                        stgnode.ReplaceChild(CreateSingleElement(stgnode.ChildNodes[i].Name, ""), stgnode.ChildNodes[i]);
+                    if (stgnode.ChildNodes[i].Name == Setting.iUserPassword)
+                        stgnode.ReplaceChild(CreateSingleElement(stgnode.ChildNodes[i].Name, ""), stgnode.ChildNodes[i]);
                 }
                 // A missing settings node throws before this save, so the copied file then keeps
                 // its original credentials, and the error is only logged.
