@@ -103,14 +103,14 @@ namespace SyraLia.Skenovna2.Settings
 
                 // A setup of any other type throws here. The exception is only logged, and the
                 // fields keep whatever they showed before.
-                TReleaseInteractiveAthenaReleaseSetup release = (TReleaseInteractiveAthenaReleaseSetup)setup;
+                TReleaseInteractiveAthenaReleaseSetup releaseSetup = (TReleaseInteractiveAthenaReleaseSetup)setup;
 
                 IAdminSettings settings = this.Settings.GetAdminSettings();
                 // In SOAP mode the address comes from the admin settings, not from
-                // release.Rozcestnik.
+                // releaseSetup.Rozcestnik.
                 this.txtPathToApplication.Text = settings.SoapUrl;
-                this.txtApplication.Text = release.Aplikace;
-                this.txtMaxSize.Text = release.Velikost;
+                this.txtApplication.Text = releaseSetup.Aplikace;
+                this.txtMaxSize.Text = releaseSetup.Velikost;
 
                 // In SOAP mode all three fields are read-only for every user, administrators
                 // included.
@@ -141,18 +141,18 @@ namespace SyraLia.Skenovna2.Settings
             try
             {
                 Utils.StartWork();
-                TReleaseInteractiveAthenaReleaseSetup release = (TReleaseInteractiveAthenaReleaseSetup)setup;
-                release.Rozcestnik = this.txtPathToApplication.Text;
+                TReleaseInteractiveAthenaReleaseSetup releaseSetup = (TReleaseInteractiveAthenaReleaseSetup)setup;
+                releaseSetup.Rozcestnik = this.txtPathToApplication.Text;
                 // Here both null and empty fall back to "Athena". InitControlUpload replaces only
                 // null, so an empty name survives there.
-                this.txtApplication.Text = (release.Aplikace == null || release.Aplikace == "" ? "Athena" : release.Aplikace);
-                release.Aplikace = this.txtApplication.Text;
+                this.txtApplication.Text = (releaseSetup.Aplikace == null || releaseSetup.Aplikace == "" ? "Athena" : releaseSetup.Aplikace);
+                releaseSetup.Aplikace = this.txtApplication.Text;
                 
                 // The Velikost setter writes through to txtMaxSize, so the size always comes from
                 // AppInfo, not from the stored setup.
                 this.Velikost = CtlSkenovna2.AppInfo.ULO_MaxVelikostSouboru;
                 this.txtMaxSize.Text = this.Velikost;
-                release.Velikost = this.txtMaxSize.Text;
+                releaseSetup.Velikost = this.txtMaxSize.Text;
                 // No request is sent to the application. True only means the values were written
                 // into the setup; any exception returns false after logging and a message box.
                 return true;
@@ -178,12 +178,12 @@ namespace SyraLia.Skenovna2.Settings
             try
             {
                 Utils.StartWork();
-                TReleaseInteractiveAthenaReleaseSetup release = (TReleaseInteractiveAthenaReleaseSetup)setup;
+                TReleaseInteractiveAthenaReleaseSetup releaseSetup = (TReleaseInteractiveAthenaReleaseSetup)setup;
                 // The ?? defaults apply only to null values, so an empty stored string is shown
                 // empty.
-                this.txtPathToApplication.Text = release.Rozcestnik ?? "http://";
-                this.txtApplication.Text = release.Aplikace ?? "Athena";
-                this.txtMaxSize.Text = release.Velikost ?? "10485760";
+                this.txtPathToApplication.Text = releaseSetup.Rozcestnik ?? "http://";
+                this.txtApplication.Text = releaseSetup.Aplikace ?? "Athena";
+                this.txtMaxSize.Text = releaseSetup.Velikost ?? "10485760";
 
                 // In upload mode only members of the Windows Administrators role may edit.
                 // Everyone else gets read-only fields.
@@ -222,10 +222,10 @@ namespace SyraLia.Skenovna2.Settings
             try
             {
                 // Values are copied as typed, without validation. The size stays a string.
-                TReleaseInteractiveAthenaReleaseSetup release = (TReleaseInteractiveAthenaReleaseSetup)setup;
-                release.Rozcestnik = this.txtPathToApplication.Text;
-                release.Aplikace = this.txtApplication.Text;
-                release.Velikost = this.txtMaxSize.Text;
+                TReleaseInteractiveAthenaReleaseSetup releaseSetup = (TReleaseInteractiveAthenaReleaseSetup)setup;
+                releaseSetup.Rozcestnik = this.txtPathToApplication.Text;
+                releaseSetup.Aplikace = this.txtApplication.Text;
+                releaseSetup.Velikost = this.txtMaxSize.Text;
             }
             catch (Exception ex)
             {

@@ -187,8 +187,8 @@ namespace SyraLia.Skenovna2.Settings
             List<DictionaryComboItem> ReleaseClasses = new List<DictionaryComboItem>();
 
             //---vytvoří se seznam vsech Réleases, které jsou ve složce---------------
-            ReleaseUtils tmp = new ReleaseUtils();
-            IList<string> classes = tmp.ReadReleases();
+            ReleaseUtils releaseUtils = new ReleaseUtils();
+            IList<string> classes = releaseUtils.ReadReleases();
 
             //---projdu každý jednotlivý Release---------------------------------------
             foreach (string classesName in classes)
@@ -269,7 +269,7 @@ namespace SyraLia.Skenovna2.Settings
                 // choice the user makes, so reloading the form never replaces Release.
                 if (((ComboBox)sender).Focused)
                 {
-                    CreateReleaseFromScannerClass((string)cmbReleaseClass.SelectedValue);
+                    CreateReleaseFromClass((string)cmbReleaseClass.SelectedValue);
                     SetReleaseSetings(Release);
                 }
             }
@@ -283,7 +283,7 @@ namespace SyraLia.Skenovna2.Settings
         /// Vytvoření nového výstupuu dle objektu Release a Setup
         /// </summary>
         /// <param name="className"></param>
-        private void CreateReleaseFromScannerClass(string className)
+        private void CreateReleaseFromClass(string className)
         {
             try
             {
@@ -308,7 +308,7 @@ namespace SyraLia.Skenovna2.Settings
                 // their New branches.
                 Akce = CtlSkenovna2.ProfileAkce.New;
 
-                CreateReleaseFromScannerClass((string)cmbReleaseClass.SelectedValue);
+                CreateReleaseFromClass((string)cmbReleaseClass.SelectedValue);
                 ControlsForEditOrNewRelease();
                 SetReleaseSetings(Release);
 
@@ -427,14 +427,13 @@ namespace SyraLia.Skenovna2.Settings
                             if (CorrectField())
                             {
                                 //---zkontroluj zda zadáný oddělovač existuje---------------
-								if (!UniqueSeparatorKey(txtReleaseKey.Text))
+								if (!UniqueReleaseKey(txtReleaseKey.Text))
                                     return;
 
                                 //---vytvoř stringy z textových polí--
-                                string releaseName = txtReleaseName.Text;
                                 string releaseKey = txtReleaseKey.Text;
 
-                                Release.DisplayName = releaseName;
+                                Release.DisplayName = txtReleaseName.Text;
                                 Release.Key = releaseKey;
                                 Release.DocumentType = (String)cmbDocumentType.SelectedItem;
                                 Release.Compresse = (String)cmbKomprese.SelectedItem;
@@ -693,7 +692,7 @@ namespace SyraLia.Skenovna2.Settings
             return true;
         }
 
-        private bool UniqueSeparatorKey(string key)
+        private bool UniqueReleaseKey(string key)
         {
             try
             {

@@ -583,8 +583,7 @@ namespace SyraLia.Skenovna2.Settings
 		{
 			try
 			{
-				string objname = Scanner.GetType().Name;
-				switch (objname)
+				switch (Scanner.GetType().Name)
 				{
 					case "TScanImageControls":
  
@@ -925,7 +924,6 @@ namespace SyraLia.Skenovna2.Settings
  
 		private void btnSelectDevice_Click(object sender, EventArgs e)
 		{
-			string strDevice = string.Empty;
 			try
 			{
 				// OK and Cancel are enabled before the dialog opens and stay enabled even if it is
@@ -979,8 +977,7 @@ namespace SyraLia.Skenovna2.Settings
 					{
 						axKScan.Action = KScanLib.enumAction.aReserveDevice;
 					}
-					strDevice = axKScan.DeviceAlias;
-					this.Scanner.Device = strDevice;
+					this.Scanner.Device = axKScan.DeviceAlias;
 					Utils.StartWork();
 				}
 				// Device is now set, so for TWAIN, CreateTWAINDevice selects it by name rather
@@ -1082,8 +1079,7 @@ namespace SyraLia.Skenovna2.Settings
 				// replacement to show.
 				if (Settings.Scaners.Count > 1)
 				{
-					DialogResult DialogResult = MessageBox.Show("Opravdu si přejete odstranit '" + Scanner.DisplayName + "' ?", "Informace", MessageBoxButtons.YesNo, MessageBoxIcon.Information);
-					if (DialogResult == DialogResult.No)
+					if (MessageBox.Show("Opravdu si přejete odstranit '" + Scanner.DisplayName + "' ?", "Informace", MessageBoxButtons.YesNo, MessageBoxIcon.Information) == DialogResult.No)
 					{
 						return;
 					}

@@ -83,9 +83,7 @@ namespace SyraLia.Skenovna2.Settings
         public List<DictionaryComboItem> CreateImportTypDataSource()
         {
             // The order matters: Items[0] (ALL) is the default type for a new or empty profile.
-            List<DictionaryComboItem> comboItems = new List<DictionaryComboItem>() { new DictionaryComboItem("Všechny podporované soubory", CtlSkenovna2.KeyImportType.ALL), new DictionaryComboItem("Obrázek (JPEG, BMP, GIF, TIFF/TIF)", CtlSkenovna2.KeyImportType.IMG), new DictionaryComboItem("PDF (Portable Document Format)", CtlSkenovna2.KeyImportType.PDF) };
-
-            return comboItems;
+            return new List<DictionaryComboItem>() { new DictionaryComboItem("Všechny podporované soubory", CtlSkenovna2.KeyImportType.ALL), new DictionaryComboItem("Obrázek (JPEG, BMP, GIF, TIFF/TIF)", CtlSkenovna2.KeyImportType.IMG), new DictionaryComboItem("PDF (Portable Document Format)", CtlSkenovna2.KeyImportType.PDF) };
         }
 
         #endregion
@@ -96,9 +94,7 @@ namespace SyraLia.Skenovna2.Settings
         {
             // The order matters: InitSetup and the type handler pick Items[2] ("Vysoká") as the
             // default quality.
-            List<DictionaryComboItem> comboItems = new List<DictionaryComboItem>() { new DictionaryComboItem("Obyčejná", CtlSkenovna2.KeyImportQuality.OBY), new DictionaryComboItem("Střední", CtlSkenovna2.KeyImportQuality.STR), new DictionaryComboItem("Vysoká", CtlSkenovna2.KeyImportQuality.VYS), new DictionaryComboItem("Maximální", CtlSkenovna2.KeyImportQuality.MAX) };
-
-            return comboItems;
+            return new List<DictionaryComboItem>() { new DictionaryComboItem("Obyčejná", CtlSkenovna2.KeyImportQuality.OBY), new DictionaryComboItem("Střední", CtlSkenovna2.KeyImportQuality.STR), new DictionaryComboItem("Vysoká", CtlSkenovna2.KeyImportQuality.VYS), new DictionaryComboItem("Maximální", CtlSkenovna2.KeyImportQuality.MAX) };
         }
 
         #endregion
@@ -133,7 +129,7 @@ namespace SyraLia.Skenovna2.Settings
                         else
                         {
                             // An unknown name makes Enum.Parse throw. The catch below logs it, and
-                            // the remaining fields and IsWatchFolderClass are skipped.
+                            // the remaining fields and ArrangeWatchFolderControls are skipped.
                             this.cmbImportType.SelectedValue = (CtlSkenovna2.KeyImportType)Enum.Parse(typeof(CtlSkenovna2.KeyImportType), ImportSetup.Import);
                         }
 
@@ -181,7 +177,7 @@ namespace SyraLia.Skenovna2.Settings
 
                 // This runs again because the type handler fires only when the selection actually
                 // changes.
-                IsWatchFolderClass();
+                ArrangeWatchFolderControls();
             }
             catch (Exception ex)
             { Utils.LogWrite(ex.Message, _cMyClass + "InitSetup"); }
@@ -237,7 +233,7 @@ namespace SyraLia.Skenovna2.Settings
                         break;
                 }
 
-                IsWatchFolderClass();
+                ArrangeWatchFolderControls();
             }
             catch (Exception ex)
             { Utils.LogWrite(ex.Message, _cMyClass + "cmbImportType_SelectedIndexChanged"); }
@@ -260,7 +256,7 @@ namespace SyraLia.Skenovna2.Settings
             { Utils.LogWrite(ex.Message, _cMyClass + "cmbImportQuality_SelectedIndexChanged"); }
         }
 
-        private void IsWatchFolderClass()
+        private void ArrangeWatchFolderControls()
         {
             try
             {
