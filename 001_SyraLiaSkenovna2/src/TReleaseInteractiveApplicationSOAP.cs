@@ -91,7 +91,7 @@ namespace SyraLia.Skenovna2
                 frmSendToAthena.ZpusobSkenovaniStav = this.AktualniZpusobSkenovani;
                 // SetPisemnostEC "1" selects mode 0 (evidence number); any other value selects
                 // mode 1 (bar code).
-                frmSendToAthena.SendToAthenaMode((CtlSkenovna2.SendToAthena)( OznaceneIRelease.SetPisemnostEC=="1" ? 0: 1));
+                frmSendToAthena.SendToAthenaMode(OznaceneIRelease.SetPisemnostEC == "1" ? CtlSkenovna2.SendToAthena.EvCislo : CtlSkenovna2.SendToAthena.BarCode);
 
                 if (frmSendToAthena.ShowDialog() == DialogResult.OK)
                 {
@@ -112,7 +112,6 @@ namespace SyraLia.Skenovna2
                             CtlSkenovna2.StavApplikace = string.Format("Odesílání --> {0}", System.IO.Path.GetFileName(Dokument.FileName));
 
                             byte[] readBytes = File.ReadAllBytes(Dokument.FileName);
-                            string obsahBase64 = Convert.ToBase64String(readBytes);
 
                             String ID_DokumentPuvod = "";
                             
@@ -126,8 +125,6 @@ namespace SyraLia.Skenovna2
                                         AA_Dokument_New_Pisemnost_Input.PathFileName = Dokument.FileName;
                                         AA_Dokument_New_Pisemnost_Input.ID_DokumentPuvod = ID_DokumentPuvod;
                                         AA_Dokument_New_Pisemnost_Input.Obsah = Dokument.Obsah;
-                                        // Encodes the bytes again instead of using obsahBase64
-                                        // from above.
                                         AA_Dokument_New_Pisemnost_Input.ObsahBase64 = Convert.ToBase64String(readBytes);
                                         AA_Dokument_New_Pisemnost_Input.PocetListu_DokumentVerze = Convert.ToInt32(Dokument.PocetListu);
                                         AA_Dokument_New_Pisemnost_Input.OchrannePrvky_DokumentVerze = ((Dokument.ZajistovaciPrvky != null) && (Dokument.ZajistovaciPrvky.Length > 0)) ? Dokument.ZajistovaciPrvky : null;

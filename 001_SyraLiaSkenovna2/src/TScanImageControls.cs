@@ -240,8 +240,8 @@ namespace SyraLia.Skenovna2
             {
                 IsBarCodeCap = true;
                 axKImgp.Barcode = true;
-                axKImgp.BarType = 1;
-                axKImgp.BarOrientation = 1;
+                axKImgp.BarType = (int)frmComponents.BarCodeType.CODE3OF9;
+                axKImgp.BarOrientation = (int)frmComponents.BarOrientation.BARORIENTATION0;
                 axKImgp.BarQuality = KimgpLib.enumBarQuality.bqSlow;
                 Thread.Sleep(1);
             }

@@ -116,8 +116,7 @@ namespace SyraLia.Skenovna2
                 openFile.FilterIndex = 1;
                 openFile.RestoreDirectory = true;
 
-                DialogResult result = openFile.ShowDialog();
-                if (result == DialogResult.OK)
+                if (openFile.ShowDialog() == DialogResult.OK)
                 {
                     // The timer restarts once files are picked, so the logged times leave out the
                     // time spent in the file dialog.
@@ -132,8 +131,7 @@ namespace SyraLia.Skenovna2
                     ImageManager = new frmImageManager(files);
                     ImageManager.OnPageAdd +=new PageAddEventHandler(pageAdd);
                     ImageManager.OnPageDone += new PageDoneEventHandler(pageDone);
-                    DialogResult importResult = ImageManager.ShowDialog();
-                    if ( importResult== DialogResult.OK)
+                    if (ImageManager.ShowDialog() == DialogResult.OK)
                     {
                         // Elapsed time is cast to Int32 milliseconds; e.g. 1.5 s is logged as
                         // "[1500 ms]".

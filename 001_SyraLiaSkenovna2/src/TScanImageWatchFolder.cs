@@ -153,13 +153,13 @@ namespace SyraLia.Skenovna2
                     switch (((CtlSkenovna2.KeyImportType)Enum.Parse(typeof(CtlSkenovna2.KeyImportType), scImportDir.Import)))
                     {
                         case CtlSkenovna2.KeyImportType.IMG:
-                            this.FilesInDirectory = TempFolderGetFiles(scImportDir.ImportWatchFolder, "*.jpg|*.tif|*.bmp|*.gif");
+                            this.FilesInDirectory = GetWatchFolderFiles(scImportDir.ImportWatchFolder, "*.jpg|*.tif|*.bmp|*.gif");
                             break;
                         case CtlSkenovna2.KeyImportType.PDF:
-                            this.FilesInDirectory = TempFolderGetFiles(scImportDir.ImportWatchFolder, "*.pdf");
+                            this.FilesInDirectory = GetWatchFolderFiles(scImportDir.ImportWatchFolder, "*.pdf");
                             break;
                         case CtlSkenovna2.KeyImportType.ALL:
-                            this.FilesInDirectory = TempFolderGetFiles(scImportDir.ImportWatchFolder, "*.pdf|*.jpg|*.tif|*.bmp|*.gif");
+                            this.FilesInDirectory = GetWatchFolderFiles(scImportDir.ImportWatchFolder, "*.pdf|*.jpg|*.tif|*.bmp|*.gif");
                             break;
                     }
                 }
@@ -236,7 +236,7 @@ namespace SyraLia.Skenovna2
         /// Splits "*.jpg|*.tif" into separate patterns, each matched against the folder's files.
         /// The results are concatenated in pattern order.
         /// </summary>
-        private string[] TempFolderGetFiles(string path, string searchPattern)
+        private string[] GetWatchFolderFiles(string path, string searchPattern)
         {
             string[] patterns = searchPattern.Split(new char[] { '|' });
             List<string> files = new List<string>();
@@ -288,8 +288,8 @@ namespace SyraLia.Skenovna2
         /// </summary>
         private void WaitForFile(string fileName)
         {
-            bool NotReadyFile = false;
-            while (NotReadyFile == false)
+            bool fileReady = false;
+            while (fileReady == false)
             {
                 try
                 {
@@ -298,7 +298,7 @@ namespace SyraLia.Skenovna2
                     FileStream fs = new FileStream(fileName, FileMode.Open, FileAccess.ReadWrite);
                     fs.Close();
                     fs.Dispose();
-                    NotReadyFile = true;
+                    fileReady = true;
                 }
                 catch (Exception ex)
                 {

@@ -287,7 +287,7 @@ namespace SyraLia.Skenovna2
         /// Looks the barcode up on the web service when logged in and marks the document as an
         /// attachment unless that attachment is deleted.
         /// </summary>
-        public TDocument(TBatch Bath, int ID, string Directory, string FileName, string BarCode, string EvidencniCislo)
+        public TDocument(TBatch Batch, int ID, string Directory, string FileName, string BarCode, string EvidencniCislo)
             : base(BarCode, ID)
         {
             directory = Directory;
@@ -345,7 +345,7 @@ namespace SyraLia.Skenovna2
 
             // Every other document in the batch is cleared before this one becomes active; the
             // cast throws for any non-TDocument child.
-            foreach (TScanItem doc in Bath.Children)
+            foreach (TScanItem doc in Batch.Children)
             {
                 ((TDocument)doc).IsActive = false;
             }

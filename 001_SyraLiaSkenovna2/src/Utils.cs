@@ -84,11 +84,11 @@ namespace SyraLia.Skenovna2
         public static LogSeverity GetLogSeverity()
         {
             string SeverityNovy = Convert.ToString(Registry.LocalMachine.OpenSubKey(SetupRegKey)?.GetValue("LogSeverity"));
-            foreach (LogSeverity valueX in Enum.GetValues(typeof(LogSeverity)))
+            foreach (LogSeverity severity in Enum.GetValues(typeof(LogSeverity)))
             {
-                if (valueX.ToString().Equals(SeverityNovy))
+                if (severity.ToString().Equals(SeverityNovy))
                 {
-                    return valueX;
+                    return severity;
                 }
             }
             return LogSeverity.Warning;
@@ -174,7 +174,7 @@ namespace SyraLia.Skenovna2
                 {
                     return;
                 }
-                else if (LogSeverity < GetLogSeverity() && LogSeverity != 0)
+                else if (LogSeverity < GetLogSeverity() && LogSeverity != LogSeverity.SOAP)
                 {
                     return;
                 }
@@ -289,108 +289,108 @@ namespace SyraLia.Skenovna2
             try
             {
                 string strReturnValue = string.Empty;
-                string strTempChar2 = string.Empty;
+                string messagePrefix = string.Empty;
                 for (var i = 0; i < ErrorMessage.Length; i++)
                 {
-                    strTempChar2 += Convert.ToString(ErrorMessage[i]);
-                    if (strTempChar2.Contains("Barkod neexistuje"))
+                    messagePrefix += Convert.ToString(ErrorMessage[i]);
+                    if (messagePrefix.Contains("Barkod neexistuje"))
                     {
                         strReturnValue = String.Format("{0} {1} neexistuje!",
                                                         Utils.Lokalizace("Pisemnost", "Písemnost"),
                                                         Info);
                     }
-                    if (strTempChar2.Contains("Pisemnost neexistuje"))
+                    if (messagePrefix.Contains("Pisemnost neexistuje"))
                     {
                         strReturnValue = String.Format("{0} neexistuje!",
                                                         Utils.Lokalizace("Pisemnost", "Písemnost"));
                     }
-                    if (strTempChar2.Contains("Pisemnost se zadanym barkodem neexistuje"))
+                    if (messagePrefix.Contains("Pisemnost se zadanym barkodem neexistuje"))
                     {
                         strReturnValue = String.Format("{0} {1} neexistuje",
                                                         Utils.Lokalizace("Pisemnost"),
                                                         Info);
                     }
-                    if (strTempChar2.Contains("Pisemnost se zadanym evidencnim cislem neexistuje"))
+                    if (messagePrefix.Contains("Pisemnost se zadanym evidencnim cislem neexistuje"))
                     {
                         strReturnValue = String.Format("{0} {1} neexistuje",
                                                         Utils.Lokalizace("Pisemnost"),
                                                         Info);
                     }
-                    if (strTempChar2.Contains("Priloha se zadanym barkodem neexistuje"))
+                    if (messagePrefix.Contains("Priloha se zadanym barkodem neexistuje"))
                     {
                         strReturnValue = String.Format("Příloha se zadaným čárovým kódem '{0}' neexistuje",
                                                         Info);
                     }
-                    if (strTempChar2.Contains("Pisemnost neni mozne doskenovat"))
+                    if (messagePrefix.Contains("Pisemnost neni mozne doskenovat"))
                     {
                         strReturnValue = String.Format("{0} {1} není možné doskenovat",
                                                         Utils.Lokalizace("Pisemnost"),
                                                         Info);
                     }
-                    if (strTempChar2.Contains("Pisemnost neni mozne preskenovat"))
+                    if (messagePrefix.Contains("Pisemnost neni mozne preskenovat"))
                     {
                         strReturnValue = String.Format("{0} {1} není možné přeskenovat",
                                                         Utils.Lokalizace("Pisemnost"),
                                                         Info);
                     }
-                    if (strTempChar2.Contains("Pisemnost neni mozne priskenovat"))
+                    if (messagePrefix.Contains("Pisemnost neni mozne priskenovat"))
                     {
                         strReturnValue = String.Format("{0} {1} není možné přiskenovat",
                                                         Utils.Lokalizace("Pisemnost"),
                                                         Info);
                     }
-                    if (strTempChar2.Contains("Nemate pravo pridat dokument k pisemnosti"))
+                    if (messagePrefix.Contains("Nemate pravo pridat dokument k pisemnosti"))
                     {
                         strReturnValue = String.Format("Nemáte právo přidat {0} k {1}"
                                                         , Utils.Lokalizace("Dokument"),
                                                         Utils.Lokalizace("Pisemnost_2pad").ToLower());
                     }
-                    if (strTempChar2.Contains("Nemate pravo pridat prilohu k pisemnosti"))
+                    if (messagePrefix.Contains("Nemate pravo pridat prilohu k pisemnosti"))
                     {
                         strReturnValue = String.Format("Nemáte právo přidat přílohu k {0}",
                                                         Utils.Lokalizace("Pisemnost_2pad").ToLower());
                     }
-                    if (strTempChar2.Contains("Odkaz na objekt není nastaven na instanci objektu") ||
-                        strTempChar2.Contains("Object reference not set to an instance of an object"))
+                    if (messagePrefix.Contains("Odkaz na objekt není nastaven na instanci objektu") ||
+                        messagePrefix.Contains("Object reference not set to an instance of an object"))
                     {
                         return ErrorMessage;
                     }
-                    if (strTempChar2.Contains("Klient zjistil pole Content-type") ||
-                        strTempChar2.Contains("Požadavek se nezdařil se stavem HTTP 404") ||
-                        strTempChar2.Contains("Vzdálený název nelze rozpoznat") ||
-                        strTempChar2.Contains("Neplatný identifikátor URI") ||
-                        strTempChar2.Contains("Client found response content type") ||
-                        strTempChar2.Contains("The request failed with HTTP status") ||
-                        strTempChar2.Contains("NameResolutionFailure") ||
-                        strTempChar2.Contains("Invalid URI"))
+                    if (messagePrefix.Contains("Klient zjistil pole Content-type") ||
+                        messagePrefix.Contains("Požadavek se nezdařil se stavem HTTP 404") ||
+                        messagePrefix.Contains("Vzdálený název nelze rozpoznat") ||
+                        messagePrefix.Contains("Neplatný identifikátor URI") ||
+                        messagePrefix.Contains("Client found response content type") ||
+                        messagePrefix.Contains("The request failed with HTTP status") ||
+                        messagePrefix.Contains("NameResolutionFailure") ||
+                        messagePrefix.Contains("Invalid URI"))
                     {
                         strReturnValue = string.Format("Špatná cesta SOAP rozhraní! Prosím, kontaktujte administrátora!");
                     }
-                    if (strTempChar2.Contains("ConnectFailure"))
+                    if (messagePrefix.Contains("ConnectFailure"))
                     {
                         strReturnValue = "Ke vzdálenému serveru se nelze připojit.";
                     }
-                    if (strTempChar2.Contains("Požadavek se nezdařil se stavem HTTP 401: Unauthorized"))
+                    if (messagePrefix.Contains("Požadavek se nezdařil se stavem HTTP 401: Unauthorized"))
                     {
                         strReturnValue = string.Format("Špatná cesta SOAP rozhraní nebo uživatel není přihlášen! Prosím, kontaktujte administrátora!");
                     }
-                    if (strTempChar2.Contains("Chyba konektoru: 97"))
+                    if (messagePrefix.Contains("Chyba konektoru: 97"))
                     {
                         strReturnValue = string.Format("Nemate právo přiřadit {0} k {1}",
                                                         Utils.Lokalizace("Dokument"),
                                                         Utils.Lokalizace("Pisemnost_2pad").ToLower());
                     }
-                    if (strTempChar2.Contains("Pri vytvareni dokumentu XML doslo k chybe") ||
-                        strTempChar2.Contains("Při vytváření dokumentu XML došlo k chybě"))
+                    if (messagePrefix.Contains("Pri vytvareni dokumentu XML doslo k chybe") ||
+                        messagePrefix.Contains("Při vytváření dokumentu XML došlo k chybě"))
                     {
                         strReturnValue = string.Format("Při vytváření dokumentu XML došlo k chybě");
                     }
-                    if (strTempChar2.Contains("Cannot Find Engine"))
+                    if (messagePrefix.Contains("Cannot Find Engine"))
                     {
                         strReturnValue = string.Format("Scanner není nastaven! Prosím, upravte nastavení profilu nebo kontaktujte administrátora!");
                     }
 
-                    if (strTempChar2.Contains("Chybne prihlasovaci udaje"))
+                    if (messagePrefix.Contains("Chybne prihlasovaci udaje"))
                     {
                         strReturnValue = string.Format("Chybné přihlašovací údaje");
                     }
@@ -656,7 +656,6 @@ namespace SyraLia.Skenovna2
                     }
                 }
 
-                char[] prevod = barcodemask.ToCharArray();
                 foreach (char x in barcodemask)
                 {
 
@@ -670,8 +669,7 @@ namespace SyraLia.Skenovna2
                     }
                 }
 
-                string filtr = strMask;
-                MatchCollection Matches = Regex.Matches(BarCode, filtr);
+                MatchCollection Matches = Regex.Matches(BarCode, strMask);
                 if (Matches.Count == 0)
                 {
                     return string.Empty;
