@@ -203,10 +203,10 @@ Public Class rfMain
             Try
                 ' A module that is neither a dialog nor an embedded module fails this cast; the
                 ' catch below logs it and rethrows.
-                Dim mod20 As IEmbedModule = DirectCast(embMod, IEmbedModule)
+                Dim embedModule As IEmbedModule = DirectCast(embMod, IEmbedModule)
                 ' The skin name is passed so the module's control can match the main window's
                 ' look.
-                uctl = mod20.CreateUserControl(bdcMain.LookAndFeel.SkinName)
+                uctl = embedModule.CreateUserControl(bdcMain.LookAndFeel.SkinName)
                 ' The previous module's control is removed before the new one is added, so the
                 ' panel holds at most one control.
                 pcClientPanel.Controls.Clear()
@@ -514,36 +514,36 @@ Public Class rfMain
 
     Private Function GetGalleryDropDown(ByVal menuItem As AACMenuItemDropDownButton) As GalleryDropDown
 
-        Dim gddwn As New GalleryDropDown
-        gddwn.Gallery.DrawImageBackground = False
-        gddwn.Gallery.AllowHoverImages = True
-        gddwn.Gallery.ShowScrollBar = DevExpress.XtraBars.Ribbon.Gallery.ShowScrollBar.Auto
-        gddwn.Gallery.CheckDrawMode = CheckDrawMode.Default
-        gddwn.Gallery.ColumnCount = menuItem.ColumnCount
-        gddwn.Gallery.Groups.Add(GetGalleryItemGroup(menuItem))
-        gddwn.Gallery.RowCount = menuItem.RowCount
-        gddwn.Gallery.ShowItemText = True
-        gddwn.Gallery.Tag = menuItem
+        Dim galleryDropDown As New GalleryDropDown
+        galleryDropDown.Gallery.DrawImageBackground = False
+        galleryDropDown.Gallery.AllowHoverImages = True
+        galleryDropDown.Gallery.ShowScrollBar = DevExpress.XtraBars.Ribbon.Gallery.ShowScrollBar.Auto
+        galleryDropDown.Gallery.CheckDrawMode = CheckDrawMode.Default
+        galleryDropDown.Gallery.ColumnCount = menuItem.ColumnCount
+        galleryDropDown.Gallery.Groups.Add(GetGalleryItemGroup(menuItem))
+        galleryDropDown.Gallery.RowCount = menuItem.RowCount
+        galleryDropDown.Gallery.ShowItemText = True
+        galleryDropDown.Gallery.Tag = menuItem
         ' The group caption is shown only when ItemsTitle is not empty.
-        gddwn.Gallery.ShowGroupCaption = Not String.IsNullOrEmpty(menuItem.ItemsTitle)
-        gddwn.Ribbon = rcMain
-        AddHandler gddwn.GalleryItemClick, AddressOf DropDownButtonSelectionChanged
+        galleryDropDown.Gallery.ShowGroupCaption = Not String.IsNullOrEmpty(menuItem.ItemsTitle)
+        galleryDropDown.Ribbon = rcMain
+        AddHandler galleryDropDown.GalleryItemClick, AddressOf DropDownButtonSelectionChanged
 
-        Return gddwn
+        Return galleryDropDown
     End Function
 
     Private Function GetGalleryItemGroup(ByVal menuItem As AACMenuItemDropDownButton) As DevExpress.XtraBars.Ribbon.GalleryItemGroup
-        Dim galit As DevExpress.XtraBars.Ribbon.GalleryItemGroup = New DevExpress.XtraBars.Ribbon.GalleryItemGroup()
+        Dim galleryItemGroup As DevExpress.XtraBars.Ribbon.GalleryItemGroup = New DevExpress.XtraBars.Ribbon.GalleryItemGroup()
         If Not String.IsNullOrEmpty(menuItem.ItemsTitle) Then
-            galit.Caption = menuItem.ItemsTitle
+            galleryItemGroup.Caption = menuItem.ItemsTitle
         End If
         For Each mi As AACMenuItem In menuItem.Items
             Dim galleryItem As GalleryItem = New GalleryItem()
             galleryItem.Caption = mi.DisplayName
             galleryItem.Tag = mi
-            galit.Items.Add(galleryItem)
+            galleryItemGroup.Items.Add(galleryItem)
         Next
-        Return galit
+        Return galleryItemGroup
     End Function
 
     'Textový rozbalovací výběr se zobrazuje jako tlačítko. 
@@ -716,12 +716,12 @@ Public Class rfMain
 
         SetCommonProperties(menuItemButton, bbi, rpg)
 
-        AddHandler bbi.ItemClick, AddressOf SomethingClicked
+        AddHandler bbi.ItemClick, AddressOf MenuButton_ItemClick
 
         Return bbi
     End Function
 
-    Private Sub SomethingClicked(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs)
+    Private Sub MenuButton_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs)
         Dim mi As AACMenuItemButton = DirectCast(e.Item.Tag, AACMenuItemButton)
         mi.RaiseMenuItemClick(mi, e)
     End Sub
@@ -736,13 +736,13 @@ Public Class rfMain
 
         SetCommonProperties(menuItemCheck, bi, rpg)
 
-        AddHandler bi.CheckedChanged, AddressOf SomethingCheckedChanged
+        AddHandler bi.CheckedChanged, AddressOf MenuCheck_CheckedChanged
 
 
         Return bi
     End Function
 
-    Private Sub SomethingCheckedChanged(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs)
+    Private Sub MenuCheck_CheckedChanged(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs)
         Dim mi As AACMenuItemCheckBox = DirectCast(e.Item.Tag, AACMenuItemCheckBox)
         ' The model is updated before the event is raised, so listeners read the new state.
         mi.IsChecked = DirectCast(e.Item, DevExpress.XtraBars.BarCheckItem).Checked
