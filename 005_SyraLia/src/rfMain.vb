@@ -194,8 +194,7 @@ Public Class rfMain
 
         If TypeOf embMod Is IDialogModule Then
             Dim dlgMod As IDialogModule = DirectCast(embMod, IDialogModule)
-            Dim frm As Form = dlgMod.CreateForm()
-            frm.ShowDialog()
+            dlgMod.CreateForm().ShowDialog()
 
         Else
             SupportPlugins.Instance.Log("Načítám modul " & mp.GetPluginInfo().DisplayName)
@@ -230,7 +229,7 @@ Public Class rfMain
                 uctl.Height = pcClientPanel.Height
                 ' The control is sized to the panel first, then anchored on all four sides so it
                 ' follows the panel when the window resizes.
-                uctl.Anchor = DirectCast((System.Windows.Forms.AnchorStyles.Left Or (AnchorStyles.Top Or (AnchorStyles.Right Or AnchorStyles.Bottom))), AnchorStyles)
+                uctl.Anchor = AnchorStyles.Left Or AnchorStyles.Top Or AnchorStyles.Right Or AnchorStyles.Bottom
                 uctl.Visible = True
 
                 SupportPlugins.Instance.Log("Modul " & mp.GetPluginInfo().DisplayName & " úspěšně načten")
@@ -454,14 +453,14 @@ Public Class rfMain
     Private Sub RaiseReadOnlyChanged(ByVal menuItem As AACMenuItemComboBox)
         Dim bei As BarEditItem = DirectCast(menuItem.AssociatedControls(0), BarEditItem)
         Dim rcbox As RepositoryItemComboBox = DirectCast(bei.Edit, RepositoryItemComboBox)
-        CType(rcbox, RepositoryItem).ReadOnly = menuItem.IsReadOnly
+        rcbox.ReadOnly = menuItem.IsReadOnly
     End Sub
 
     Private Sub RaiseEditableChanged(ByVal menuItem As AACMenuItemComboBox)
         Dim bei As BarEditItem = DirectCast(menuItem.AssociatedControls(0), BarEditItem)
         Dim rcbox As RepositoryItemComboBox = DirectCast(bei.Edit, RepositoryItemComboBox)
 
-        CType(rcbox, RepositoryItemButtonEdit).TextEditStyle = If(menuItem.IsEditable, TextEditStyles.Standard, TextEditStyles.DisableTextEditor)
+        rcbox.TextEditStyle = If(menuItem.IsEditable, TextEditStyles.Standard, TextEditStyles.DisableTextEditor)
 
     End Sub
 
@@ -628,8 +627,8 @@ Public Class rfMain
 
         'pri zmene stavu checkbox tlacitka ve status baru je zmena zobrazena i v popup menu
 
-        If menuItem.GetType Is GetType(AACMenuItemCheckBox) AndAlso Not CType(menuItem, AACMenuItemCheckBox).Tag Is Nothing AndAlso CType(menuItem, AACMenuItemCheckBox).Tag.GetType Is GetType(BarCheckItem) Then
-            DirectCast(CType(menuItem, AACMenuItemCheckBox).Tag, BarCheckItem).Checked = DirectCast(menuItem, AACMenuItemCheckBox).IsChecked
+        If menuItem.GetType Is GetType(AACMenuItemCheckBox) AndAlso Not menuItem.Tag Is Nothing AndAlso menuItem.Tag.GetType Is GetType(BarCheckItem) Then
+            DirectCast(menuItem.Tag, BarCheckItem).Checked = DirectCast(menuItem, AACMenuItemCheckBox).IsChecked
         End If
 
     End Sub
@@ -700,9 +699,7 @@ Public Class rfMain
             rcMain.Items.Remove(bi)
         Next
 
-        Dim newpopup As PopupMenu = GetDropDownPopupMenu(menuItem)
-
-        bbi.DropDownControl = newpopup
+        bbi.DropDownControl = GetDropDownPopupMenu(menuItem)
 
 
         RefreshDropDownButton(menuItem)
