@@ -17,11 +17,11 @@ Public Class frmMain
 
             ' modul neni povolen
             If Not plugin.IsAllowed Then
-                SupportPlugins.Instance.Log(String.Format("Přeskočeno načítání pluginu {0}", DirectCast(plugin, IPlugin).GetPluginInfo.Key), Logging.LogSeverity.Debug)
+                SupportPlugins.Instance.Log(String.Format("Přeskočeno načítání pluginu {0}", plugin.GetPluginInfo.Key), Logging.LogSeverity.Debug)
                 Continue For
             End If
 
-            Dim info As PluginInfo = DirectCast(plugin, IPlugin).GetPluginInfo
+            Dim info As PluginInfo = plugin.GetPluginInfo
 
             Dim newPluginButton As New RadioButton()
             newPluginButton.Parent = pnlPluginList
@@ -31,7 +31,7 @@ Public Class frmMain
             newPluginButton.Dock = DockStyle.Bottom
             newPluginButton.Height = 32
             ' The handler reads the plugin back from Tag.
-            newPluginButton.Tag = DirectCast(plugin, IPlugin)
+            newPluginButton.Tag = plugin
             newPluginButton.ImageAlign = ContentAlignment.MiddleLeft
             newPluginButton.TextAlign = ContentAlignment.MiddleLeft
             newPluginButton.TextImageRelation = TextImageRelation.ImageBeforeText
@@ -110,19 +110,19 @@ Public Class frmMain
 
     Private Sub PluginRadiobutton_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs)
 
-        Dim pluginButonS As RadioButton = DirectCast(sender, RadioButton)
-        Dim plugin As IModulesPlugin = DirectCast(pluginButonS.Tag, IModulesPlugin)
+        Dim pluginRadioButton As RadioButton = DirectCast(sender, RadioButton)
+        Dim plugin As IModulesPlugin = DirectCast(pluginRadioButton.Tag, IModulesPlugin)
 
         ' Radio buttons sharing pnlPluginList uncheck each other, so this handler also runs
         ' for the button losing its check; only the newly checked one rebuilds the tree.
-        If pluginButonS.Checked Then
+        If pluginRadioButton.Checked Then
             Dim oCurrent As Cursor = Me.Cursor
 
             Me.Cursor = Cursors.WaitCursor
 
             Try
                 ' vse provest
-                Me.lblSelectedPlugin.Text = DirectCast(plugin, IPlugin).GetPluginInfo.DisplayName
+                Me.lblSelectedPlugin.Text = plugin.GetPluginInfo.DisplayName
 
                 ' assign module info to treeview
                 Me.trvModules.Nodes.Clear()
