@@ -168,14 +168,14 @@ Public Class ccTextBoxAutoComplete
                     ' At most 6 suggestions are offered. The list is already sorted, so these are
                     ' the 6 best-ranked matches.
                     If AutoCompleteItems.Count >= 6 Then Exit For
-                    Dim MyIIF As Integer
+                    Dim compareLength As Integer
                     ' This is the shorter of the two lengths. Because the compared slice is never
                     ' longer than the typed text, Contains works as a case-insensitive prefix
                     ' test. For example, typing "ar" against "Archive" compares "ar" with "Ar" and
                     ' matches. A stored value shorter than the typed text never matches.
-                    MyIIF = IIf(CurrentText.Length < tbi.Value.Length, CurrentText.Length, tbi.Value.Length)
+                    compareLength = IIf(CurrentText.Length < tbi.Value.Length, CurrentText.Length, tbi.Value.Length)
 
-                    If tbi.Value.Substring(0, MyIIF).ToLower.Contains(CurrentText.ToLower) Then AutoCompleteItems.Add(tbi.Value)
+                    If tbi.Value.Substring(0, compareLength).ToLower.Contains(CurrentText.ToLower) Then AutoCompleteItems.Add(tbi.Value)
                 Next
             End If
 
@@ -449,7 +449,7 @@ Public Class ccTextBoxAutoComplete
     ''' A value of -1 means no suggestion is shown and the text box holds what the user typed.
     ''' Values 0 and up are the index of the menu item currently copied into the text.
     ''' </summary>
-    Private cmbItem As Integer = -1
+    Private selectedItemIndex As Integer = -1
 
 #End Region
 
@@ -524,11 +524,11 @@ Public Class ccTextBoxAutoComplete
             If e.KeyCode = Keys.Down Then
                 IsTextChange = False
 
-                If Me.cmbItem < CompleteMenuBox.Items.Count - 1 Then
-                    Me.cmbItem += 1
+                If Me.selectedItemIndex < CompleteMenuBox.Items.Count - 1 Then
+                    Me.selectedItemIndex += 1
                     ' Only the current line is replaced. Text is then rebuilt with CRLF between
                     ' the lines.
-                    TextLines(CurrentLine) = CompleteMenuBox.Items(cmbItem).Text
+                    TextLines(CurrentLine) = CompleteMenuBox.Items(selectedItemIndex).Text
                     Me.Text = TextLines(0).Replace(vbCr, "").Replace(vbLf, "")
 
                     For n As Integer = 1 To TextLines.Length - 1
@@ -539,7 +539,7 @@ Public Class ccTextBoxAutoComplete
                     Next
                 Else
                     Me.Text = TypedText
-                    Me.cmbItem = -1
+                    Me.selectedItemIndex = -1
                     e.IsInputKey = True
                 End If
                 Me.DeselectAll()
@@ -557,22 +557,22 @@ Public Class ccTextBoxAutoComplete
 
                 ' Up from the typed text wraps to the last item, and Up from the first item
                 ' returns to the typed text.
-                If Me.cmbItem = -1 Then
-                    Me.cmbItem = CompleteMenuBox.Items.Count - 1
-                    TextLines(CurrentLine) = CompleteMenuBox.Items(cmbItem).Text
+                If Me.selectedItemIndex = -1 Then
+                    Me.selectedItemIndex = CompleteMenuBox.Items.Count - 1
+                    TextLines(CurrentLine) = CompleteMenuBox.Items(selectedItemIndex).Text
                     Me.Text = TextLines(0).Replace(vbCr, "").Replace(vbLf, "")
 
                     For n As Integer = 1 To TextLines.Length - 1
                         IsTextChange = False
                         Me.Text = Me.Text + vbCrLf + TextLines(n).Replace(vbCr, "").Replace(vbLf, "")
                     Next
-                ElseIf Me.cmbItem = 0 Then
-                    Me.cmbItem = -1
+                ElseIf Me.selectedItemIndex = 0 Then
+                    Me.selectedItemIndex = -1
                     Me.Text = TypedText
                     e.IsInputKey = True
-                ElseIf Me.cmbItem > 0 Then
-                    Me.cmbItem -= 1
-                    TextLines(CurrentLine) = CompleteMenuBox.Items(cmbItem).Text
+                ElseIf Me.selectedItemIndex > 0 Then
+                    Me.selectedItemIndex -= 1
+                    TextLines(CurrentLine) = CompleteMenuBox.Items(selectedItemIndex).Text
                     Me.Text = TextLines(0).Replace(vbCr, "").Replace(vbLf, "")
 
                     For n As Integer = 1 To TextLines.Length - 1
@@ -749,17 +749,17 @@ Public Class ccTextBoxAutoComplete
                 Dim y As Integer = Me.Top
                 ' The height is 17 plus 13 for each item after the first, counting at most 6
                 ' items. For example, 3 items give 43 and 8 items give 82.
-                Dim width As Integer = 17
+                Dim popHeight As Integer = 17
                 If CompleteMenuBox.Items.Count > 6 Then
-                    width += (5 * 13)
+                    popHeight += (5 * 13)
                 Else
-                    width += (CompleteMenuBox.Items.Count - 1) * 13
+                    popHeight += (CompleteMenuBox.Items.Count - 1) * 13
                 End If
 
-                CompleteMenuBox.SetBounds(x, y, Me.Width, width)
+                CompleteMenuBox.SetBounds(x, y, Me.Width, popHeight)
                 CompleteMenuBox.AutoSize = False
                 CompleteMenuBox.Width = Me.Width
-                cmbItem = -1
+                selectedItemIndex = -1
 
                 CompleteMenuBox.Show(p)
             Else
@@ -777,7 +777,7 @@ Public Class ccTextBoxAutoComplete
 
                 CompleteMenuBox.Size = New System.Drawing.Size(Me.Width, popHeight)
                 CompleteMenuBox.AutoSize = False
-                cmbItem = -1
+                selectedItemIndex = -1
             End If
 
         Catch ex As Exception
