@@ -32,8 +32,8 @@ Public Class frmSettingValue
         If typ Is Nothing Then Return Nothing
         ' The type needs a public parameterless constructor and must implement ISettingBuilder.
         Dim ci As System.Reflection.ConstructorInfo = typ.GetConstructor(New Type() {})
-        Dim bob As ISettingBuilder = CType(ci.Invoke(New Object() {}), ISettingBuilder)
-        Return bob.Execute(Instance, setting, value, setting.Attributes("builderparam").Value)
+        Dim settingBuilder As ISettingBuilder = CType(ci.Invoke(New Object() {}), ISettingBuilder)
+        Return settingBuilder.Execute(Instance, setting, value, setting.Attributes("builderparam").Value)
     End Function
 
     Private Sub btnBuildSetting_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnBuildSetting.Click
