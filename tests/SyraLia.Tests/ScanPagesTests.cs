@@ -193,14 +193,16 @@ namespace SyraLia.Tests
             Start();
         }
 
-        /// <summary>The profile's scanner watches <paramref name="folder"/> (made here).</summary>
-        void WatchFolder(string folder)
+        /// <summary>The profile's scanner watches <paramref name="folder"/> (made here); with <paramref name="deleteFile"/>
+        /// "1" it deletes the files it has imported.</summary>
+        void WatchFolder(string folder, string deleteFile = "0")
         {
             Directory.CreateDirectory(folder);
             XmlDocument config = new XmlDocument();
             config.Load(Path.Combine(binDir, "config.xml"));
             config.SelectSingleNode("configdata/scanners/scanner/className").InnerText = "TScanImageWatchFolder";
             config.SelectSingleNode("configdata/scanners/scanner/watchFolder").InnerText = folder;
+            config.SelectSingleNode("configdata/scanners/scanner/deleteFile").InnerText = deleteFile;
             config.Save(Path.Combine(binDir, "config.xml"));
         }
 
@@ -374,11 +376,7 @@ namespace SyraLia.Tests
         public void WithDeleteAfterImportAFileThatFailsToImportStaysInTheFolder()
         {
             string folder = Path.Combine(work, "watch");
-            WatchFolder(folder);
-            XmlDocument config = new XmlDocument();
-            config.Load(Path.Combine(binDir, "config.xml"));
-            config.SelectSingleNode("configdata/scanners/scanner/deleteFile").InnerText = "1";
-            config.Save(Path.Combine(binDir, "config.xml"));
+            WatchFolder(folder, "1");
             string damaged = Path.Combine(folder, "w5.jpg");
             File.WriteAllText(damaged, "no image");
             Start();
