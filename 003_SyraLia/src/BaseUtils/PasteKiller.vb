@@ -50,6 +50,7 @@ Public Class PasteKiller
         ' Uvolneni uchopeni okenka
         ' Chybi mi udalost, nastala kdyz okenkem vraze Alt-F4
         AddHandler control.HandleDestroyed, AddressOf OnMyHandleDestroyed
+        If control.IsHandleCreated Then OnMyHandleCreated(control, EventArgs.Empty)
     End Sub
 
     Private Sub OnMyHandleCreated(ByVal sender As Object, ByVal e As EventArgs)
