@@ -720,6 +720,7 @@ Public Class ccTextBoxAutoComplete
     Private Sub CompleteMenuBoxShow()
         Try
             If Not IsCompleteMenuBoxShow Then
+                CompleteMenuBox.Dispose()
                 CompleteMenuBox = New ContextMenuStrip
                 CompleteMenuBox.BackColor = Color.LemonChiffon
                 CompleteMenuBox.ShowCheckMargin = False
