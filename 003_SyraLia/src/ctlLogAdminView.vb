@@ -163,7 +163,7 @@ Public Class ctlLogAdminView
             Return chb_LogSOAP.Enabled
         End Get
         Set(value As Boolean)
-            chb_LogSOAP.Enabled = value
+            chb_LogSOAP.Enabled = value AndAlso chb_PouzivatLogovani.Checked
             fIsActiveLogovaniSoap = value
         End Set
     End Property
@@ -176,7 +176,7 @@ Public Class ctlLogAdminView
         Set(value As Boolean)
             ' This option is hidden as well as disabled, not just greyed out.
             chb_LogFrankovaciStroj.Visible = value
-            chb_LogFrankovaciStroj.Enabled = value
+            chb_LogFrankovaciStroj.Enabled = value AndAlso chb_PouzivatLogovani.Checked
             fIsActiveLogovaniFrankStroje = value
         End Set
     End Property
@@ -187,7 +187,7 @@ Public Class ctlLogAdminView
             Return cmb_LogSeverity.Enabled
         End Get
         Set(value As Boolean)
-            cmb_LogSeverity.Enabled = value
+            cmb_LogSeverity.Enabled = value AndAlso chb_PouzivatLogovani.Checked
             fIsActiveLogSeverity = value
         End Set
     End Property
@@ -198,7 +198,7 @@ Public Class ctlLogAdminView
             Return ntb_PocetLogSouboru.Enabled
         End Get
         Set(value As Boolean)
-            ntb_PocetLogSouboru.Enabled = value
+            ntb_PocetLogSouboru.Enabled = value AndAlso chb_PouzivatLogovani.Checked
             fIsActiveCountFile = value
         End Set
     End Property
@@ -208,7 +208,7 @@ Public Class ctlLogAdminView
             Return ntb_MaximumLog.Enabled
         End Get
         Set(value As Boolean)
-            ntb_MaximumLog.Enabled = value
+            ntb_MaximumLog.Enabled = value AndAlso chb_PouzivatLogovani.Checked
             fIsActiveMaxSize = value
         End Set
     End Property
