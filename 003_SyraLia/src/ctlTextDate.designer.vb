@@ -24,7 +24,8 @@ Partial Class ctlTextDate
     Private Sub InitializeComponent()
         Me.txDate = New System.Windows.Forms.TextBox
         Me.btDate = New System.Windows.Forms.Button
-        Me.toolTip = New System.Windows.Forms.ToolTip
+        Me.components = New System.ComponentModel.Container
+        Me.toolTip = New System.Windows.Forms.ToolTip(Me.components)
         Me.SuspendLayout()
         '
         'txDate
