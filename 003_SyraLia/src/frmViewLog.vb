@@ -73,9 +73,9 @@ Public Class frmViewLog
       SaveFileDialogLog.InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments)
       SaveFileDialogLog.FileName = Path.GetFileName(fOpenFile)
       If SaveFileDialogLog.ShowDialog() = Windows.Forms.DialogResult.OK Then
-        ' Only the file on screen is protected; OverwritePrompt is False, so any other existing
-        ' file is replaced without asking.
-        If SaveFileDialogLog.FileName <> fOpenFile Then
+        ' Only the file on screen and the current log are protected; OverwritePrompt is False, so
+        ' any other existing file is replaced without asking.
+        If SaveFileDialogLog.FileName <> fOpenFile AndAlso SaveFileDialogLog.FileName <> fLogFilePath Then
           ' Written as UTF-8, as the log file is; SaveFile's PlainText writes ASCII under Mono.
           File.WriteAllText(SaveFileDialogLog.FileName, rtbFile.Text)
           ' The saved copy becomes the open file, which re-enables opening the current log.
