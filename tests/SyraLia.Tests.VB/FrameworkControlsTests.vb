@@ -3,7 +3,7 @@ Imports SyraLia.BaseUtils
 
 ''' <summary>
 ''' 003's own jobs that need no host: ctlTextDate's date rules, ccTextBoxAutoComplete's history
-''' file and Utils.FillListItem.
+''' file, Utils.FillListItem, and the log admin view with its log viewer.
 ''' </summary>
 Public Class FrameworkControlsTests
 
@@ -82,6 +82,76 @@ Public Class FrameworkControlsTests
         Assert.Null(doc.SelectSingleNode("TextBoxes/TextBox[@key='Spis']/Item[@value='alfa']"))
         Directory.Delete(dir, True)
     End Sub
+
+    <Fact>
+    Public Sub LogAdminView_OptionsStayDisabledWhileLoggingIsOff()
+        ' A new view has logging off; options the host allows wait for logging to be switched on.
+        Dim view As New ctlLogAdminView()
+        view.JeActivniLogovaniSoap = True
+        view.JeAktivniLogSeverity = True
+        Assert.False(view.JeActivniLogovaniSoap)
+        Assert.False(view.JeAktivniLogSeverity)
+        view.PouzitLogovani = True
+        Assert.True(view.JeActivniLogovaniSoap)
+        Assert.True(view.JeAktivniLogSeverity)
+    End Sub
+
+    <Fact>
+    Public Sub LogView_SaveAsNeverOverwritesTheCurrentLog()
+        ' The user saves a copy of the shown log, the log grows, then "Uložit jako" picks the log
+        ' itself: a warning comes up and the log keeps its new entry.
+        Dim dir As String = Path.Combine(Path.GetTempPath(), "log" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(dir)
+        Dim log As String = Path.Combine(dir, "SyraLia.log"), copy As String = Path.Combine(dir, "kopie.log")
+        File.WriteAllText(log, "první záznam")
+        Dim viewer As New frmViewLog(log)
+        Dim saveAs = DirectCast(GetType(frmViewLog).GetProperty("UložitJakoToolStripMenuItem", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(viewer), ToolStripMenuItem)
+        Dim stage As Integer = 0, warning As String = Nothing
+        Dim clock As Diagnostics.Stopwatch = Diagnostics.Stopwatch.StartNew()
+        Dim timer As New Timer With {.Interval = 200}
+        AddHandler timer.Tick,
+            Sub()
+                Dim top As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f.Visible AndAlso f.Modal)
+                If top Is Nothing Then Return
+                If clock.Elapsed.TotalSeconds > 60 Then top.DialogResult = DialogResult.Cancel : Return
+                If top Is viewer AndAlso (stage = 0 OrElse stage = 2) Then
+                    If stage = 2 Then File.AppendAllText(log, " druhý záznam")
+                    stage += 1
+                    viewer.BeginInvoke(New Action(AddressOf saveAs.PerformClick))
+                ElseIf top IsNot viewer AndAlso (stage = 1 OrElse stage = 3) Then
+                    ' The save dialog: its file name box holds the shown file's name.
+                    Dim name As Control = FindComboBox(top, Path.GetFileName(If(stage = 1, log, copy)))
+                    If name Is Nothing Then Return
+                    name.Text = If(stage = 1, copy, log)
+                    stage += 1
+                    top.AcceptButton.PerformClick()
+                ElseIf stage = 4 Then
+                    If top IsNot viewer Then warning = top.Text : top.DialogResult = DialogResult.OK
+                    stage += 1
+                ElseIf top Is viewer Then
+                    viewer.Close()
+                End If
+            End Sub
+        timer.Start()
+        Try
+            viewer.ShowDialog()
+        Finally
+            timer.Dispose()
+        End Try
+        Assert.Equal("první záznam", File.ReadAllText(copy))
+        Assert.Equal("Upozornění", warning)
+        Assert.Equal("první záznam druhý záznam", File.ReadAllText(log))
+        Directory.Delete(dir, True)
+    End Sub
+
+    Private Shared Function FindComboBox(parent As Control, text As String) As Control
+        For Each child As Control In parent.Controls
+            If TypeOf child Is ComboBox AndAlso child.Text = text Then Return child
+            Dim found As Control = FindComboBox(child, text)
+            If found IsNot Nothing Then Return found
+        Next
+        Return Nothing
+    End Function
 
     Public Class Customer
         Public Property Name As String
