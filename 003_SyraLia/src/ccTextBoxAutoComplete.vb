@@ -334,11 +334,11 @@ Public Class ccTextBoxAutoComplete
             ' loaders always find the root.
             If Not xmlFileInfo.Exists Then
                 Dim xmlDoc As New Xml.XmlDocument
-                Dim xmlNode1 As XmlNode = xmlDoc.CreateXmlDeclaration("1.0", "UTF-8", Nothing)
-                xmlDoc.AppendChild(xmlNode1)
+                Dim xmlDeclaration As XmlNode = xmlDoc.CreateXmlDeclaration("1.0", "UTF-8", Nothing)
+                xmlDoc.AppendChild(xmlDeclaration)
 
-                Dim xmlNode2 As XmlNode = xmlDoc.CreateElement(xmlTEXTBOXESNODE)
-                xmlDoc.AppendChild(xmlNode2)
+                Dim rootNode As XmlNode = xmlDoc.CreateElement(xmlTEXTBOXESNODE)
+                xmlDoc.AppendChild(rootNode)
 
                 xmlDoc.Save(xmlFileInfo.FullName)
             End If
