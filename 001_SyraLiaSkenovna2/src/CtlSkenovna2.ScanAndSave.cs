@@ -676,14 +676,14 @@ namespace SyraLia.Skenovna2
                                 if (Dokument.Children.Count > 0)
                                 {
                                     Utils.LogWrite(string.Format("Generování PDF {0}...", Utils.Lokalizace("Dokument_2pad").ToLower()), "CtlSkenovna2.SaveDocument", Logging.LogSeverity.Info);
-                                    string tempPath1 = System.IO.Path.Combine(strTempFolder, Dokument.Name + ".pdf");
+                                    string pdfPath = System.IO.Path.Combine(strTempFolder, Dokument.Name + ".pdf");
                                     StavApplikace = string.Format("Generování PDF {0}...", Utils.Lokalizace("Dokument_2pad").ToLower());
                                     // Release runs whether or not CreatePDF succeeded.
                                     // Dokument.FileName and the PDF/A conversion are updated only
                                     // when it did.
-                                    if (ImageManager.CreatePDF(Dokument.Children, tempPath1, release.Compresse))
+                                    if (ImageManager.CreatePDF(Dokument.Children, pdfPath, release.Compresse))
                                     {
-                                        Dokument.FileName = tempPath1;
+                                        Dokument.FileName = pdfPath;
                                         Dokument.ConvertToPDFA();
                                     }
                                 }
@@ -694,10 +694,10 @@ namespace SyraLia.Skenovna2
                                 {
                                     Utils.LogWrite(string.Format("Generování TIFF {0}...", Utils.Lokalizace("Dokument_2pad").ToLower()), "CtlSkenovna2.SaveDocument", Logging.LogSeverity.Info);
                                     StavApplikace = string.Format("Generování TIFF {0}...", Utils.Lokalizace("Dokument_2pad").ToLower());
-                                    String tempPath2 = System.IO.Path.Combine(strTempFolder, Dokument.Name + ".tif");
-                                    if (ImageManager.CreateMultiTIFF(Dokument.Children, tempPath2, release.Compresse))
+                                    String tiffPath = System.IO.Path.Combine(strTempFolder, Dokument.Name + ".tif");
+                                    if (ImageManager.CreateMultiTIFF(Dokument.Children, tiffPath, release.Compresse))
                                     {
-                                        Dokument.FileName = tempPath2;
+                                        Dokument.FileName = tiffPath;
                                     }
                                 }
                                 saveResult = release.Release(xmlConfig, Dokument);

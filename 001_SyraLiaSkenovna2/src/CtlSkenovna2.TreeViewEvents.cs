@@ -298,14 +298,14 @@ namespace SyraLia.Skenovna2
 
                 foreach (KeyValuePair<string, string> cell in cells)
                 {
-                    DataGridViewTextBoxCell cell1 = new DataGridViewTextBoxCell();
-                    cell1.Style.Font = new Font(dgvProperties.Font, FontStyle.Bold);
-                    cell1.Value = cell.Key;
-                    DataGridViewTextBoxCell cell2 = new DataGridViewTextBoxCell();
-                    cell2.Value = cell.Value;
+                    DataGridViewTextBoxCell nameCell = new DataGridViewTextBoxCell();
+                    nameCell.Style.Font = new Font(dgvProperties.Font, FontStyle.Bold);
+                    nameCell.Value = cell.Key;
+                    DataGridViewTextBoxCell valueCell = new DataGridViewTextBoxCell();
+                    valueCell.Value = cell.Value;
 
                     DataGridViewRow row = new DataGridViewRow();
-                    row.Cells.AddRange(new DataGridViewCell[] { cell1, cell2 });
+                    row.Cells.AddRange(new DataGridViewCell[] { nameCell, valueCell });
                     dgvProperties.Rows.Add(row);
                 }
             }
@@ -648,23 +648,23 @@ namespace SyraLia.Skenovna2
                         TPage page = (TPage)((ScanTreeNode)node).ScanItem;
                         string oldFileName = Path.Combine(dragNodeDocument.Directory, page.FileName);
 
-                        string newFileName1 = Path.Combine(dragNodeDocument.Directory,
+                        string renumberedFileName = Path.Combine(dragNodeDocument.Directory,
                             string.Format("{0:000}{1}", index, page.FileExt));
                         // A page whose file already carries its final name is renamed to that same
                         // name. Any other page gets a free name, with "_1" added as many times as
                         // needed.
-                        if (newFileName1 != oldFileName)
+                        if (renumberedFileName != oldFileName)
                         {
-                            newFileName1 = checkForExistingFile(dragNodeDocument.Directory, page.FileExt,
+                            renumberedFileName = checkForExistingFile(dragNodeDocument.Directory, page.FileExt,
                                 string.Format("{0:000}", index));
                         }
 
-                        RenameFile(oldFileName, newFileName1);
+                        RenameFile(oldFileName, renumberedFileName);
 
                         page.ID = index;
                         page.Name = node.Name;
-                        page.FilePath = newFileName1;
-                        page.FileName = Path.GetFileName(newFileName1);
+                        page.FilePath = renumberedFileName;
+                        page.FileName = Path.GetFileName(renumberedFileName);
                         dragNodeDocument.Children.Add(page);
                         dragNodeDocument.Thumbnails.Images.Add(page.FileName, page.Thumbnail);
                     }
@@ -698,13 +698,13 @@ namespace SyraLia.Skenovna2
                         // temporary file.
                         string tempName = Path.Combine(dropNodeDocument.Directory, string.Format("tmp{0}", page.FileName.Replace("tmp", "")));
 
-                        string newFileName1 = checkForExistingFile(dropNodeDocument.Directory, page.FileExt,
+                        string renumberedFileName = checkForExistingFile(dropNodeDocument.Directory, page.FileExt,
                                 string.Format("{0:000}", index));
-                        RenameFile(tempName, newFileName1);
+                        RenameFile(tempName, renumberedFileName);
                         page.ID = index;
                         page.Name = node.Name;
-                        page.FilePath = newFileName1;
-                        page.FileName = Path.GetFileName(newFileName1);
+                        page.FilePath = renumberedFileName;
+                        page.FileName = Path.GetFileName(renumberedFileName);
                         dropNodeDocument.Children.Add(page);
                         dropNodeDocument.Thumbnails.Images.Add(page.FileName, page.Thumbnail);
                     }

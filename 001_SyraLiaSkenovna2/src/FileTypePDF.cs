@@ -32,18 +32,18 @@ namespace SyraLia.Skenovna2
                 // License start
                 FPDFView.FPDF_UnlockDLL("YOUR_FOXIT_LICENSE_ID", "YOUR_FOXIT_UNLOCK_CODE");
 
-                using (FileStream fs1 = new FileStream(File, FileMode.Open, FileAccess.Read, FileShare.Read))
+                using (FileStream fs = new FileStream(File, FileMode.Open, FileAccess.Read, FileShare.Read))
                 {
                     // The whole file is read into memory, and its length is cast to int, so files
                     // must be under 2 GB.
-                    byte[] buffer = new byte[fs1.Length];
+                    byte[] buffer = new byte[fs.Length];
                     IntPtr hMemBuffer = Marshal.AllocHGlobal(buffer.Length);
                     hMem = hMemBuffer;
-                    fs1.Read(buffer, 0, (int)fs1.Length);
-                    Marshal.Copy(buffer, 0, hMemBuffer, (int)fs1.Length);
+                    fs.Read(buffer, 0, (int)fs.Length);
+                    Marshal.Copy(buffer, 0, hMemBuffer, (int)fs.Length);
 
                     //Opens a PDF document from the file contents in memory.
-                    fDocument = FPDFView.FPDF_LoadMemDocument(hMemBuffer, (int)fs1.Length, null);
+                    fDocument = FPDFView.FPDF_LoadMemDocument(hMemBuffer, (int)fs.Length, null);
                 }
             }
             catch (Exception ex)

@@ -90,23 +90,23 @@ namespace SyraLia.Skenovna2
         {
             // Numbers are padded to three digits: 7 gives "007.tif", 42 gives "042.tif", 123 gives
             // "123.tif".
-            string strPom1 = "";
+            string newName = "";
             // Negative numbers also pass this test and get "00" in front, e.g. -3 gives "00-3".
             if (iFileNo < 10)
             {
-                strPom1 = "00" + iFileNo + ImageFormat(FileName);
+                newName = "00" + iFileNo + ImageFormat(FileName);
             }
             if ((iFileNo >= 10) & (iFileNo < 100))
             {
-                strPom1 = "0" + iFileNo + ImageFormat(FileName);
+                newName = "0" + iFileNo + ImageFormat(FileName);
             }
             if ((iFileNo >= 100) & (iFileNo < 1000))
             {
-                strPom1 = Convert.ToString(iFileNo) + ImageFormat(FileName);
+                newName = Convert.ToString(iFileNo) + ImageFormat(FileName);
             }
 
             // For 1000 and above no branch matches and an empty string is returned.
-            return strPom1;
+            return newName;
 
         }
 
@@ -117,20 +117,20 @@ namespace SyraLia.Skenovna2
         {
             // Same three-digit padding as Image_CreateNewNameForIndexing; an empty string for 1000
             // and above.
-            string strPom1 = "";
+            string newName = "";
             if (ImageNo < 10)
             {
-                strPom1 = "00" + ImageNo + ImageFormat(FileName);
+                newName = "00" + ImageNo + ImageFormat(FileName);
             }
             if ((ImageNo >= 10) & (ImageNo < 100))
             {
-                strPom1 = "0" + ImageNo + ImageFormat(FileName);
+                newName = "0" + ImageNo + ImageFormat(FileName);
             }
             if ((ImageNo >= 100) & (ImageNo < 1000))
             {
-                strPom1 = ImageNo + ImageFormat(FileName);
+                newName = ImageNo + ImageFormat(FileName);
             }
-            return strPom1 ;
+            return newName ;
         }
 
         /// <summary>
@@ -139,20 +139,20 @@ namespace SyraLia.Skenovna2
         public static string Image_CreateNewName(int ImageNo, CtlSkenovna2.FileType FileType)
         {
             // The extension comes from the FileType, e.g. 5 with TIFF gives "005.tif".
-            string strPom1 = "";
+            string newName = "";
             if (ImageNo < 10)
             {
-                strPom1 = "00" + ImageNo + ImageFormat(FileType);
+                newName = "00" + ImageNo + ImageFormat(FileType);
             }
             if ((ImageNo >= 10) & (ImageNo < 100))
             {
-                strPom1 = "0" + ImageNo  + ImageFormat(FileType);
+                newName = "0" + ImageNo  + ImageFormat(FileType);
             }
             if ((ImageNo >= 100) & (ImageNo < 1000))
             {
-                strPom1 = ImageNo  + ImageFormat(FileType);
+                newName = ImageNo  + ImageFormat(FileType);
             }
-            return strPom1;
+            return newName;
         }
 
 
@@ -162,20 +162,20 @@ namespace SyraLia.Skenovna2
         public static string CreateNewImageName(int ImageNo)
         {
             // Number only, no extension: 9 gives "009", 99 gives "099", 1000 gives "".
-            string strPom1 = "";
+            string newName = "";
             if (ImageNo < 10)
             {
-                strPom1 = "00" + ImageNo;
+                newName = "00" + ImageNo;
             }
             if ((ImageNo >= 10) & (ImageNo < 100))
             {
-                strPom1 = "0" + ImageNo;
+                newName = "0" + ImageNo;
             }
             if ((ImageNo >= 100) & (ImageNo < 1000))
             {
-                strPom1 = Convert.ToString(ImageNo);
+                newName = Convert.ToString(ImageNo);
             }
-            return strPom1;
+            return newName;
         }
 
     }
