@@ -505,7 +505,7 @@ namespace SyraLia.Skenovna2
                     file.IniWriteValue("UI Settings", "BlankPageDetectOnly", "0");
                     // Sensitivity 0 to 100 is rescaled to 0 to 255 with integer division, for
                     // example 50 gives 12750 / 100 = 127.
-                    file.IniWriteValue("UI Settings", "BlankPageContentSensitivity", Convert.ToString((int)((Convert.ToInt32(Scanner.Sensitive) * 0xff) / 100)));
+                    file.IniWriteValue("UI Settings", "BlankPageContentSensitivity", Convert.ToString((Convert.ToInt32(Scanner.Sensitive) * 0xff) / 100));
                     file.IniWriteValue("UI Settings", "FillHolesEnable", Scanner.FillHolesEnable);
                     file.IniWriteValue("UI Settings", "IgnoreHolesEnable", Scanner.IgnoreHolesEnable);
                     file.IniWriteValue("UI Settings", "DeskewEdgesEnable", Scanner.DeskewEdgesEnable);

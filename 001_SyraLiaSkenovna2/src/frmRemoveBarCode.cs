@@ -26,10 +26,10 @@ namespace SyraLia.Skenovna2
             InitializeComponent();
 
             fBatch = batch;
-            // The source document is left out so pages cannot be moved onto it. The object casts
-            // force a reference comparison.
+            // The source document is left out so pages cannot be moved onto it. TDocument has no
+            // equality operator, so this compares references.
             foreach (TDocument item in fBatch.Children)
-                if ((object)item != (object)tDocument)
+                if (item != tDocument)
                     listSeznamDokumentu.Items.Add(item.Name);
             
         }

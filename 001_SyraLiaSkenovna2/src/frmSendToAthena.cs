@@ -95,7 +95,7 @@ namespace SyraLia.Skenovna2
             txt_PisemnostEC.ReadOnly = !ec;
             lbl_Zpusob.Visible = ec && fDokument.Type == TDocument.DocumentType.Document;
             cmb_Zpusob.Visible = lbl_Zpusob.Visible;
-            this.ActiveControl = ec ? (Control)txt_PisemnostEC : txt_Obsah;
+            this.ActiveControl = ec ? txt_PisemnostEC : txt_Obsah;
         }
 
         private List<DictionaryComboItem> CreateZpusobDataSource()

@@ -75,7 +75,7 @@ Public Class ctlLogAdminView
             For Each severity As Logging.LogSeverity In value
                 ' Severities whose numeric value is 0 or less are not offered. Items are appended,
                 ' so setting this twice lists each severity twice.
-                If (CType(severity, Integer) > 0) Then
+                If (severity > 0) Then
                     cmb_LogSeverity.Items.Add(severity)
                 End If
             Next
