@@ -239,8 +239,8 @@ namespace SyraLia.Skenovna2
                 barcode = barcode.Substring(0, 10);
                 if (barcode.StartsWith("B") || barcode.StartsWith("b"))
                 {
-                    long temp = 0;
-                    if (long.TryParse(barcode.Substring(1), out temp))
+                    long number = 0;
+                    if (long.TryParse(barcode.Substring(1), out number))
                     {
                         return true;
 

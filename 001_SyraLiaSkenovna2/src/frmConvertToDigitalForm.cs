@@ -488,7 +488,7 @@ namespace SyraLia.Skenovna2
 
 		private void txt_PocetListu_KeyPress(object sender, KeyPressEventArgs e)
 		{
-			int pom = 0;
+			int digit = 0;
 			if (e.KeyChar == Convert.ToChar(Keys.Back))
 			{
 				e.Handled = false;
@@ -496,7 +496,7 @@ namespace SyraLia.Skenovna2
 			}
 			// Only single characters that parse as an integer pass, so a minus sign or letters are
 			// rejected; Backspace is let through above.
-			e.Handled = !Int32.TryParse(e.KeyChar.ToString(), out pom);
+			e.Handled = !Int32.TryParse(e.KeyChar.ToString(), out digit);
 		}
 
 		#endregion
