@@ -111,12 +111,19 @@ namespace SyraLia.Skenovna2
                         TDocument tDoc = (TDocument)((ScanTreeNode)tn).ScanItem;
                         tDoc.BarCode = newBarCode;
                         SetDocumentProperties(tDoc);
-                        // This loops until the folder rename succeeds, calling Collect() between
-                        // attempts. There is no retry limit, so a rename that keeps failing never
-                        // returns. BarCode is already changed on the document before the folder is
-                        // renamed.
-                        while (!RenameFolder(tDoc, tn.Text, newBarCode))
+                        // The folder rename is tried three times, calling Collect() between
+                        // attempts. BarCode is already changed on the document before the folder is
+                        // renamed, so a rename that still fails (a folder of the new name is there,
+                        // or a file inside is held) gives the old barcode back and cancels the edit.
+                        for (int c = 1; !RenameFolder(tDoc, tn.Text, newBarCode); c++)
                         {
+                            if (c == 3)
+                            {
+                                tDoc.BarCode = tn.Text;
+                                SetDocumentProperties(tDoc);
+                                e.CancelEdit = true;
+                                break;
+                            }
                             Collect();
                         }
                         ShowScanItemProperties(tDoc);

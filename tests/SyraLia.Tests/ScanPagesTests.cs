@@ -263,6 +263,25 @@ namespace SyraLia.Tests
         }
 
         [Fact]
+        public void RenamingADocumentToTheNameOfALeftoverFolderKeepsItsBarcode()
+        {
+            Separation();
+            Run("buttonScan_Click", ChooseFiles(Image("1.jpg", 800, 600, "B_000000001"), Image("2.jpg", 300, 100)));
+            TreeView tree = (TreeView)Field("treeViewLayout");
+            string leftover = ImagesDir + "B_000000003";   // a folder an earlier run left under the new name
+            Directory.CreateDirectory(leftover);
+            var edit = new NodeLabelEditEventArgs(tree.Nodes[0].Nodes[0], "B_000000003");
+
+            using (new System.Threading.Timer(_ => Directory.Delete(leftover), null, 30000, System.Threading.Timeout.Infinite))   // ends an endless retry
+                Raise(tree, "OnAfterLabelEdit", edit);
+            Directory.Delete(leftover);
+
+            Assert.True(edit.CancelEdit);
+            Assert.Equal("B_000000001", Documents.Single().BarCode);
+            Assert.True(File.Exists(((TPage)Documents.Single().Children[0]).FilePath));
+        }
+
+        [Fact]
         public void RotateAndSaveChangeThePageFile()
         {
             string file = Image("wide.jpg", 300, 100);
