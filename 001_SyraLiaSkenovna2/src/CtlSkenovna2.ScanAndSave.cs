@@ -731,10 +731,10 @@ namespace SyraLia.Skenovna2
                             Dokument.Children.Remove(soubor);
                             if (File.Exists(soubor.FilePath))
                             {
-                                // Repeats until Delete succeeds, calling WaitForFile and Collect
-                                // between tries, because a file just loaded for display or export
-                                // may still be held open.
-                                while (!Delete(soubor.FilePath))
+                                // Delete is retried up to three times, calling WaitForFile and
+                                // Collect between tries, because a file just loaded for display or
+                                // export may still be held open.
+                                for (int c = 0; !Delete(soubor.FilePath) && c < 3; c++)
                                 {
                                     WaitForFile(soubor.FilePath);
                                     Collect();
@@ -860,7 +860,7 @@ namespace SyraLia.Skenovna2
                             dokument.Children.Remove(soubor);
                             if (File.Exists(soubor.FilePath))
                             {
-                                while (!Delete(soubor.FilePath))
+                                for (int c = 0; !Delete(soubor.FilePath) && c < 3; c++)
                                 {
                                     WaitForFile(soubor.FilePath);
                                     Collect();

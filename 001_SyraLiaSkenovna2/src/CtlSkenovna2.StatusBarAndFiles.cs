@@ -648,12 +648,12 @@ namespace SyraLia.Skenovna2
                         newfile = Path.Combine(path, NameCreator.Image_CreateNewName(index, oldfile));
                     }
 
-                    // Retries until the rename succeeds, releasing thumbnails and waiting for the
-                    // file between attempts. If the target already exists, nothing is moved and
-                    // "" is returned.
-                    while (!RenameFile(oldfile, newfile))
+                    // Retries the rename up to three times, releasing thumbnails and waiting for the
+                    // file between attempts. If the target already exists, or the file is still
+                    // held, nothing is moved and "" is returned.
+                    for (int c = 0; !RenameFile(oldfile, newfile); c++)
                     {
-                        if (File.Exists(newfile))
+                        if (File.Exists(newfile) || c == 3)
                         {
                             return "";
                         }
@@ -793,21 +793,21 @@ namespace SyraLia.Skenovna2
                 dgvProperties.Rows.Clear();
 
                 ImageFiles = Directory.GetFiles(strTempImageFolder);
-                // Each delete is retried until it succeeds, waiting for the lock and forcing
-                // collection in between. A file that stays locked hangs ClearAll.
-                foreach (string file in ImageFiles) { while (!Delete(file)) { WaitForFile(file); Collect(); } }
+                // Each delete is retried up to three times, waiting for the lock and forcing
+                // collection in between. A file that stays locked is left in the folder.
+                foreach (string file in ImageFiles) { for (int c = 0; !Delete(file) && c < 3; c++) { WaitForFile(file); Collect(); } }
 
                 folders = Directory.GetDirectories(strTempImageFolder);
                 foreach (string folder in folders)
                 {
                     ImageFiles = Directory.GetFiles(folder);
-                    foreach (string file in ImageFiles) { while (!Delete(file)) { WaitForFile(file); Collect(); } }
+                    foreach (string file in ImageFiles) { for (int c = 0; !Delete(file) && c < 3; c++) { WaitForFile(file); Collect(); } }
                     // Directory.Delete can fail when a file reappears or is still held, so
-                    // remaining files are deleted again before each retry of the folder.
-                    while (!DeleteFolder(folder))
+                    // remaining files are deleted again before each of up to three retries.
+                    for (int c = 0; !DeleteFolder(folder) && c < 3; c++)
                     {
                         ImageFiles = Directory.GetFiles(folder);
-                        foreach (string file in ImageFiles) { while (!Delete(file)) { WaitForFile(file); Collect(); } }
+                        foreach (string file in ImageFiles) { for (int d = 0; !Delete(file) && d < 3; d++) { WaitForFile(file); Collect(); } }
                     }
                 }
 
@@ -832,9 +832,9 @@ namespace SyraLia.Skenovna2
         private void WaitForFile(String fileName)
         {
             bool FileReady = false;
-            // Polls every 100 ms until the file can be opened for read/write. It has no timeout,
-            // so a file locked by another process blocks the UI thread indefinitely.
-            while (!FileReady)
+            // Polls every 100 ms until the file can be opened for read/write, at most 20 times, so
+            // a file locked by another process leaves the caller's retry to give up on it.
+            for (int tries = 0; !FileReady && tries < 20; tries++)
             {
                 try
                 {

@@ -101,10 +101,10 @@ namespace SyraLia.Skenovna2
 
                             if (File.Exists(item.FilePath))
                             {
-                                // Delete is retried until it reports success, waiting on the file
-                                // and collecting between attempts; a file that stays locked keeps
-                                // this loop running and the UI thread blocked.
-                                while (!Delete(item.FilePath))
+                                // Delete is retried up to three times, waiting on the file and
+                                // collecting between attempts; a file that stays locked is left,
+                                // and the folder delete below then fails.
+                                for (int c = 0; !Delete(item.FilePath) && c < 3; c++)
                                 {
                                     WaitForFile(item.FilePath);
                                     Collect();

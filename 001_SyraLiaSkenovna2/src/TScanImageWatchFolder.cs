@@ -187,9 +187,9 @@ namespace SyraLia.Skenovna2
                     {
                         foreach (string file in FilesInDirectory)
                         {
-                            // The retry has no limit. A file that stays locked keeps this loop
-                            // running, and with it the UI thread.
-                            while (DeleteFileAfterImport(file) == false)
+                            // The delete is retried up to three times. A file that stays locked
+                            // is left in the folder, and the log says so below.
+                            for (int c = 0; DeleteFileAfterImport(file) == false && c < 3; c++)
                             {
                                 // Disposes the manager first so its own handles on the file are
                                 // released before the wait.
@@ -283,13 +283,13 @@ namespace SyraLia.Skenovna2
         }
 
         /// <summary>
-        /// Polls every 500 ms until the file opens for read and write. A missing file also fails to
-        /// open, so the wait then never ends.
+        /// Polls every 500 ms until the file opens for read and write, at most 10 times; a missing
+        /// file also fails to open.
         /// </summary>
         private void WaitForFile(string fileName)
         {
             bool fileReady = false;
-            while (fileReady == false)
+            for (int tries = 0; fileReady == false && tries < 10; tries++)
             {
                 try
                 {

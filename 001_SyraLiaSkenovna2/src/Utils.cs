@@ -601,10 +601,10 @@ namespace SyraLia.Skenovna2
         public static void WaitForFile(string fileName)
         {
             //This function will block the current thread until the file is 
-            //available for writing.
+            //available for writing, or for at most 10 tries.
 
             bool fileReady = false;
-            while (!fileReady)
+            for (int tries = 0; !fileReady && tries < 10; tries++)
             {
                 try
                 {
