@@ -928,15 +928,17 @@ namespace SyraLia.Skenovna2
 
                         treeViewLayout.Nodes[0].Nodes[dok.ID].Nodes.Add(dokNode);
                     }
-                    // EndUpdate runs only when the batch has documents; with an empty batch, or
-                    // after an exception, BeginUpdate is left without its matching EndUpdate.
-                    treeViewLayout.EndUpdate();
                 }
             }
             catch (Exception e)
             {
                 Utils.LogWrite(e.Message, "CtlSkenovna2.AddToTreeView");
                 MessageBox.Show(e.Message);
+            }
+            finally
+            {
+                // Also with an empty batch or after an exception, BeginUpdate gets its EndUpdate.
+                treeViewLayout.EndUpdate();
             }
         }
 
