@@ -27,7 +27,7 @@ Public Class frmConnectionStringBuilder
                     ht("User") = parts(1)
                 Case "password", "pwd"
                     ht("Pass") = parts(1)
-                Case "integrated security"
+                Case "integrated security", "trusted_connection"
                     ' Only sspi, true or yes select NT login; any other value leaves password
                     ' login.
                     If parts(1).ToLower = "sspi" OrElse parts(1).ToLower = "true" OrElse parts(1).ToLower = "yes" Then ht("NT") = True
@@ -94,7 +94,12 @@ Public Class frmConnectionStringBuilder
                 strConn &= "Database=" & strDB & ";"
         End Select
         If chkNT.Checked Then
-            strConn &= "Integrated Security=SSPI"
+            Select Case style.ToLower
+                Case ".net"
+                    strConn &= "Integrated Security=SSPI"
+                Case "ado"
+                    strConn &= "Trusted_Connection=Yes"
+            End Select
         Else
             Select Case style.ToLower
                 Case ".net"

@@ -12,6 +12,12 @@ Public Class ConnectionStringTests
         Assert.Equal("driver={SQL Server};Server=srv;Database=db;UID=u;PWD=a=b;Connect Timeout=5", ado)
         Assert.Equal(ado, frmConnectionStringBuilder.ConvertConStr(ado, "ado", "ado"))
         Assert.Equal(net, frmConnectionStringBuilder.ConvertConStr(ado, "ado", ".net"))
+
+        ' NT login: the ODBC driver of the ado style is asked for it by its own keyword.
+        Dim netNT As String = "Data Source=srv;Initial Catalog=db;Integrated Security=SSPI"
+        Dim adoNT As String = frmConnectionStringBuilder.ConvertConStr(netNT, ".net", "ado")
+        Assert.Equal("driver={SQL Server};Server=srv;Database=db;Trusted_Connection=Yes", adoNT)
+        Assert.Equal(netNT, frmConnectionStringBuilder.ConvertConStr(adoNT, "ado", ".net"))
     End Sub
 
     <Fact>
