@@ -33,7 +33,7 @@ Public Class frmSettingValue
         ' The type needs a public parameterless constructor and must implement ISettingBuilder.
         Dim ci As System.Reflection.ConstructorInfo = typ.GetConstructor(New Type() {})
         Dim settingBuilder As ISettingBuilder = CType(ci.Invoke(New Object() {}), ISettingBuilder)
-        Return settingBuilder.Execute(Instance, setting, value, setting.Attributes("builderparam").Value)
+        Return settingBuilder.Execute(Instance, setting, value, setting.GetAttribute("builderparam"))
     End Function
 
     Private Sub btnBuildSetting_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnBuildSetting.Click
