@@ -64,7 +64,7 @@ Public Class frmMain
     End Sub
 
     Private Sub frmMain_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
-        ' Any failure while loading is swallowed, and the window opens with whatever menu was
+        ' A failure while loading is logged and shown, and the window opens with whatever menu was
         ' built.
         Try
             Me.Text = "SyraLia " & Application.ProductVersion
@@ -82,7 +82,8 @@ Public Class frmMain
 
             CreateMenu()
         Catch ex As Exception
-
+            SupportPlugins.Instance.LogError(ex, Me.Name)
+            MsgBox("Pluginy se nepodařilo načíst: " & ex.Message, MsgBoxStyle.Critical, "SyraLia")
         End Try
     End Sub
 
