@@ -150,8 +150,8 @@ Public Class frmMain
             End Try
         End If
         ' Selecting the first node raises AfterSelect, so the first function of the chosen
-        ' add-on opens right away.
-        If Me.trvModules.Nodes.Count > 0 Then
+        ' add-on opens right away; the button losing its check leaves the tree alone.
+        If pluginRadioButton.Checked AndAlso Me.trvModules.Nodes.Count > 0 Then
             Me.trvModules.SelectedNode = Me.trvModules.Nodes(0)
         End If
     End Sub
