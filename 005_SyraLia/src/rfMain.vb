@@ -576,7 +576,7 @@ Public Class rfMain
 
         ' The type test is exact, so subclasses of the button or check box, and every other item
         ' type, get no popup entry. Each child records the drop-down in AssociatedControls so a
-        ' click can find its parent at index 0. The child's Tag keeps its bar item for
+        ' click can find its parent there. The child's Tag keeps its bar item for
         ' RefreshCheckBoxItem.
         For Each obj As Object In menuItem.Items
             If obj.GetType Is GetType(AACMenuItemButton) Then
@@ -637,13 +637,13 @@ Public Class rfMain
         Dim ddbtn As AACMenuItemDropDownButton = Nothing
         If e.Item.Tag.GetType Is GetType(AACMenuItemButton) Then
             Dim m As AACMenuItemButton = DirectCast(e.Item.Tag, AACMenuItemButton)
-            ddbtn = DirectCast(m.AssociatedControls(0), AACMenuItemDropDownButton)
+            ddbtn = m.AssociatedControls.OfType(Of AACMenuItemDropDownButton)().First()
         ElseIf e.Item.Tag.GetType Is GetType(AACMenuItemCheckBox) Then
             Dim m As AACMenuItemCheckBox = DirectCast(e.Item.Tag, AACMenuItemCheckBox)
             ' The check state is copied into the model before the parent drop-down is told about
             ' the change, so handlers see the new state.
             m.IsChecked = DirectCast(e.Item, DevExpress.XtraBars.BarCheckItem).Checked
-            ddbtn = DirectCast(m.AssociatedControls(0), AACMenuItemDropDownButton)
+            ddbtn = m.AssociatedControls.OfType(Of AACMenuItemDropDownButton)().First()
         End If
         ddbtn.ChangeSelectedItemFromMenu(e.Item.Tag, e)
         RefreshDropDownButton(ddbtn)
@@ -896,7 +896,8 @@ Public Class rfMain
     End Sub
 
     Private Sub RefreshItem(ByVal menuItem As AACMenuItem)
-        For Each bi As BarItem In menuItem.AssociatedControls
+        ' A drop-down's popup child also lists its drop-down there, which is no bar item.
+        For Each bi As BarItem In menuItem.AssociatedControls.OfType(Of BarItem)()
             bi.Enabled = menuItem.IsEnabled
             bi.Caption = menuItem.DisplayName
             bi.Visibility = menuItem.Visibility

@@ -80,6 +80,14 @@ Public Class HostTests
                              HostTestControl.Combo.Text = "psaný text"
                              Assert.Equal("psaný text", combo.EditValue)
 
+                             ' A check box both in a drop-down and in the status bar: its state reaches the
+                             ' status bar item, and its popup entry reaches the drop-down.
+                             HostTestControl.Check.IsEnabled = False
+                             Assert.False(form.StatusBar.ItemLinks(0).Item.Enabled)
+                             Dim popup = DirectCast(DirectCast(group.ItemLinks(2).Item, BarButtonItem).DropDownControl, PopupMenu)
+                             popup.ItemLinks(0).Item.PerformClick()
+                             Assert.Same(HostTestControl.Check, HostTestControl.Picked)
+
                              ' The module refuses to close once; then the position is saved and restored.
                              HostTestControl.AllowClose = False
                              form.Close()
@@ -189,6 +197,8 @@ Public Class HostTestControl
     Public Shared Clicks As Integer
     Public Shared AllowClose As Boolean = True
     Public Shared Combo As AACMenuItemComboBox
+    Public Shared Check As AACMenuItemCheckBox
+    Public Shared Picked As Object
 
     Public Sub New()
         Dim page As New AACMenuPage("Stránka")
@@ -200,6 +210,12 @@ Public Class HostTestControl
         Combo = New AACMenuItemComboBox("Výběr", New List(Of AACMenuItem) From {a, b})
         group.MenuItems.Add(button)
         group.MenuItems.Add(Combo)
+        Check = New AACMenuItemCheckBox("Volba")
+        Dim dropDown As New AACMenuItemDropDownButton("Rozbalit")
+        dropDown.Items.Add(Check)
+        AddHandler dropDown.SelectedValueChangedFromMenu, Sub(s, e) Picked = s
+        group.MenuItems.Add(dropDown)
+        AACStatusBar.Instance.StatusBarItems.Add(Check)
         page.MenuPageGroups.Add(group)
         AACMenu.Instance.MenuPages.Add(page)
     End Sub
