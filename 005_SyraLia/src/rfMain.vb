@@ -184,6 +184,13 @@ Public Class rfMain
     End Sub
 
     Private Sub LoadModule(ByVal mp As IModulesPlugin)
+        ' Before another embedded module takes the panel, the current module gets its control back
+        ' to release, and the control is disposed; if the module keeps it (the user cancels), the
+        ' current module stays.
+        If TypeOf mp.GetModuleInfos(0).Module Is IEmbedModule AndAlso ActiveModuleInfo IsNot Nothing Then
+            If Not DirectCast(ActiveModuleInfo.Module, IEmbedModule).DisposeUserControl(DirectCast(pcClientPanel.Controls(0), UserControl)) Then Return
+            pcClientPanel.Controls(0).Dispose()
+        End If
         ' Menu and status bar are torn down before the module type is known, so a dialog module
         ' also leaves only the module page in the ribbon.
         ClearMenu()

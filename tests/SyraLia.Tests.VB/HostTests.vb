@@ -88,6 +88,22 @@ Public Class HostTests
                              popup.ItemLinks(0).Item.PerformClick()
                              Assert.Same(HostTestControl.Check, HostTestControl.Picked)
 
+                             ' The other add-on's dialog, then this module again: the first control goes
+                             ' back to its module and is disposed.
+                             Dim first As HostTestControl = HostTestControl.Last
+                             Dim closer As New Timer With {.Interval = 100}
+                             AddHandler closer.Tick, Sub()
+                                                         For Each dlg As Form In Application.OpenForms.OfType(Of frmPluginTest).Where(Function(f) f.Visible).ToList
+                                                             dlg.DialogResult = DialogResult.Cancel
+                                                         Next
+                                                     End Sub
+                             closer.Start()
+                             pluginItems(0).PerformClick()
+                             closer.Dispose()
+                             pluginItems(1).PerformClick()
+                             Assert.True(first.IsDisposed)
+                             Assert.NotSame(first, HostTestControl.Last)
+
                              ' The module refuses to close once; then the position is saved and restored.
                              HostTestControl.AllowClose = False
                              form.Close()
@@ -199,6 +215,7 @@ Public Class HostTestControl
     Public Shared Combo As AACMenuItemComboBox
     Public Shared Check As AACMenuItemCheckBox
     Public Shared Picked As Object
+    Public Shared Last As HostTestControl
 
     Public Sub New()
         Dim page As New AACMenuPage("Stránka")
@@ -218,5 +235,6 @@ Public Class HostTestControl
         AACStatusBar.Instance.StatusBarItems.Add(Check)
         page.MenuPageGroups.Add(group)
         AACMenu.Instance.MenuPages.Add(page)
+        Last = Me
     End Sub
 End Class
