@@ -64,7 +64,7 @@ Public Class frmMain
     End Sub
 
     Private Sub frmMain_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
-        ' Any failure while loading is swallowed, and the window opens with whatever menu was
+        ' A failure while loading is logged and shown, and the window opens with whatever menu was
         ' built.
         Try
             Me.Text = "SyraLia " & Application.ProductVersion
@@ -82,7 +82,8 @@ Public Class frmMain
 
             CreateMenu()
         Catch ex As Exception
-
+            SupportPlugins.Instance.LogError(ex, Me.Name)
+            MsgBox("Pluginy se nepodařilo načíst: " & ex.Message, MsgBoxStyle.Critical, "SyraLia")
         End Try
     End Sub
 
@@ -149,8 +150,8 @@ Public Class frmMain
             End Try
         End If
         ' Selecting the first node raises AfterSelect, so the first function of the chosen
-        ' add-on opens right away.
-        If Me.trvModules.Nodes.Count > 0 Then
+        ' add-on opens right away; the button losing its check leaves the tree alone.
+        If pluginRadioButton.Checked AndAlso Me.trvModules.Nodes.Count > 0 Then
             Me.trvModules.SelectedNode = Me.trvModules.Nodes(0)
         End If
     End Sub

@@ -80,6 +80,30 @@ Public Class HostTests
                              HostTestControl.Combo.Text = "psaný text"
                              Assert.Equal("psaný text", combo.EditValue)
 
+                             ' A check box both in a drop-down and in the status bar: its state reaches the
+                             ' status bar item, and its popup entry reaches the drop-down.
+                             HostTestControl.Check.IsEnabled = False
+                             Assert.False(form.StatusBar.ItemLinks(0).Item.Enabled)
+                             Dim popup = DirectCast(DirectCast(group.ItemLinks(2).Item, BarButtonItem).DropDownControl, PopupMenu)
+                             popup.ItemLinks(0).Item.PerformClick()
+                             Assert.Same(HostTestControl.Check, HostTestControl.Picked)
+
+                             ' The other add-on's dialog, then this module again: the first control goes
+                             ' back to its module and is disposed.
+                             Dim first As HostTestControl = HostTestControl.Last
+                             Dim closer As New Timer With {.Interval = 100}
+                             AddHandler closer.Tick, Sub()
+                                                         For Each dlg As Form In Application.OpenForms.OfType(Of frmPluginTest).Where(Function(f) f.Visible).ToList
+                                                             dlg.DialogResult = DialogResult.Cancel
+                                                         Next
+                                                     End Sub
+                             closer.Start()
+                             pluginItems(0).PerformClick()
+                             closer.Dispose()
+                             pluginItems(1).PerformClick()
+                             Assert.True(first.IsDisposed)
+                             Assert.NotSame(first, HostTestControl.Last)
+
                              ' The module refuses to close once; then the position is saved and restored.
                              HostTestControl.AllowClose = False
                              form.Close()
@@ -189,6 +213,9 @@ Public Class HostTestControl
     Public Shared Clicks As Integer
     Public Shared AllowClose As Boolean = True
     Public Shared Combo As AACMenuItemComboBox
+    Public Shared Check As AACMenuItemCheckBox
+    Public Shared Picked As Object
+    Public Shared Last As HostTestControl
 
     Public Sub New()
         Dim page As New AACMenuPage("Stránka")
@@ -200,7 +227,14 @@ Public Class HostTestControl
         Combo = New AACMenuItemComboBox("Výběr", New List(Of AACMenuItem) From {a, b})
         group.MenuItems.Add(button)
         group.MenuItems.Add(Combo)
+        Check = New AACMenuItemCheckBox("Volba")
+        Dim dropDown As New AACMenuItemDropDownButton("Rozbalit")
+        dropDown.Items.Add(Check)
+        AddHandler dropDown.SelectedValueChangedFromMenu, Sub(s, e) Picked = s
+        group.MenuItems.Add(dropDown)
+        AACStatusBar.Instance.StatusBarItems.Add(Check)
         page.MenuPageGroups.Add(group)
         AACMenu.Instance.MenuPages.Add(page)
+        Last = Me
     End Sub
 End Class
